@@ -1,0 +1,46 @@
+Option Strict Off
+Option Explicit On
+
+Public NotInheritable Class AttributeEndToken
+    Inherits vbtocs.SpecialCharacterToken
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Overrides Function IsAttributeEndToken() As Boolean
+        Return True
+    End Function
+    Public Sub New(ByVal logicalLineTokenCollection As LogicalLineTokenCollection, ByVal logicalLineIndex As Integer, ByVal isInAttribute As Boolean)
+        MyBase.New(logicalLineTokenCollection, logicalLineIndex, isInAttribute)
+    End Sub
+
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "> >"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' C# closes the attribute with ], while J# closes the doc comment opened by the start token.
+    ''' </summary>
+    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+        If ModCSharp.TargetLanguage = ModMain.TargetLanguageType.CSharp Then
+            Return "]"
+        Else
+            Return " */"
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Value always reads &gt; regardless of what is assigned.
+    ''' </summary>
+    Public Overrides Property Value() As String
+        Get
+            Return ">"
+        End Get
+        Set(ByVal Value As String)
+
+        End Set
+    End Property
+End Class

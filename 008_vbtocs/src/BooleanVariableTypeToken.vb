@@ -1,0 +1,23 @@
+Option Strict Off
+Option Explicit On 
+
+Public NotInheritable Class BooleanVariableTypeToken
+    Inherits VBVariableTypeToken
+
+    Public Overrides Function IsBooleanVariableTypeToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "Boolean"
+        End Get
+    End Property
+    ''' <summary>
+    ''' Boolean maps to whatever boolean type name the chosen target language uses.
+    ''' </summary>
+    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+        Return ModCSharp.TargetBooleanType
+    End Function
+
+End Class

@@ -1,0 +1,20 @@
+Public NotInheritable Class CDblToken
+	Inherits BuiltInFunctionToken
+
+	Public Overrides Function IsCDblToken() As Boolean
+		Return True
+	End Function
+
+	Public Overrides ReadOnly Property Keyword() As String
+		Get
+			Return "CDbl"
+		End Get
+	End Property
+
+	''' <summary>
+	''' Emits only the method name; the argument in parentheses comes from the tokens that follow.
+	''' </summary>
+	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+		Return "System.Convert.ToDouble"
+	End Function
+End Class

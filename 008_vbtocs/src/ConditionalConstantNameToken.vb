@@ -1,0 +1,29 @@
+Option Strict On
+Option Explicit On 
+
+''' <summary>
+''' Name in a #Const line. It reports itself as a constant name like ConstantNameToken but has no
+''' rename check.
+''' </summary>
+Public NotInheritable Class ConditionalConstantNameToken
+    Inherits DefiningIdentifierToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Sub New(ByVal t As Token)
+        MyBase.New(t)
+    End Sub
+    Public Sub New(ByVal logicalLineTokenCollection As LogicalLineTokenCollection, _
+            ByVal logicalLineIndex As Integer, _
+            ByVal value As String, _
+            ByVal inAttribute As Boolean)
+
+        MyBase.New(logicalLineTokenCollection, logicalLineIndex, value, inAttribute)
+    End Sub
+
+    Public Overrides Function IsConstantNameToken() As Boolean
+        Return True
+    End Function
+    
+End Class

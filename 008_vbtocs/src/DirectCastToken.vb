@@ -1,0 +1,14 @@
+''' <summary>
+''' Keyword token for "DirectCast", grouped with the other type conversion tokens.
+''' </summary>
+Public NotInheritable Class DirectCastToken
+    Inherits TypeConversionToken
+    Public Overrides Function IsDirectCastToken() As Boolean
+        Return True
+    End Function
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "DirectCast"
+        End Get
+    End Property
+End Class

@@ -1,0 +1,22 @@
+''' <summary>
+''' Closes a Module block. Its output comes from the base closure line.
+''' </summary>
+Public NotInheritable Class EndModuleLine
+    Inherits AggregateClosureLine
+
+    '-------------------------------------------------------------------------------
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    '-------------------------------------------------------------------------------
+    Public Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+    '-------------------------------------------------------------------------------
+    Public Overrides ReadOnly Property ClosesLine() As Type
+        Get
+            Return GetType(ModuleLine)
+        End Get
+    End Property
+    '-------------------------------------------------------------------------------
+End Class

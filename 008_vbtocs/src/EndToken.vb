@@ -1,0 +1,18 @@
+''' <summary>
+''' Keyword token for End, used by the End lines and by EnumLine.Match.
+''' </summary>
+Public NotInheritable Class EndToken
+    Inherits KeywordToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Overrides Function IsEndToken() As Boolean
+        Return True
+    End Function
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "End"
+        End Get
+    End Property
+End Class

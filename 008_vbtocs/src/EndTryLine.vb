@@ -1,0 +1,23 @@
+''' <summary>
+''' Closes a Try block. Its output comes from the base closure line.
+''' </summary>
+Public NotInheritable Class EndTryLine
+    Inherits AggregateClosureLine
+
+    '-------------------------------------------------------------------------------
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    '-------------------------------------------------------------------------------
+    Public Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+
+    '-------------------------------------------------------------------------------
+    Public Overrides ReadOnly Property ClosesLine() As Type
+        Get
+            Return GetType(TryLine)
+        End Get
+    End Property
+    '-------------------------------------------------------------------------------
+End Class

@@ -1,0 +1,16 @@
+''' <summary>
+''' Exit Do; the label text is used only when a goto is needed.
+''' </summary>
+Public NotInheritable Class ExitDoLine : Inherits ExitAggregrateLine
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+
+    Public Overrides Function GeneratedLabel() As String
+        Return "endOfDoLoop:"
+    End Function
+End Class

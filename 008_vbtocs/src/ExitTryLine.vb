@@ -1,0 +1,17 @@
+''' <summary>
+''' Exit Try; the label text is used only when a goto is needed.
+''' </summary>
+Public NotInheritable Class ExitTryLine : Inherits ExitAggregrateLine
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+
+    Public Overrides Function GeneratedLabel() As String
+        Return "endOfTry:"
+    End Function
+End Class

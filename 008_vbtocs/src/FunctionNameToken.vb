@@ -1,0 +1,24 @@
+''' <summary>
+''' Name token that follows Function. IsFunctionNameToken lets callers tell it apart from other
+''' routine names.
+''' </summary>
+Public NotInheritable Class FunctionNameToken
+    Inherits RoutineNameToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Sub New(ByVal t As Token)
+        MyBase.New(t)
+    End Sub
+
+    Public Sub New(ByVal logicalLineTokenCollection As LogicalLineTokenCollection, ByVal logicalLineIndex As Integer, ByVal value As String, ByVal inAttribute As Boolean)
+        MyBase.New(logicalLineTokenCollection, logicalLineIndex, value, inAttribute)
+    End Sub
+
+    Public Overrides Function IsFunctionNameToken() As Boolean
+        Return True
+    End Function
+
+End Class

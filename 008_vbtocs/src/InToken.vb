@@ -1,0 +1,16 @@
+Public NotInheritable Class InToken
+        Inherits KeywordToken
+        Public Overrides Function IsInToken() As Boolean
+            Return True
+        End Function
+
+        Public Overrides ReadOnly Property Keyword() As String
+            Get
+                Return "In"
+            End Get
+        End Property
+
+        Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+            Return "in"
+        End Function
+End Class

@@ -1,0 +1,17 @@
+''' <summary>
+''' Relational operator token for the strict less-than comparison.
+''' </summary>
+Public NotInheritable Class LessThanToken
+    Inherits RelationalOperatorToken
+    Public Sub New()
+        MyBase.New()
+    End Sub
+    Public Overrides Function IsLessThanToken() As Boolean
+        Return True
+    End Function
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "<"
+        End Get
+    End Property
+End Class

@@ -1,0 +1,5 @@
+Public Class MyConverter
+    Inherits VBConverterObject
+    Public Shared Function Convert(ByVal tc As TermCollection) As String
+    End Function
+End Class

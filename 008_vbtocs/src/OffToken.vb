@@ -1,0 +1,23 @@
+Imports System
+
+''' <summary>
+''' Keyword token for "Off", as in "Option Strict Off".
+''' </summary>
+Public NotInheritable Class OffToken
+    Inherits KeywordToken
+
+    Public Sub New()
+        MyBase.new()
+    End Sub
+
+    Public Overrides Function IsOffToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "Off"
+        End Get
+    End Property
+
+End Class

@@ -1,0 +1,24 @@
+Option Explicit On 
+
+''' <summary>
+''' Keyword token for "Select".
+''' </summary>
+Public NotInheritable Class SelectToken
+    Inherits KeywordToken
+    Public Sub New()
+        MyBase.New()
+    End Sub	
+
+
+    Public Overrides Function IsSelectToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "Select"
+        End Get
+    End Property
+
+
+End Class

@@ -1,0 +1,22 @@
+''' <summary>
+''' Its Keyword text is "Structure".
+''' </summary>
+Public NotInheritable Class StructureToken
+
+	Inherits KeywordToken
+	
+	Public Sub New()
+		MyBase.New()
+		
+	End Sub
+	
+	Public Overrides Function IsStructureToken() As Boolean
+		Return True
+	End Function
+
+	Public Overrides ReadOnly Property Keyword() As String
+		Get
+			Return "Structure"
+		End Get
+	End Property
+End Class

@@ -1,0 +1,24 @@
+Public NotInheritable Class CompilerErrorCS0250
+    Inherits CompilerErrorCommentOutLine
+
+    Public Sub New()
+
+    End Sub
+
+    Public Sub New(ByVal ce As System.CodeDom.Compiler.CompilerError, ByVal project As VBProjectFile)
+        MyBase.New(ce, project)
+    End Sub
+
+    Public Overrides Function ErrorNumber() As String
+        Return "CS0250"
+    End Function
+
+    ''' <summary>
+    ''' Records the Finalize-call note before the inherited FixLine builds the returned line.
+    ''' </summary>
+    Public Overrides Function FixLine() As String
+        InsertConversionNote(ModConversionNoteType.ConversionNoteType.Finalize_call_commented_out)
+        Return MyBase.FixLine()
+    End Function
+
+End Class

@@ -1,0 +1,19 @@
+''' <summary>
+''' Common base for closing lines of subs, functions and property parts.
+''' </summary>
+Public MustInherit Class EndRoutineLine
+    Inherits AggregateClosureLine
+
+    Protected Sub New()
+        MyBase.New()
+    End Sub
+
+    Protected Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+
+    Public Overrides Function IsEndRoutineLine() As Boolean
+        Return True
+    End Function
+
+End Class

@@ -1,0 +1,19 @@
+''' <summary>
+''' Exit Select; the label text used when a jump is needed.
+''' </summary>
+Public NotInheritable Class ExitSelectLine
+Inherits ExitAggregrateLine
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Sub New(ByVal ul As UndefinedLine)
+        MyBase.New(ul)
+    End Sub
+
+    Public Overrides Function GeneratedLabel() As String
+        Return "endOfSelect:"
+    End Function
+
+End Class

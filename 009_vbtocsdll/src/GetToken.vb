@@ -1,0 +1,24 @@
+Public NotInheritable Class GetToken
+    Inherits KeywordToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Function IsGetToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "Get"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Every target gets the lowercase accessor keyword.
+    ''' </summary>
+    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+        Return "get"
+    End Function
+End Class

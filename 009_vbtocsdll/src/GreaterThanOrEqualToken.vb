@@ -1,0 +1,20 @@
+''' <summary>
+''' Relational operator token for &gt;=. It is written out unchanged.
+''' </summary>
+Public NotInheritable Class GreaterThanOrEqualToken
+    Inherits RelationalOperatorToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Function IsGreaterThanOrEqualToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return ">="
+        End Get
+    End Property
+End Class

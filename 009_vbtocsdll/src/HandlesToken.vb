@@ -1,0 +1,24 @@
+Public NotInheritable Class HandlesToken
+    Inherits KeywordToken
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Function IsHandlesToken() As Boolean
+        Return True
+    End Function
+
+    Public Overrides ReadOnly Property Keyword() As String
+        Get
+            Return "Handles"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Produces no text. Handlers are wired through AddEventHandlerLine instead.
+    ''' </summary>
+    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+        Return ""
+    End Function
+End Class

@@ -1,0 +1,18 @@
+Option Strict On
+Option Explicit On
+
+''' <summary>
+''' Modifier collection for Structure lines, built by StructureLine.CreateModifierCollection.
+''' </summary>
+Public NotInheritable Class StructureModifierTokenCollection
+    Inherits ModifierTokenCollection
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Sub New(ByVal tokenCollection As TokenCollection, ByVal startIndex As Integer, ByVal endIndex As Integer)
+        MyBase.New(tokenCollection, startIndex, endIndex)
+    End Sub
+
+End Class

@@ -1,0 +1,4 @@
+Public NotInheritable Class TypeNameTokenCollection
+    Inherits IdentifierReferenceTokenCollection
+
+End Class
