@@ -27,7 +27,7 @@ Public MustInherit Class AggregateLogicalLine
             Optional ByVal includeProtected As Boolean = False) As Boolean
         Get
             ' This base version resolves the term against this block's own Identifiers only.
-            Return Identifiers(term)
+            Return Identifiers.ResolveTerm(term)
         End Get
     End Property
 

@@ -156,7 +156,7 @@ Public Module ApplicationSettings
     ''' </summary>
     Public Property AfterCheckingForProblemsAction() As AfterCheckingActionType
         Get
-            Return CType(GetIntSetting(SettingsField.AfterCheckingForProblemsAction, CInt(AfterCheckingActionType.PauseToReviewProblems)), AfterCheckingActionType)
+            Return CType(GetIntSetting(SettingsField.AfterCheckingForProblemsAction, CInt(AfterCheckingActionType.Pause_to_Review_Potential_Problems)), AfterCheckingActionType)
         End Get
         Set(ByVal Value As AfterCheckingActionType)
             SaveIntSetting(SettingsField.AfterCheckingForProblemsAction, CInt(Value))
@@ -186,7 +186,7 @@ Public Module ApplicationSettings
 
     Public Property AfterConvertingAction() As AfterConvertingActionType
         Get
-            Return CType(GetIntSetting(SettingsField.AfterConvertingAction, CInt(AfterConvertingActionType.PauseToReviewStatistics)), AfterConvertingActionType)
+            Return CType(GetIntSetting(SettingsField.AfterConvertingAction, CInt(AfterConvertingActionType.Pause_to_Review_Conversion_Statistics)), AfterConvertingActionType)
         End Get
         Set(ByVal Value As AfterConvertingActionType)
             SaveIntSetting(SettingsField.AfterConvertingAction, CInt(Value))

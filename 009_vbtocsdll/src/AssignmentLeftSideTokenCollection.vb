@@ -73,7 +73,7 @@ Public NotInheritable Class AssignmentLeftSideTokenCollection
         If s Like "MyBase.*" Then
             ' Mid(s, 8) skips the seven characters of "MyBase.", so "MyBase.X" becomes the
             ' target keyword followed by ".X".
-            s = TargetMyBaseKeyword() & "." & Microsoft.VisualBasic.Mid(s, 8)
+            s = TargetMyBaseKeyword & "." & Microsoft.VisualBasic.Mid(s, 8)
         End If
         ToTargetLanguage = s
     End Function

@@ -158,7 +158,7 @@ Public NotInheritable Class AssignmentLine
         End If
 
         ' Mid output calls StringType.MidStmtStr, which needs compiler services.
-        If Me.IsMidAssignment() Then DB.NeedsCompilerServices = True
+        If Me.IsMidAssignment() Then File.NeedsCompilerServices = True
         Return True
     End Function
 

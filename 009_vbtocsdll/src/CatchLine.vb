@@ -63,7 +63,7 @@ Public NotInheritable Class CatchLine
             Name = New IdentifierReferenceToken(SecondLogicalToken)
             Identifiers.Add(Name)
         End If
-        Dim index As Integer = Me.IndexOfFirstLogicalTokenOfType(GetType(AsToken), 0)
+        Dim index As Integer = Me.IndexOfFirstTokenType(GetType(AsToken), 0)
         'the token after "as" is the exception type for this line
         If index <> -1 Then
             ' The As keyword must be followed by an identifier, or the parse fails.
@@ -76,7 +76,7 @@ Public NotInheritable Class CatchLine
                 Name.Terms(0).ResolutionType = ModResolutionTypes.ResolutionType.EXCEPTION
             End If
         End If
-        index = Me.IndexOfFirstLogicalTokenOfType(GetType(WhenToken), 0)
+        index = Me.IndexOfFirstTokenType(GetType(WhenToken), 0)
         If index <> -1 Then
             Dim LastToken As Token = Me.LastLogicalToken
             If LastToken Is Nothing Then Return False

@@ -5,7 +5,7 @@ Option Strict On
 ''' </summary>
 Public Class ClassLine
     Inherits TypeLine
-    Implements IClassDefinition
+    Implements IClassDefinition, INameableOrUnnameableIdentifierDefinition, INamedIdentifierList
 
     Public Sub New()
         MyBase.New()
@@ -125,7 +125,7 @@ Public Class ClassLine
     ''' Only one partial part needs the Inherits clause. If this part has none, the first matching
     ''' part that has one supplies it.
     ''' </summary>
-    Public ReadOnly Property Superclass() As IClassDefinition
+    Public ReadOnly Property Superclass() As IClassDefinition Implements IClassDefinition.Superclass
         Get
             Dim s As SuperclassReferenceToken = SuperclassToken
             Dim c As ClassNameToken, l As ClassLine
@@ -231,7 +231,7 @@ Public Class ClassLine
         End If
     End Sub
 
-    Public NotOverridable Overrides ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", Optional ByVal includeProtected As Boolean = False) As Boolean
+    Public NotOverridable Overrides ReadOnly Property ResolveTerm(ByVal term As Term, Optional ByVal identifier As String = "", Optional ByVal includeProtected As Boolean = False) As Boolean Implements INamedIdentifierDefinition.ResolveTerm
         Get
             ' Resolution goes through the name token with includeProtected forced to False. Any
             ' exception is reported to the project and counts as not resolved.
@@ -444,7 +444,7 @@ Public Class ClassLine
                     ' do not.
                     For Each l As LogicalLine In AllLogicalLines.Contents
                         For Each t As Term In l.TermsNamed("ShutDownStyle")
-                            t.TargetLanguageText = "ShutdownStyle"
+                            t.TermRenamed = "ShutdownStyle"
                         Next
                     Next
                     ' Only the first MyApplication class found in that file is used.
@@ -540,7 +540,7 @@ Public Class ClassLine
     ''' <summary>
     ''' Gathers Sub New from every partial part of the class, not only this one.
     ''' </summary>
-    Public Function Constructors() As SameNamedMethods
+    Public Function Constructors() As SameNamedMethods Implements IIdentifierDefinition.Constructors
         Dim scs As New SameNamedMethods("New")
         For Each l As LogicalLine In LogicalLinesInAllMatchingClassLines.Contents
             If l.IsConstructorLine Then scs.Add(CType(l, ConstructorLine).Name)
@@ -579,10 +579,29 @@ Public Class ClassLine
     End Function
 
     ''' <summary>
+    ''' The class name alone, without namespace, as IClassDefinition gives it.
+    ''' </summary>
+    Public ReadOnly Property ClassName() As String Implements IClassDefinition.Name
+        Get
+            Return Name.Value
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A class of the converted source has no reflected type of its own, so the nearest reflected
+    ''' type in its base chain stands for it.
+    ''' </summary>
+    Public Function SystemType() As System.Type Implements IIdentifierDefinition.SystemType
+        Dim ic As IClassDefinition = Superclass
+        If ic Is Nothing Then Return GetType(Object)
+        Return ic.SystemType
+    End Function
+
+    ''' <summary>
     ''' IsArray is always False for a class, so this depends only on a default property somewhere in
     ''' the base chain.
     ''' </summary>
-    Public Function IsIndexable() As Boolean
+    Public Function IsIndexable() As Boolean Implements IIdentifierDefinition.IsIndexable
         If IsTypeWithDefaultProperty() Then Return True
         If IsArray Then Return True
 
@@ -604,15 +623,15 @@ Public Class ClassLine
         Return False
     End Function
 
-    Public Overrides Function IsExternalObject() As Boolean
+    Public Overrides Function IsExternalObject() As Boolean Implements IIdentifierDefinition.IsExternalObject
         Return False
     End Function
 
-    Public Overrides Function IsTypeNameToken() As Boolean
+    Public Overrides Function IsTypeNameToken() As Boolean Implements IIdentifierDefinition.IsTypeNameToken
         Return MyBase.IsTypeNameToken
     End Function
 
-    Public Overrides Function IsSubNameToken() As Boolean
+    Public Overrides Function IsSubNameToken() As Boolean Implements IIdentifierDefinition.IsSubNameToken
         Return MyBase.IsSubNameToken
     End Function
 
@@ -755,7 +774,7 @@ Public Class ClassLine
     ''' Searches only this part's lines. Returns the target-language name of the first Default
     ''' property, or "" when there is none or an error occurs.
     ''' </summary>
-    Public Function DefaultPropertyName() As String
+    Public Function DefaultPropertyName() As String Implements IIdentifierDefinition.DefaultPropertyName
         Try
             Dim l As LogicalLine
             For Each l In AllLogicalLines.Contents

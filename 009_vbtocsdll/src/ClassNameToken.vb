@@ -25,7 +25,7 @@ Public NotInheritable Class ClassNameToken
             For Each c In Project.ClassNameTokensMatching(Me).Contents
                 If Not (c Is Me) Then
                     l = CType(c.LogicalLine, ClassLine)
-                    If l.Identifiers(term, "") Then
+                    If l.Identifiers.ResolveTerm(term, "") Then
                         Return True
                     End If
                 End If

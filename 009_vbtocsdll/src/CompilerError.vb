@@ -185,7 +185,7 @@ Public MustInherit Class CompilerError
             If vbFile Is Nothing Then Return Nothing
             iErrorLine = cError.Line
             If iErrorLine = 0 Then Return Nothing
-            tl = CType(vbFile.TargetLines.Item(iErrorLine - 1), TargetLine)
+            tl = CType(vbFile.TargetLines.Index(iErrorLine - 1), TargetLine)
             ' For CS0654 reported on a closing bracket, the fix is aimed at the line before it.
             If tl.IsEndingBracket AndAlso _
              cError.ErrorNumber = "CS0654" Then

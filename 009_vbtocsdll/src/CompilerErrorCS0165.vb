@@ -85,7 +85,7 @@ Public NotInheritable Class CompilerErrorCS0165
             ' the walk.
             If IsNothing(tempTargetLine.PreviousLogicalLine) Then
                 Try
-                    Dim startLine As TargetLine = CType(tempTargetLine.TargetLines.Item(0), TargetLine)
+                    Dim startLine As TargetLine = CType(tempTargetLine.TargetLines.Index(0), TargetLine)
                     tempTargetLine = startLine.PreviousTargetLine.LogicalLine
                 Catch
                     tempTargetLine = Nothing

@@ -14,7 +14,7 @@ Public NotInheritable Class CompilerErrorCS0201
 
         ' If the previous fix swapped parentheses for brackets under CS0117 and that error is
         ' being fixed again, the current text is kept as the fix.
-        If Not IsNothing(lastFix) AndAlso lastFix.CompilerError.g.ErrorNumber = "CS0117" AndAlso lastFix.CompilerError.FixMethod = ModFixMethod.FixMethod.CS0117_Replace_Parens_With_Brackets Then
+        If Not IsNothing(lastFix) AndAlso lastFix.CompilerError.cError.ErrorNumber = "CS0117" AndAlso lastFix.CompilerError.FixMethod = ModFixMethod.FixMethod.CS0117_Replace_Parens_With_Brackets Then
             If lastFix.CompilerError.Refix Then
                 Fixed = True
                 Return TargetLine.Text

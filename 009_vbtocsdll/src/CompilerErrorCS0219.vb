@@ -39,7 +39,7 @@ Public NotInheritable Class CompilerErrorCS0219
                                 Dim targetLines As TargetLineCollection = ln.TargetLines
                                 ' Assignments that span several target lines are left as they are.
                                 If targetLines.ContentsCount = 1 Then
-                                    Dim t1 As TargetLine = CType(targetLines.Item(0), TargetLine)
+                                    Dim t1 As TargetLine = CType(targetLines.Index(0), TargetLine)
                                     t1.Text = "//" & t1.Text
                                 End If
                             End If

@@ -5,6 +5,6 @@ Public Enum CompilerErrorFixCodesEnum
     CECODE_DONT_CONVERT_THIS_VARIABLE = 7
 End Enum
 
-Public Class CompilerErrorFix
+Partial Public Class CompilerErrorFix
     Inherits VBConverterObject
 End Class

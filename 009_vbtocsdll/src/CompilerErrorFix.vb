@@ -5,7 +5,7 @@ Option Explicit On
 ''' One repair applied to a compiler error: the error, the target text before and after the repair,
 ''' and the used and available line counts.
 ''' </summary>
-Public NotInheritable Class CompilerErrorFix
+Partial Public NotInheritable Class CompilerErrorFix
 	Inherits VBConverterObject
 
 	Private m_CompilerError As CompilerError
@@ -64,11 +64,11 @@ Public NotInheritable Class CompilerErrorFix
 	Public Function ExportLine() As String
 
 
-		ExportLine = CompilerError.g.ErrorNumber & "," & _
-				 CompilerError.g.FileName & "," & _
-				 CompilerError.g.Line & "," & _
-				 ModMain.StripWhitespace(CompilerError.g.ErrorText) & "," & _
-				 CompilerError.g.Column & "," & _
+		ExportLine = CompilerError.cError.ErrorNumber & "," & _
+				 CompilerError.cError.FileName & "," & _
+				 CompilerError.cError.Line & "," & _
+				 ModMain.StripWhitespace(CompilerError.cError.ErrorText) & "," & _
+				 CompilerError.cError.Column & "," & _
 				 ModMain.StripWhitespace(TextBefore) & "," & _
 				 ModMain.StripWhitespace(TextAfter) & "," & _
 				 NbrUsedLines & "," & _

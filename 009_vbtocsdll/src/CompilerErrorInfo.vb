@@ -76,7 +76,7 @@ Public NotInheritable Class CompilerErrorInfo
 	Private Sub PopulateFromCompilerError(ByVal compilerError As CompilerError)
 		With compilerError
 
-			Me.CompilerError = .g
+			Me.CompilerError = .cError
 			Me.Fixed = .Fixed
 			Me.FixMethod = .FixMethod
 

@@ -180,9 +180,9 @@ Public NotInheritable Class CompilerResults
 
         Dim d As Integer
         For Each ce As CompilerError In Me.CompilerErrors.Contents
-            d = t * (ce.CompilerError.Column + _
-                      2 * ce.CompilerError.Line + _
-                      3 * ExtractNumber(ce.CompilerError.ErrorNumber))
+            d = t * (ce.cError.Column + _
+                      2 * ce.cError.Line + _
+                      3 * ExtractNumber(ce.cError.ErrorNumber))
 
             Try
                 s += d * sign

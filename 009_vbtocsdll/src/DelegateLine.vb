@@ -101,7 +101,7 @@ Public Class DelegateLine
         ' The name sits two tokens after Delegate, e.g. Delegate Sub Foo at indexes 0, 1 and
         ' 2.
         If delegateTokenIndex + 2 > lastToken.LogicalLineIndex Then Return False
-        Name = New DelegateNameToken(tokens(delegateTokenIndex + 2))
+        Name = New DelegateNameToken(CType(tokens(delegateTokenIndex + 2), Token))
         ' Reset so a reparse without parentheses leaves no earlier arguments; the getter then
         ' yields an empty collection.
         Arguments = Nothing

@@ -44,7 +44,7 @@ Public NotInheritable Class DoLine
         UntilCondition = Nothing
         Dim lastToken As Token = LastLogicalToken
         If IsNothing(lastToken) Then Return False
-        Dim untilTokenIndex As Integer = Me(GetType(UntilToken))
+        Dim untilTokenIndex As Integer = IndexOfFirstTokenType(GetType(UntilToken))
         If untilTokenIndex <> -1 Then
             UntilCondition = New LogicalTokenCollection(tokens, untilTokenIndex + 1, lastToken.LogicalLineIndex)
         End If

@@ -32,7 +32,7 @@ Inherits AggregateNameToken
         Get
             Try
                 Dim l As EnumLine = CType(LogicalLine, EnumLine)
-                Return l.Identifiers(term, "")
+                Return l.Identifiers.ResolveTerm(term, "")
             Catch ex As System.Exception
                 ModMain.HandleException(ex)
                 Return False

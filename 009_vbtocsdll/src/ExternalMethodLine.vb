@@ -108,7 +108,7 @@ Public MustInherit Class ExternalMethodLine
         LibraryName = Nothing
         AliasName = Nothing
         Dim declareTokenIndex As Integer = _
-        MyBase.Item(GetType(DeclareToken), 0)
+        MyBase.IndexOfFirstTokenType(GetType(DeclareToken), 0)
         If declareTokenIndex = -1 Then Return False
         ' Modifiers are the tokens before Declare. For example, with Declare at index 2 they are
         ' tokens 0 to 1.
@@ -125,20 +125,20 @@ Public MustInherit Class ExternalMethodLine
         End If
         Name = NameToken
         If Name Is Nothing Then Return False
-        Dim libTokenIndex As Integer = MyBase.Item(GetType(LibToken), 0)
+        Dim libTokenIndex As Integer = MyBase.IndexOfFirstTokenType(GetType(LibToken), 0)
         If libTokenIndex = -1 Then Return False
         ' The library name is the token directly after Lib. The same pattern applies to Alias
         ' below.
         LibraryName = New ExternalMethodLibToken( _
             Tokens.Contents.Item(libTokenIndex + 1))
         Dim aliasTokenIndex As Integer = _
-            MyBase.Item(GetType(AliasToken), 0)
+            MyBase.IndexOfFirstTokenType(GetType(AliasToken), 0)
         If aliasTokenIndex <> -1 Then
             AliasName = New ExternalMethodAliasToken( _
                 Tokens.Contents.Item(aliasTokenIndex + 1))
         End If
         Dim leftParenIndex As Integer = _
-            MyBase.Item(GetType(LeftParenToken), 0)
+            MyBase.IndexOfFirstTokenType(GetType(LeftParenToken), 0)
         If leftParenIndex = -1 Then Return False
         ' Takes the last right paren, so parentheses inside the parameter list stay within the
         ' range.

@@ -16,7 +16,7 @@ Public MustInherit Class ExternalObject
     ''' <summary>
     ''' An empty set named "New", the VB constructor name.
     ''' </summary>
-    Public Overridable Function Constructors() As SameNamedMethods
+    Public Overridable Function Constructors() As SameNamedMethods Implements IIdentifierDefinition.Constructors
         Return New SameNamedMethods("New")
     End Function
 
@@ -25,7 +25,7 @@ Public MustInherit Class ExternalObject
     ''' Never returns Nothing. A missing collection, including one set to Nothing, is replaced by an
     ''' empty one on read.
     ''' </summary>
-    Public Property References() As TermCollection
+    Public Property References() As TermCollection Implements IIdentifierDefinition.References
         Get
             If IsNothing(m_References) Then _
             m_References = New TermCollection
@@ -36,11 +36,11 @@ Public MustInherit Class ExternalObject
         End Set
     End Property
 
-    Public Overrides Function IsExternalObject() As Boolean
+    Public Overrides Function IsExternalObject() As Boolean Implements IIdentifierDefinition.IsExternalObject
         Return True
     End Function
 
-    Public Overloads Overrides Function IsClassNameToken() As Boolean
+    Public Overloads Overrides Function IsClassNameToken() As Boolean Implements IIdentifierDefinition.IsClassNameToken
         Return MyBase.IsClassNameToken()
     End Function
 
@@ -67,7 +67,7 @@ Public MustInherit Class ExternalObject
         End Set
     End Property
 
-    Public Overloads Overrides Function IsVariableNameToken() As Boolean
+    Public Overloads Overrides Function IsVariableNameToken() As Boolean Implements IIdentifierDefinition.IsVariableNameToken
         Return False
     End Function
 
@@ -94,7 +94,7 @@ Public MustInherit Class ExternalObject
         Return False
     End Function
 
-    Public Overrides Function IsRoutineNameToken() As Boolean
+    Public Overrides Function IsRoutineNameToken() As Boolean Implements IIdentifierDefinition.IsRoutineNameToken
         Return MyBase.IsRoutineNameToken()
     End Function
 
@@ -149,7 +149,7 @@ Public MustInherit Class ExternalObject
         Return False
     End Function
 
-    Public Overrides Function IsArgumentNameToken() As Boolean
+    Public Overrides Function IsArgumentNameToken() As Boolean Implements IIdentifierDefinition.IsArgumentNameToken
         Return False
     End Function
 
@@ -164,7 +164,7 @@ Public MustInherit Class ExternalObject
         Return Nothing
     End Function
 
-    Public Overridable Function FullName() As String
+    Public Overridable Function FullName() As String Implements IIdentifierDefinition.FullName
         Return ""
     End Function
 
@@ -186,11 +186,11 @@ Public MustInherit Class ExternalObject
         Return False
     End Function
 
-    Public Overloads Overrides Function IsTypeNameToken() As Boolean
+    Public Overloads Overrides Function IsTypeNameToken() As Boolean Implements IIdentifierDefinition.IsTypeNameToken
         Return MyBase.IsTypeNameToken()
     End Function
 
-    Public Overloads Overrides Function IsSubNameToken() As Boolean
+    Public Overloads Overrides Function IsSubNameToken() As Boolean Implements IIdentifierDefinition.IsSubNameToken
         Return MyBase.IsSubNameToken()
     End Function
 
@@ -206,6 +206,12 @@ Public MustInherit Class ExternalObject
     Implements IIdentifierDefinition.DefaultPropertyName
         Return ""
     End Function
+
+    Public Overridable ReadOnly Property Self() As VBConverterObject Implements IIdentifierDefinition.Self
+        Get
+            Return Me
+        End Get
+    End Property
 
     Protected Sub New()
         MyBase.New()

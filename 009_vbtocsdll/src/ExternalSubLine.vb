@@ -35,7 +35,7 @@ Public NotInheritable Class ExternalSubLine
 		Get
 			' The token right after Sub is taken as the name. Nothing is returned when the line
 			' has no Sub token.
-			Dim subIndex As Integer = Item(GetType(SubToken))
+			Dim subIndex As Integer = IndexOfFirstTokenType(GetType(SubToken))
 			If subIndex = -1 Then Return Nothing
 			Return New ExternalSubNameToken(CType(Tokens.Contents(subIndex + 1), Token))
 		End Get

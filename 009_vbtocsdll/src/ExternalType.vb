@@ -83,7 +83,7 @@ Public Class ExternalType
 			Try
 				' An endingTerm of -1 means through the last term.
 				If endingTerm = -1 Then endingTerm = t.Terms.Ubound
-				Dim termString As String = t(startingTerm, endingTerm)
+				Dim termString As String = t.Name(startingTerm, endingTerm)
 				If termString.Length = 0 Then Return Nothing
 				' The term range is tried first as a type name (case-insensitive, no throw), then
 				' as a member of this type. An empty range or any exception gives Nothing.
@@ -335,7 +335,7 @@ DoneOK:
 		End Set
 	End Property
 	
-	Public ReadOnly Property Self() As VBConverterObject Implements IIdentifierDefinition.Self
+	Public Overrides ReadOnly Property Self() As VBConverterObject Implements IClassDefinition.Self
 		Get
 			Return Me
 		End Get

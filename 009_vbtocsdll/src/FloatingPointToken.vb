@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 Public NotInheritable Class FloatingPointToken
 	Inherits NumericToken
+	Implements IIdentifierReference
 	
 	#Region "Standard Class Code"
 	Public Sub New()

@@ -48,7 +48,7 @@ Public NotInheritable Class ForEachLine
 			LoopControlVariable = New IdentifierReferenceToken(ThirdLogicalToken)
 			LoopControlVariableDef = Nothing
 		End If
-		Dim bi As Integer = Item(GetType(InToken))
+		Dim bi As Integer = IndexOfFirstTokenType(GetType(InToken))
 		' Without an In token, parsing fails. The collection spans the tokens after In through the
 		' last token.
 		If bi = -1 Then Return False
@@ -64,7 +64,7 @@ Public NotInheritable Class ForEachLine
 		If Not (LoopControlVariableDef Is Nothing) Then
 			forVarName = CType(LoopControlVariableDef.Name, IdentifierToken).ToTargetLanguage
 		Else
-			forVarName = LoopControlVariable(0, -1)
+			forVarName = LoopControlVariable.Name(0, -1)
 		End If
 		' Name collisions go item_Enumerator, then item_Enumerator2, then item_Enumerator3. Only
 		' the final digit is incremented, so ...9 becomes ...10.
@@ -105,7 +105,7 @@ Public NotInheritable Class ForEachLine
 			s.Append(" ")
 			s.Append(CType(LoopControlVariableDef.Name, IdentifierToken).ToTargetLanguage())
 		Else
-			s.Append(LoopControlVariable(0, -1))
+			s.Append(LoopControlVariable.Name(0, -1))
 		End If
 		s.Append(" = ")
 		s.Append(enumeratorName)

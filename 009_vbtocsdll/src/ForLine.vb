@@ -74,11 +74,11 @@ Public NotInheritable Class ForLine
         End If
         ' Each search returns -1 when the token is absent. Step is optional, but = and To are
         ' required.
-        Dim equalsIndex As Integer = Me(GetType(EqualsToken), 0)
+        Dim equalsIndex As Integer = IndexOfFirstTokenType(GetType(EqualsToken), 0)
         If equalsIndex = -1 Then Return False
-        Dim toIndex As Integer = Me(GetType(ToToken), 0)
+        Dim toIndex As Integer = IndexOfFirstTokenType(GetType(ToToken), 0)
         If toIndex = -1 Then Return False
-        Dim stepIndex As Integer = Me(GetType(StepToken), 0)
+        Dim stepIndex As Integer = IndexOfFirstTokenType(GetType(StepToken), 0)
         ' The start expression is the tokens strictly between = and To.
         StartExpression = New NumericTokenCollection(CType(Tokens(), TokenCollection), equalsIndex + 1, toIndex - 1)
         Dim lastToken As Token = LastLogicalToken()

@@ -21,7 +21,7 @@ Public NotInheritable Class HexToken
     ''' Needs at least three characters, as in "&amp;H1". A leading sign is skipped. Only uppercase
     ''' "&amp;H" matches here.
     ''' </summary>
-    Public Shadows ReadOnly Property Match(ByVal token As String) As Boolean
+    Default Public Shadows ReadOnly Property Match(ByVal token As String) As Boolean
         Get
             If token.Length < 3 Then Return False
             Dim s As String

@@ -5,4 +5,5 @@ Public Interface IClassDefinition
     Inherits IIdentifierDefinition
     ReadOnly Property Superclass() As IClassDefinition
     ReadOnly Property Self() As VBConverterObject
+    ReadOnly Property Name() As String
 End Interface

@@ -45,7 +45,7 @@ Public MustInherit Class IdentifierToken
 
     End Sub
 
-    Public Overridable ReadOnly Property Arguments() As ArgumentDefinitionCollection
+    Public Overridable ReadOnly Property Arguments() As ArgumentDefinitionCollection Implements IIdentifierDefinition.Arguments
         Get
             ' Lines that are not named aggregate lines get a new empty collection on every call,
             ' so anything added to it is not kept.
@@ -53,7 +53,7 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Public Property References() As TermCollection
+    Public Property References() As TermCollection Implements IIdentifierDefinition.References
         Get
             ' Created on first read, so callers never get Nothing.
             If IsNothing(m_References) Then m_References = New TermCollection
@@ -64,13 +64,13 @@ Public MustInherit Class IdentifierToken
         End Set
     End Property
 
-    Public Overridable Function IsTypeDefinition() As Boolean
+    Public Overridable Function IsTypeDefinition() As Boolean Implements IIdentifierDefinition.IsTypeDefinition
 
         Return False
 
     End Function
 
-    Public Function IsDefaultProperty() As Boolean
+    Public Function IsDefaultProperty() As Boolean Implements IIdentifierDefinition.IsDefaultProperty
 
         If Me.IsPropertyNameToken AndAlso CType(Me, PropertyNameToken).LogicalLine.Modifiers.IsDefault Then Return True Else Return False
 
@@ -83,7 +83,7 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Public Overridable Function DefaultPropertyType() As IIdentifierDefinition
+    Public Overridable Function DefaultPropertyType() As IIdentifierDefinition Implements IIdentifierDefinition.DefaultPropertyType
 
         Return Nothing
 
@@ -116,7 +116,7 @@ Public MustInherit Class IdentifierToken
         End Set
     End Property
 
-    Overrides Function IsClassNameToken() As Boolean
+    Overrides Function IsClassNameToken() As Boolean Implements IIdentifierDefinition.IsClassNameToken
         Return MyBase.IsClassNameToken
     End Function
 
@@ -146,7 +146,7 @@ Public MustInherit Class IdentifierToken
         Get
             ' An empty first term is taken to mean a member reached through an enclosing With
             ' block.
-            If CType(Terms.Item(0), Term).k = "" Then Return True Else Return False
+            If CType(Terms.Index(0), Term).k = "" Then Return True Else Return False
         End Get
     End Property
 
@@ -223,7 +223,7 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Public Property Terms() As TermCollection
+    Public Property Terms() As TermCollection Implements IIdentifierDefinition.Terms
         Get
             Return m_Terms
         End Get
@@ -256,12 +256,18 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Overridable Property Type() As IIdentifierDefinition
+    Overridable Property Type() As IIdentifierDefinition Implements IIdentifierDefinition.Type
         Get
             Return Nothing
         End Get
         Set(ByVal Value As IIdentifierDefinition)
         End Set
+    End Property
+
+    Public ReadOnly Property Self() As VBConverterObject Implements IIdentifierDefinition.Self
+        Get
+            Return Me
+        End Get
     End Property
 
     ''' <summary>
@@ -294,7 +300,7 @@ Public MustInherit Class IdentifierToken
 
             For Each l In ll
 
-                If CType(l, AggregateLogicalLine).Identifiers(term, "") Then
+                If CType(l, AggregateLogicalLine).Identifiers.ResolveTerm(term, "") Then
 
                     term.ResolutionType = ResolutionType.CONTAINING_IDENTIFIER
 
@@ -355,7 +361,7 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Overrides Function Description() As String
+    Overrides Function Description() As String Implements IIdentifierDefinition.Description
 
         Return MyBase.Description
 
@@ -367,13 +373,13 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Overridable Function TargetLanguageEventHandler(ByVal delegateTokens As DelegateTokenCollection, Optional ByVal qualifier As String = "") As String
+    Overridable Function TargetLanguageEventHandler(ByVal delegateTokens As DelegateTokenCollection, Optional ByVal qualifier As String = "") As String Implements IIdentifierDefinition.TargetLanguageEventHandler
 
         Return ""
 
     End Function
 
-    Public Function Constructors() As SameNamedMethods
+    Public Function Constructors() As SameNamedMethods Implements IIdentifierDefinition.Constructors
 
         Try
 
@@ -391,7 +397,7 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Public Function ImplementsCollectionInterface() As Boolean
+    Public Function ImplementsCollectionInterface() As Boolean Implements IIdentifierDefinition.ImplementsCollectionInterface
 
         If IsArgumentNameToken() Then
 
@@ -411,13 +417,13 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Overrides Function IsVariableNameToken() As Boolean
+    Overrides Function IsVariableNameToken() As Boolean Implements IIdentifierDefinition.IsVariableNameToken
 
         Return MyBase.IsVariableNameToken
 
     End Function
 
-    Overrides Function IsArgumentNameToken() As Boolean
+    Overrides Function IsArgumentNameToken() As Boolean Implements IIdentifierDefinition.IsArgumentNameToken
 
         Return False
 
@@ -447,7 +453,7 @@ Public MustInherit Class IdentifierToken
         End Get
     End Property
 
-    Overridable Function IsStruct() As Boolean
+    Overridable Function IsStruct() As Boolean Implements IIdentifierDefinition.IsStruct
 
         Return False
 
@@ -500,12 +506,12 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Overrides Function IsTypeNameToken() As Boolean
+    Overrides Function IsTypeNameToken() As Boolean Implements IIdentifierDefinition.IsTypeNameToken
 
         Return MyBase.IsTypeNameToken
     End Function
 
-    Overrides Function IsSubNameToken() As Boolean
+    Overrides Function IsSubNameToken() As Boolean Implements IIdentifierDefinition.IsSubNameToken
         Return MyBase.IsSubNameToken
     End Function
 
@@ -515,13 +521,13 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Public Function IsField() As Boolean
+    Public Function IsField() As Boolean Implements IIdentifierDefinition.IsField
 
         Return False
 
     End Function
 
-    Public Function DefaultPropertyName() As String
+    Public Function DefaultPropertyName() As String Implements IIdentifierDefinition.DefaultPropertyName
 
         Try
 
@@ -543,7 +549,7 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Public ReadOnly Property ModuleName() As String
+    Public ReadOnly Property ModuleName() As String Implements IIdentifierDefinition.ModuleName
         Get
 
             Dim l As LogicalLine
@@ -579,25 +585,25 @@ Public MustInherit Class IdentifierToken
 
     End Function
 
-    Public Function IsProperty() As Boolean
+    Public Function IsProperty() As Boolean Implements IIdentifierDefinition.IsProperty
 
         Return IsPropertyNameToken()
 
     End Function
 
-    Public Function IsVariable() As Boolean
+    Public Function IsVariable() As Boolean Implements IIdentifierDefinition.IsVariable
 
         Return IsVariableNameToken()
 
     End Function
 
-    Public Function IsUnknown() As Boolean
+    Public Function IsUnknown() As Boolean Implements IIdentifierDefinition.IsUnknown
 
         Return False
 
     End Function
 
-    Overrides Function IsRoutineNameToken() As Boolean
+    Overrides Function IsRoutineNameToken() As Boolean Implements IIdentifierDefinition.IsRoutineNameToken
 
         Return MyBase.IsRoutineNameToken
 

@@ -92,11 +92,11 @@ Public NotInheritable Class IfThenLine
         Dim ifPos, thenPos As Integer
         Dim lt As Token
 
-        ifPos = Me(GetType(IfToken), 0)
+        ifPos = IndexOfFirstTokenType(GetType(IfToken), 0)
 
         If ifPos = -1 Then Return False
 
-        thenPos = Me(GetType(ThenToken), 0)
+        thenPos = IndexOfFirstTokenType(GetType(ThenToken), 0)
 
         ' Without a Then the condition runs to the last logical token. thenPos is set one past
         ' that token so the range below still ends on it.

@@ -24,7 +24,7 @@ Public NotInheritable Class ImportDefinitionCollection
 
             endPos = i
 
-            commaPos = line.Item(GetType(CommaToken), endPos)
+            commaPos = line.IndexOfFirstTokenType(GetType(CommaToken), endPos)
 
             If commaPos = -1 Then commaPos = endIndex + 1
 

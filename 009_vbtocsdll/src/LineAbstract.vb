@@ -26,7 +26,7 @@ Public MustInherit Class LineAbstract
         Tokens.Contents = tokens.CopyContents
         ' The back-reference is set after Contents is replaced, so it lands on the collection the
         ' line actually keeps.
-        Tokens.Line = Me
+        Me.Tokens.Line = Me
     End Sub
 
 #End Region

@@ -76,7 +76,7 @@ Public NotInheritable Class LoopLine
         UntilCondition = Nothing
 
         ' Item gives -1 when the token type is absent.
-        Dim whilePos As Integer = Item(GetType(WhileToken))
+        Dim whilePos As Integer = IndexOfFirstTokenType(GetType(WhileToken))
 
         Dim lastToken As Token = LastLogicalToken
         If IsNothing(lastToken) Then Return False
@@ -88,7 +88,7 @@ Public NotInheritable Class LoopLine
             Return True
         End If
 
-        Dim untilPos As Integer = Item(GetType(UntilToken))
+        Dim untilPos As Integer = IndexOfFirstTokenType(GetType(UntilToken))
         If untilPos <> -1 Then
             UntilCondition = New LogicalTokenCollection(Tokens, untilPos + 1, lastPos)
         End If

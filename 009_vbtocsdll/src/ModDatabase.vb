@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports VB = Microsoft.VisualBasic
 
 ''' <summary>
@@ -692,7 +692,7 @@ Public Module ModDatabase
             Return Nothing
         End If
         Dim compilerErrorTypeId As Integer = _
-            GetCompilerErrorTypeId(ce.g.ErrorNumber, ce.g.IsWarning)
+            GetCompilerErrorTypeId(ce.cError.ErrorNumber, ce.cError.IsWarning)
         ' 0 marks a compiler error with no source Visual Basic file.
         Dim fileId As Integer = 0
         If ce.VBFile IsNot Nothing Then
@@ -718,12 +718,12 @@ Public Module ModDatabase
                 "file_id", fileId, _
                 "compiler_error_type_id", compilerErrorTypeId, _
                 "pass_nbr", ce.Project.Compiler.PassNbr, _
-                "col", ce.g.Column, _
-                "error_number", ce.g.ErrorNumber, _
-                "error_text", ce.g.ErrorText, _
-                "file_name", ce.g.FileName, _
-                "is_warning", ce.g.IsWarning, _
-                "line_nbr", ce.g.Line, _
+                "col", ce.cError.Column, _
+                "error_number", ce.cError.ErrorNumber, _
+                "error_text", ce.cError.ErrorText, _
+                "file_name", ce.cError.FileName, _
+                "is_warning", ce.cError.IsWarning, _
+                "line_nbr", ce.cError.Line, _
                 "vb_line_nbr", vbLineNbr, _
                 "vb_line_text", vbLineText, _
                 "line_text", IIf(ce.LineText Is Nothing, "", Trim(ce.LineText)))

@@ -2414,7 +2414,7 @@ Public Module ModMain
         If defArgsCount > argsCount Then
             ' Every parameter beyond those passed must be optional or a ParamArray.
             For i = argsCount To defArgsCount - 1
-                Dim arg As ArgumentDefinition = CType(defArgs.Item(i), ArgumentDefinition)
+                Dim arg As ArgumentDefinition = CType(defArgs.Index(i), ArgumentDefinition)
                 If Not arg.IsOptional And Not arg.IsParamArray Then
                     Return 0
                 End If
@@ -2438,14 +2438,14 @@ Public Module ModMain
         For i = 0 To TotalCount - 1
             defArg = Nothing
             If defArgsCount > i Then
-                defArg = CType(defArgs.Item(i), ArgumentDefinition)
+                defArg = CType(defArgs.Index(i), ArgumentDefinition)
             End If
             If i < argsCount Then
                 Dim defArgType As IIdentifierDefinition = Nothing
                 If Not defArg Is Nothing Then defArgType = defArg.Type
                 Dim callingArg As CallingArgumentTokenCollection = Nothing
-                If Not args.Item(i) Is Nothing Then
-                    callingArg = CType(args.Item(i), CallingArgumentTokenCollection)
+                If Not args.Index(i) Is Nothing Then
+                    callingArg = CType(args.Index(i), CallingArgumentTokenCollection)
                 End If
                 argType = ""
                 If Not IsNothing(callingArg) Then

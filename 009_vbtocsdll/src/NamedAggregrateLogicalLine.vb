@@ -270,7 +270,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
         '   If no syntax tokens exist, then we're looking at something like just
         '   the modifiers, which is not a class, module, etc.
         '---------------------------------------------------------------------------
-        forIndex = Me(IdentifyingTokenType)
+        forIndex = IndexOfFirstTokenType(IdentifyingTokenType)
         ' forIndex is the position of the declaration keyword, or -1 when the keyword is absent.
         If forIndex = -1 Then Return False
 
@@ -360,7 +360,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
 
         ' Otherwise the first "(" on the line opens the argument list. The value -1 means there is
         ' no list.
-        classNameTokenIndex = Me(GetType(LeftParenToken))
+        classNameTokenIndex = IndexOfFirstTokenType(GetType(LeftParenToken))
         ' The value is left at 0 when there is no list, so any As token found later counts as the
         ' return type clause.
         classNameRightParenIndex = 0
@@ -581,7 +581,7 @@ ArgumentsHaveBeenDetermined:
         For Each implementedToken In Me.[Implements].Contents
             ' The names are compared upper-cased since VB names ignore case. Only the last term,
             ' the member name, is compared.
-            If implementedToken.LastTerm.Text.ToUpper <> Me.Name.Value.ToUpper Then
+            If implementedToken.LastTerm.k.ToUpper <> Me.Name.Value.ToUpper Then
                 Return True
             End If
         Next

@@ -24,7 +24,7 @@ Public NotInheritable Class OctalToken
         Return True
     End Function
     '----- Determine if a token is an octal literal ------------------------
-    Public ReadOnly Property Match(ByVal token As String) As Boolean
+    Default Public ReadOnly Property Match(ByVal token As String) As Boolean
         Get
             ' The shortest octal literal has three characters, such as "&O7"; anything shorter
             ' cannot match.

@@ -512,11 +512,11 @@ Public NotInheritable Class PhysicalLine
 		End If
 	End Sub
 	''' <summary>
-	''' Fixed replaces the unclassified statement with a classified one. The tokens are repointed to
+	''' ClassifyLine replaces the unclassified statement with a classified one. The tokens are repointed to
 	''' it, and it is added to its parent's logical lines, or to the file's when it has no parent.
 	''' </summary>
 	Private Function FinishLogicalLine(ByVal l As LogicalLine, Optional ByVal raiseErrorEvents As Boolean = True) As LogicalLine
-		Dim ll = CType(l, UndefinedLine).Fixed(raiseErrorEvents)
+		Dim ll = CType(l, UndefinedLine).ClassifyLine(raiseErrorEvents)
 		l.Tokens.Line = ll
 		If IsNothing(ll.Parent) Then
 			CType(ll.File.LogicalLines, LogicalLineCollection).Add(ll)

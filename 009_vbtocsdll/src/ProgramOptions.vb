@@ -17,7 +17,7 @@ Public Class ProgramOptions
     End Property
 
     Public Shared Sub Load()
-        Dim rsrc As OleDb.OleDbDataReader = ExecStoredProcedure("GetProgramOptions")
+        Dim rsrc As JetOleDb.OleDbDataReader = ExecStoredProcedure("GetProgramOptions")
         rsrc.Read()
         ' Takes the value from the second column (index 1) of the first row returned.
         AlertOnSeverityLevelId = rsrc.GetInt32(1)

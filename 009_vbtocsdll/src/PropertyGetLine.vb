@@ -77,7 +77,7 @@ Public NotInheritable Class PropertyGetLine
 
         ' Leading modifiers
         ' Note the lookup returns -1 if the token is not in the line
-        getPos = Me(GetType(GetToken), 0)
+        getPos = IndexOfFirstTokenType(GetType(GetToken), 0)
         If getPos = -1 Then
             Return False
         End If

@@ -107,7 +107,7 @@ Public NotInheritable Class PropertySetLine
 
         ' Leading modifiers
         ' Note the lookup returns -1 if the token is not in the line
-        setPos = Me(GetType(SetToken), 0)
+        setPos = IndexOfFirstTokenType(GetType(SetToken), 0)
         If setPos = -1 Then
             Return False
         End If

@@ -1050,8 +1050,8 @@ Public MustInherit Class RoutineLineAbstract
         ' A routine is external only when the declaration opens with an attribute whose first name
         ' is DllImport, compared case-insensitively. DllImport appearing after another attribute
         ' is not detected.
-        If (CType(Me.Tokens.Item(0), vbtocsdll.Token).IsAttributeStartToken) Then
-            If (CType(Me.Tokens.Item(1), vbtocsdll.Token).Value.ToUpper <> "DLLIMPORT") Then
+        If (CType(Me.Tokens.Index(0), vbtocsdll.Token).IsAttributeStartToken) Then
+            If (CType(Me.Tokens.Index(1), vbtocsdll.Token).Value.ToUpper <> "DLLIMPORT") Then
                 Me.IsExternalRoutine = False
             Else
                 Me.IsExternalRoutine = True

@@ -197,6 +197,18 @@ Public Class StatementTokenCollection
         Return ExternalType.InstanceFor(GetType(Object)) '"System.Object"
     End Function
 
+    ''' <summary>
+    ''' The expression as written when its type fits toType; otherwise it is wrapped in the
+    ''' conversion that ModMain.ConvertToType gives for the two target type names.
+    ''' </summary>
+    Function ConvertToType(ByVal toType As IIdentifierDefinition) As String
+        Dim s As String = MyClass.ToTargetLanguage()
+        If IsNothing(toType) OrElse TypesCompatible(Type(), toType) Then Return s
+        Dim t As IIdentifierDefinition = toType.Type
+        If IsNothing(t) Then t = toType
+        Return ModMain.ConvertToType(s, t.ToTargetLanguage(), TypeToTargetType())
+    End Function
+
     Function IsIntegerLiteral() As Boolean
         If ContentsCount <> 1 Then
             Return False

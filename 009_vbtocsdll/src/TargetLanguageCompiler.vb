@@ -270,7 +270,7 @@ ProcessIt:
             error1.Insert()
             ' Once an error on a line was fixed or reported available lines, later consecutive
             ' errors with that line number are skipped; the fix may have changed the line.
-            If error1.g.Line <> linenumber Then
+            If error1.cError.Line <> linenumber Then
                 Dim fixedError As Boolean = error1.Fix()
                 If fixedError Then
                     ErrorsFixed = True
@@ -279,12 +279,12 @@ ProcessIt:
                     If ForceRecompile Then GoTo DoneWithErrors
                 End If
                 If fixedError OrElse error1.AvailableLineCount > 0 Then
-                    linenumber = error1.g.Line
+                    linenumber = error1.cError.Line
                 End If
                 AvailableLines += error1.AvailableLineCount()
             End If
             Project.RaiseConversionEvent( _
-                ConversionEventType.CompilerError, error1, Nothing, error1.g.ErrorText)
+                ConversionEventType.CompilerError, error1, Nothing, error1.cError.ErrorText)
         Next
 DoneWithErrors:
         If ErrorsFixed Then

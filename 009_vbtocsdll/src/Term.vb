@@ -512,7 +512,7 @@ AddDefault:
     ''' <remarks></remarks>
     Public Function PreviousTerm() As Term
         If Me.Index = 0 Then Return Nothing
-        Return CType(Me.Token.Terms.Item(Me.Index - 1), Term)
+        Return CType(Me.Token.Terms.Index(Me.Index - 1), Term)
     End Function
 
     ''' <summary>
@@ -523,7 +523,7 @@ AddDefault:
     ''' <remarks></remarks>
     Public Function NextTerm() As Term
         If Me.Index = Me.Token.Terms.ContentsCount - 1 Then Return Nothing
-        Return CType(Me.Token.Terms.Item(Me.Index + 1), Term)
+        Return CType(Me.Token.Terms.Index(Me.Index + 1), Term)
     End Function
 
     ''' <summary>

@@ -224,24 +224,24 @@ Public NotInheritable Class TermCollection
                     ' token's own module, or when the token is not an identifier token.
                     If Token.IsIdentifierToken Then
                         If CType(Token, IdentifierToken).ModuleName <> first.Definition.ModuleName Then
-                            retval &= first.Definition.ModuleName & "." & first.ToTargetLanguage
+                            retval &= first.Definition.ModuleName & "." & first.ToTargetLanguage(True)
                         Else
-                            retval &= first.ToTargetLanguage()
+                            retval &= first.ToTargetLanguage(True)
                         End If
                     Else
-                        retval &= first.Definition.ModuleName & "." & first.ToTargetLanguage
+                        retval &= first.Definition.ModuleName & "." & first.ToTargetLanguage(True)
                     End If
                 Else
-                    retval &= first.ToTargetLanguage
+                    retval &= first.ToTargetLanguage(True)
                 End If
             Else
-                retval &= first.ToTargetLanguage()
+                retval &= first.ToTargetLanguage(True)
             End If
 
         Else
             'First term references a default property.
             'don't know of any namespace for that default property.
-            retval &= first.ToTargetLanguage()
+            retval &= first.ToTargetLanguage(True)
         End If
 
 

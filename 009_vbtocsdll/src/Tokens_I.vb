@@ -213,7 +213,7 @@ End Class 'InspectorObject
 Public NotInheritable Class InspectorObjects
     Inherits VBConverterObjectCollection
 
-    Public Sub Add(ByVal name As String, ByVal value As Object)
+    Public Overloads Sub Add(ByVal name As String, ByVal value As Object)
         Add(New InspectorObject(name, value))
     End Sub
 
@@ -253,7 +253,7 @@ Public NotInheritable Class IntegerToken
     ''' A lone sign is not an integer. After any sign the first character must be a digit, and a "."
     ''' or "E" anywhere makes it a real number, so "1.5" and "1E3" fail while "-12" passes.
     ''' </summary>
-    ReadOnly Property Match(ByVal token As String) As Boolean
+    Default ReadOnly Property Match(ByVal token As String) As Boolean
         Get
             Dim localToken As String
             If HasLeadingSign(token) Then

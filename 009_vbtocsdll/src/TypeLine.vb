@@ -76,7 +76,7 @@ Public MustInherit Class TypeLine
             Me.Modifiers.ForcePublic()
         End If
 
-        Dim GenericTypeStartPos As Integer = Me(GetType(LeftParenToken))
+        Dim GenericTypeStartPos As Integer = IndexOfFirstTokenType(GetType(LeftParenToken))
         If GenericTypeStartPos = -1 Then Return True
         Dim GenericTypeStopPos As Integer = 0
         GenericTypeStopPos = CType(Tokens.Contents(GenericTypeStartPos), LeftParenToken).MatchingRightParenToken.LogicalLineIndex

@@ -20,7 +20,7 @@ Public Class UsingDefinitionCollection
             ' scanning carries on from the start token.
             If t.IsAttributeStartToken Then
                 For j As Integer = i + 1 To endIndex
-                    If CType(line.Tokens.Item(j), Token).IsAttributeEndToken Then
+                    If CType(line.Tokens.Index(j), Token).IsAttributeEndToken Then
                         i = j
                         GoTo NEXT_TOKEN
                     End If

@@ -34,6 +34,6 @@ Public MustInherit Class VBCodeProblem
     ''' <summary>
     ''' There is no default, so every concrete problem must choose its severity.
     ''' </summary>
-    Public MustOverride Function Severity() As ModMain.Severity
+    Public MustOverride Function Severity() As ModMain.Severity Implements IProblem.Severity
 
 End Class

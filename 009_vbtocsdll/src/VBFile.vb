@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.IO
 Imports System.Text
-Imports System.Data.OleDb
+Imports JetOleDb
 
 
 Public Class VBFile
@@ -483,7 +483,7 @@ Public Class VBFile
             For Each ll In Me.LogicalLines.Contents
                 ' Only top-level logical lines are searched. Each token is cast to
                 ' IdentifierToken, so the type must yield only identifier tokens.
-                For Each t In ll(type).Contents
+                For Each t In ll.AllTokensOfType(type).Contents
                     rc.Add(t)
                 Next
             Next
@@ -833,9 +833,9 @@ Public Class VBFile
 
                 'Count # of target lines in error
                 'Do NOT count same line twice
-                If err.ErrorInfo.Line <> currentlinenbr Then
+                If err.cError.Line <> currentlinenbr Then
                     rc = rc + 1
-                    currentlinenbr = err.ErrorInfo.Line
+                    currentlinenbr = err.cError.Line
                 End If
 
             Next

@@ -1044,6 +1044,35 @@ Partial Public Class VBProjectFile
 		End Set
 	End Property
 
+	''' <summary>
+	''' Parses every file once per instance. IsParsed is set only after every file has parsed, so an
+	''' exception leaves it False and the next call parses all files again.
+	''' </summary>
+	Public Sub Parse()
+		Try
+			If IsParsed Then Exit Sub
+			Dim startTime As DateTime = Now()
+			Me.PctDoneComputer.StartNextTask()
+			Dim parseCount As Integer = 0
+			Dim nbrFiles As Integer = Me.VbFiles.Count
+			Dim numLines As Integer
+			For Each f As VBFile In Me.VbFiles.Values
+				f.Parse()
+				parseCount += 1
+				Me.PctDoneComputer.SetCurrentTaskPctDone(parseCount, nbrFiles)
+				If IsNothing(f.Lines) Then numLines = 0 Else numLines = f.Lines.Count
+				' The line count is passed as obj2; a file without lines reports 0.
+				Me.RaiseConversionEvent(ModConversionEventTypes.ConversionEventType.FileParsed, f, numLines, f.FileName & " Parsed")
+			Next f
+			IsParsed = True
+			Me.PctDoneComputer.EndTask()
+			' DoConversion adds this to the conversion time.
+			m_ParseTime = Now.Subtract(startTime)
+		Catch e As Exception
+			HandleException(e)
+		End Try
+	End Sub
+
 	Public Sub ProcessMethodOverrides()
 		Try
 			Me.PctDoneComputer.StartNextTask()
@@ -2079,12 +2108,12 @@ Partial Public Class VBProjectFile
 				' grouped by line.
 				Dim lastErrorLineNumberFound As Integer = -1
 				For Each e As CompilerError In doc.CompilerErrors.Contents
-					If e.g.Line <> lastErrorLineNumberFound Then
+					If e.cError.Line <> lastErrorLineNumberFound Then
 						' Skipped warnings do not update lastErrorLineNumberFound, so a later
 						' error on the same line is still counted.
-						If ignoreWarnings And e.g.IsWarning Then Continue For
+						If ignoreWarnings And e.cError.IsWarning Then Continue For
 						result += 1
-						lastErrorLineNumberFound = e.g.Line
+						lastErrorLineNumberFound = e.cError.Line
 					End If
 				Next e
 			Next doc

@@ -130,7 +130,7 @@ Public MustInherit Class VariableConstantDefinition
 
 			' search for the "as" token (searching the whole logicalLine to ignore types in parens, i.e. delegates)
 			' if none found, set it to the index beyond the end of the logicalLine
-			asPos = line.IndexOf(GetType(AsToken), startIndex)
+			asPos = line.IndexOfFirstTokenType(GetType(AsToken), startIndex)
 			' An As past endIndex belongs to a later name in the same statement, so it counts as
 			' no As here.
 			If asPos = -1 OrElse asPos > endIndex Then

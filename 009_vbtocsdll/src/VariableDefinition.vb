@@ -205,7 +205,7 @@ Public Class VariableDefinition
             Dim newName As String = Line.ContainingRoutineLine.Name.Value & "_" & Name.Value
             Name.Value = newName
             For Each t As Term In Name.References.Contents
-                If t.LogicalToken.Length > 0 Then t.LogicalToken = newName
+                If t.k.Length > 0 Then t.k = newName
             Next
         End If
     End Sub

@@ -59,7 +59,7 @@ Public NotInheritable Class WhileLine
         Me.m_DoOppositeCondition = False
 
         Dim startIndex As Integer
-        startIndex = Me.Item(GetType(WhileToken))
+        startIndex = Me.IndexOfFirstTokenType(GetType(WhileToken))
         Dim lt As Token
         If startIndex <> -1 Then
             lt = Me.LastLogicalToken
@@ -67,7 +67,7 @@ Public NotInheritable Class WhileLine
             Me.WhileCondition = New LogicalTokenCollection(Me.Tokens, startIndex + 1, lt.LogicalLineIndex)
             Return True
         Else
-            startIndex = Me.Item(GetType(UntilToken))
+            startIndex = Me.IndexOfFirstTokenType(GetType(UntilToken))
             If startIndex <> -1 Then
                 lt = Me.LastLogicalToken
                 If IsNothing(lt) Then : Return False : End If

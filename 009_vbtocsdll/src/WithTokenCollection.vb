@@ -145,12 +145,12 @@ Public NotInheritable Class WithTokenCollection
 
         ' The synthesized text always starts with a Dim statement, so the first logical line
         ' is taken as its declaration.
-        vd = CType(vf.LogicalLines.Item(0), VariableDeclarationLine)
+        vd = CType(vf.LogicalLines.Index(0), VariableDeclarationLine)
         For Each irt As IdentifierReferenceToken In vd.IdentifierReferenceTokens.Contents
             irt.ResolveIdentifier(True)
         Next
 
-        Dim vID As VariableDefinition = CType(vd.Definitions.Item(0), VariableDefinition)
+        Dim vID As VariableDefinition = CType(vd.Definitions.Index(0), VariableDefinition)
         Return vID.Type
 
     End Function
