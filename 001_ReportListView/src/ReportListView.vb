@@ -165,6 +165,10 @@ Public Class ReportListView
 			' from row values.
 			If Items.Count > 0 Then
 				m_ListMgr = New ListViewSortManager.ListViewSortManager(Me, Comparers)
+				' The shading handler moves behind the sort manager's, so rows are shaded in
+				' their sorted order.
+				RemoveHandler ColumnClick, AddressOf ReportListView_ColumnClick
+				AddHandler ColumnClick, AddressOf ReportListView_ColumnClick
 			End If
 		Catch
 		End Try

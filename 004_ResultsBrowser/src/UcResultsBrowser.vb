@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports System.Data.OleDb
+Imports JetOleDb
 Partial Public Class UcResultsBrowser
 
     Public Sub New()
@@ -441,16 +441,16 @@ Partial Public Class UcResultsBrowser
             pane.CurveList.Clear()
             ' With a text axis, bar N takes label N, so categories and severity must stay in the
             ' same order.
-            pane.XAxis.TextLabels = categories
+            pane.XAxis.Scale.TextLabels = categories
             pane.AddBar("", Nothing, severity, Color.Red)
-            pane.XAxis.ScaleFontSpec.Size = 16
-            pane.YAxis.ScaleFontSpec.Size = 16
-            pane.Title = ""
-            pane.XAxis.Title = xAxisTitle
-            pane.YAxis.Title = yAxisTitle
+            pane.XAxis.Scale.FontSpec.Size = 16
+            pane.YAxis.Scale.FontSpec.Size = 16
+            pane.Title.Text = ""
+            pane.XAxis.Title.Text = xAxisTitle
+            pane.YAxis.Title.Text = yAxisTitle
             pane.XAxis.Type = ZedGraph.AxisType.Text
-            pane.AxisFill = New ZedGraph.Fill(System.Drawing.Color.White, System.Drawing.Color.FromArgb(255, 255, 166), 90.0F)
-            pane.PaneFill = New ZedGraph.Fill(System.Drawing.Color.FromArgb(250, 250, 255))
+            pane.Chart.Fill = New ZedGraph.Fill(System.Drawing.Color.White, System.Drawing.Color.FromArgb(255, 255, 166), 90.0F)
+            pane.Fill = New ZedGraph.Fill(System.Drawing.Color.FromArgb(250, 250, 255))
             pane = Nothing
 
             ' Rescales the axes to the new counts. Without it, the Y range from the previous data
@@ -717,7 +717,7 @@ Partial Public Class UcResultsBrowser
                 bAdjustColumnWidth = True
 
                 Dim datatype As String
-                Dim align As Integer
+                Dim align As HorizontalAlignment
                 Dim stringFormat As SizeF
 
                 For index = 2 To dr.FieldCount - 1
