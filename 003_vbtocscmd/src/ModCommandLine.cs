@@ -3,7 +3,7 @@ namespace vbtocscmd
     using Microsoft.VisualBasic;
     using Microsoft.VisualBasic.CompilerServices;
     using System;
-    using System.Data.OleDb;
+    using JetOleDb;
     using System.Diagnostics;
     using System.IO;
     using System.Runtime.CompilerServices;
@@ -178,7 +178,7 @@ namespace vbtocscmd
 				// The flag is reset for each project so that a trial stop on an earlier project
 				// does not suppress this project's result.
 				ModCommandLine.m_TrialLimitExceeded = false;
-				ModCommandLine.m_Project.FindVBCodeProblems(ModMain.ProblemType.CriticalProblems);
+				ModCommandLine.m_Project.FindVBCodeProblems(ModMain.ProblemType.Conversion_Problem);
 				ModCommandLine.m_IsChecking = false;
 				if (ModCommandLine.m_Project.HasCriticalProblems())
 				{
@@ -222,7 +222,7 @@ namespace vbtocscmd
 			while (cin.MoveNext())
 			{
 				c = (CompilerError) cin.Current;
-				re.WriteLine(c.CompilerError.ErrorNumber + "," + c.CompilerError.FileName + "," + Conversions.ToString(c.CompilerError.Line) + "," + c.CompilerError.ErrorText + "," + Conversions.ToString(c.CompilerError.Column));
+				re.WriteLine(c.cError.ErrorNumber + "," + c.cError.FileName + "," + Conversions.ToString(c.cError.Line) + "," + c.cError.ErrorText + "," + Conversions.ToString(c.cError.Column));
 				CompilerErrorFix f;
 				try
 				{
@@ -360,11 +360,11 @@ namespace vbtocscmd
 						++ModCommandLine.m_NotConverted;
 						break;
 					
-					case ModConversionEventTypes.ConversionEventType.PreparationComplete:
+					case ModConversionEventTypes.ConversionEventType.ConversionDone:
 						ModCommandLine.DisplayPctDone(100);
 						break;
 					
-					case ModConversionEventTypes.ConversionEventType.VBCodeAnalysisUpdate:
+					case ModConversionEventTypes.ConversionEventType.PctDone:
 						// obj1 is read as a fraction from 0 to 1, so multiplying by 100 gives a
 						// percentage; 0.456 becomes 46.
 						int checkingPct = (int) Math.Round(Conversions.ToDouble(obj1) * 100.0);
@@ -383,7 +383,7 @@ namespace vbtocscmd
 						// gives 0*0.9 + 50*0.1 = 5. Midway through the conversion, 50*0.9 +
 						// 100*0.1 = 55.
 						int totalPct = (int) Math.Round((double) checkingPct * 0.9 + (double) convertingPct * 0.1);
-						// The total is capped at 99 so that only PreparationComplete prints 100%.
+						// The total is capped at 99 so that only ConversionDone prints 100%.
 						if (totalPct > 99)
 							totalPct = 99;
 						ModCommandLine.DisplayPctDone(totalPct);

@@ -224,11 +224,11 @@ Public MustInherit Class CompilerError
                 f = "My Project\" & Mid(f, 12)
             End If
         ElseIf TargetLanguage = TargetLanguageType.CSharp Then
-            ' Drops everything up to and including the first backslash, e.g. "dir\Form1.cs" gives
-            ' "Form1.cs".
-            Dim i As Integer = InStr(f, "\")
+            ' Drops everything up to and including the target directory, e.g. "C:\p\CS\Form1.cs"
+            ' gives "Form1.cs".
+            Dim i As Integer = InStr(f, "\" & ModCSharp.TargetLanguageDirectory & "\")
             If i Then
-                f = Microsoft.VisualBasic.Right(f, f.Length - i)
+                f = Microsoft.VisualBasic.Right(f, f.Length - i - ModCSharp.TargetLanguageDirectory.Length - 1)
             End If
         Else
             Dim i As Integer

@@ -27,6 +27,8 @@ Public NotInheritable Class CompilerResults
         Dim ce As CompilerError
 
         For Each cerr As System.CodeDom.Compiler.CompilerError In UnderlyingResults.Errors
+            ' Mono's compiler quotes names as `x'; the fixes read csc's quoting, 'x'.
+            cerr.ErrorText = Replace(cerr.ErrorText, "`", "'")
             ce = CompilerError.CreateCompilerErrorClass(cerr, project)
             If Not ce.ShouldIgnore Then
                 Me.CompilerErrors.Add(ce)

@@ -23,7 +23,7 @@ Public MustInherit Class LineAbstract
 
     Protected Sub New(ByVal vbFile As VBFile, ByVal tokens As TokenCollection)
         File = vbFile
-        Tokens.Contents = tokens.CopyContents
+        Me.Tokens.Contents = tokens.CopyContents
         ' The back-reference is set after Contents is replaced, so it lands on the collection the
         ' line actually keeps.
         Me.Tokens.Line = Me

@@ -151,7 +151,7 @@ Public NotInheritable Class ProjectPctDoneComputer
         reader.Close()
         ' Each line holds one weight. Lines that aren't numeric, such as the empty one after the
         ' final newline, are skipped.
-        Dim lines() As String = Split(allTxt, vbNewLine)
+        Dim lines() As String = Split(allTxt, Environment.NewLine)
         Dim s As String
         For Each s In lines
             allTxt = s

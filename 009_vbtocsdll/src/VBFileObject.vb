@@ -82,8 +82,8 @@ Public MustInherit Class VBFileObject
 		End Try
 	End Sub
 	Public Function FileNameWithoutDirectory() As String
-		' Only backslash counts as a separator; a name without one comes back whole.
-		Dim result() As String = Split(Me.FileName, "\")
+		' Backslash and slash count as separators; a name without one comes back whole.
+		Dim result() As String = Me.FileName.Split("\"c, "/"c)
 		Return result(UBound(result))
 	End Function
 End Class

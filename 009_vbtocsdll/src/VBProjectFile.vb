@@ -1760,7 +1760,7 @@ Partial Public Class VBProjectFile
 			' extension.
 			Dim str As String = Left(Me.FileName, Me.FileName.Length - 7) & _
 					ModCSharp.TargetLanguageProjectSuffix & "." & ModCSharp.TargetLanguageProjectExtension
-			Dim dirs() As String = Split(str, "\", -1, CompareMethod.Binary)
+			Dim dirs() As String = str.Split("\"c, "/"c)
 			Return dirs(UBound(dirs))
 		End Get
 	End Property

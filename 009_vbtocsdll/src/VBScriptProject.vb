@@ -124,6 +124,7 @@ Public NotInheritable Class VBScriptProject
             Me.StatusMessage("Making Final Corrections")
             resultSignatures = New Hashtable()
             compiler = New TargetLanguageCompiler(Me)
+            Me.Compiler = compiler
             compiler.CompileProject()
             ' Every result signature is recorded so that a repeated set of errors can end the
             ' loop.

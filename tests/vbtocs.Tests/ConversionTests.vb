@@ -1,0 +1,82 @@
+' Tests of the rules a conversion rests on, through the library's own script job
+' (New VBScriptProject(lines).DoConversion(), then ConvertedText()): statements and their C#, and
+' the compile-and-fix loop mending what the first compile rejects.
+Imports vbtocsdll
+
+<Collection("Database")>
+Public Class ConversionTests
+	Implements IDisposable
+
+	Private ReadOnly m_Db As New DatabaseFixture
+
+	Public Sub Dispose() Implements IDisposable.Dispose
+		m_Db.Dispose()
+	End Sub
+
+	Private Shared Function Convert(ByVal ParamArray lines() As String) As VBScriptProject
+		ModMain.DetermineIfTrialVersion()
+		Dim p As New VBScriptProject(lines)
+		p.DoConversion()
+		Return p
+	End Function
+
+	<Fact>
+	Public Sub Statements_BecomeTheirCSharp()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Shop", _
+			"    Private m_Count As Integer = 2", _
+			"    Public Function Price(ByVal kind As String, ByVal n As Integer) As Double", _
+			"        Dim total As Double = 0", _
+			"        Dim i As Integer", _
+			"        For i = 1 To n", _
+			"            total = total + 1.5", _
+			"        Next", _
+			"        If kind = ""big"" Then", _
+			"            total = total * 2", _
+			"        ElseIf kind = ""small"" Then", _
+			"            total = total / 2", _
+			"        End If", _
+			"        Select Case n", _
+			"            Case 0", _
+			"                Return 0", _
+			"        End Select", _
+			"        Return total + Len(kind) + m_Count", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("private int m_Count = 2;", cs)
+		Assert.Contains("public double Price(string kind, int n)", cs)
+		Assert.Contains("for (i = 1; i <= n; i++)", cs)
+		Assert.Contains("if (kind == ""big"")", cs)
+		Assert.Contains("else if (kind == ""small"")", cs)
+		Assert.Contains("switch (n)", cs)
+		Assert.Contains("case 0:", cs)
+		Assert.Contains("return total + kind.Length + m_Count;", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' The first compile rejects a function that can end without a value and a Double stored in an
+	' Integer; the fixes add the return and the cast, and the second compile passes.
+	<Fact>
+	Public Sub CompileAndFix_AddsTheMissingReturnAndTheCast()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Checker", _
+			"    Public Function Sign(ByVal x As Integer) As Integer", _
+			"        If x > 0 Then", _
+			"            Return 1", _
+			"        End If", _
+			"    End Function", _
+			"    Public Function Half(ByVal x As Double) As Integer", _
+			"        Dim i As Integer", _
+			"        i = x / 2", _
+			"        Return i", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("return 0;", cs)
+		Assert.Contains("(int) x / 2", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+		Assert.Equal(2, p.Compiler.PassNbr)
+	End Sub
+
+End Class
