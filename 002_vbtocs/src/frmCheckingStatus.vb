@@ -73,13 +73,11 @@ Public Class frmCheckingStatus
             End If
 
             Select Case eventtype
-                Case ConversionEventType.ConversionStarted
+                Case ConversionEventType.StartChecking
                     Me.UpdateStatus(msg)
                 Case ConversionEventType.CheckingProject
                     Me.UpdateStatus(msg)
-                Case ConversionEventType.ProjectUpgrade
-                    Me.UpdateStatus(msg)
-                Case ConversionEventType.ReadingFile
+                Case ConversionEventType.FileParsed
                     Dim currentFile As VBFile = obj1
                     Me.UpdateStatus("Reading " + currentFile.FileNameWithoutDirectory)
 
@@ -98,12 +96,11 @@ Public Class frmCheckingStatus
                     End If
                     Me.lblLines.Refresh()
 
-                Case ConversionEventType.ReadingFileComplete
-                Case ConversionEventType.CheckingReference
+                Case ConversionEventType.LoadingAssembly
                     Dim assemblyRef As AssemblyReference = obj1
                     Me.UpdateStatus("Checking Assembly " + assemblyRef.Name)
 
-                Case ConversionEventType.ProblemFound
+                Case ConversionEventType.ConversionProblem
                     Select Case ModDatabase.GetSeverity(obj1)
                         Case ProblemSeverity.Critical
                             'Increment Critical
@@ -127,10 +124,9 @@ Public Class frmCheckingStatus
                     ' Lets the window repaint between problem events while the check runs on this
                     ' thread.
                     Application.DoEvents()
-                Case ConversionEventType.ConversionEnded
-                Case ConversionEventType.LookingForProblems
+                Case ConversionEventType.CheckingAssemblies
                     Me.UpdateStatus("Checking for Problems...")
-                Case ConversionEventType.ConversionEndedSaved
+                Case ConversionEventType.DoneChecking
 
                     'Set progress bar to 100%
                     Me.pbStatus.Value = Me.pbStatus.Maximum
@@ -158,14 +154,14 @@ Public Class frmCheckingStatus
                         End If
                         ' Each setting allows automatic conversion only below a given severity;
                         ' when the rule does not apply, the user chooses from the results panel.
-                        If ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.ConvertOnlyIfThereAreNoCriticalProblems Then
+                        If ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.Convert_if_No_Critical_Severity_Problems_Found Then
                             'Convert automatically only if no critical problems were found
                             If Not ps.IsCritical Then
                                 'Convert
                                 ConvertProject()
 
                             End If
-                        ElseIf ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.ConvertOnlyIfThereAreNoHighOrCriticalProblems Then
+                        ElseIf ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.Convert_if_No_High_Severity_Problems_or_Greater_Found Then
                             'Convert automatically only if no high or critical problems were found
                             If Not ps.IsCritical Then
                                 'Convert
@@ -175,7 +171,7 @@ Public Class frmCheckingStatus
 
                             End If
 
-                        ElseIf ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.ConvertIfOnlyLowProblemsAreFound Then
+                        ElseIf ApplicationSettings.AfterCheckingForProblemsAction = AfterCheckingActionType.Convert_if_No_Medium_Severity_Problems_or_Greater_Found Then
                             'Convert automatically only if only low problems were found
                             If ps.IsLow Then
                                 ConvertProject()
@@ -190,8 +186,8 @@ Public Class frmCheckingStatus
                         Me.btnConvert.Text = "      Convert"
                         Me.btnViewProblems.Enabled = False
                         'Check the "do" setting
-                        If ApplicationSettings.AfterCheckingForProblemsAction <> AfterCheckingActionType.DoNothing Then
-                            ' With no problems found, every setting except DoNothing converts at
+                        If ApplicationSettings.AfterCheckingForProblemsAction <> AfterCheckingActionType.Pause_to_Review_Potential_Problems Then
+                            ' With no problems found, every setting except Pause_to_Review_Potential_Problems converts at
                             ' once.
                             ConvertProject()
                         End If
@@ -203,7 +199,7 @@ Public Class frmCheckingStatus
                     ' The list grows to the panel height once the progress bar is hidden.
                     Me.lvSeverity.Height = Me.pnlChecking.Height
 
-                Case ConversionEventType.ConversionProgress
+                Case ConversionEventType.PctDone
                     ' obj1 is a fraction of the work done, so 0.42 becomes 42 on the progress
                     ' bar's default 0 to 100 range.
                     Me.pbStatus.Value = CInt(CDbl(obj1) * 100.0#)
@@ -229,8 +225,7 @@ Public Class frmCheckingStatus
             ' Assigning the WithEvents field hooks CheckCodeEventHandler, so it must happen before
             ' FindVBCodeProblems raises any events.
             Me.Project = New VBProjectFile(Me.m_ProjectFileName)
-            Me.Project.UpdateProjectStatus(ProjectStatus.Checking)
-            Me.Project.FindVBCodeProblems(ModMain.ProblemType.All)
+            Me.Project.FindVBCodeProblems(ModMain.ProblemType.Conversion_Problem)
         End If
     End Sub
 

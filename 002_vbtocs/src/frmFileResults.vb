@@ -359,7 +359,7 @@ Public Class frmFileResults
         ' started the change.
         tbbGraphView.Pushed = True
         tbbListView.Pushed = False
-        UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.Graph
+        UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.Graphs
         UcResultsBrowser1.UpdateGraphs()
     End Sub
 

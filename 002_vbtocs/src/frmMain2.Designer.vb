@@ -38,7 +38,7 @@ Partial Class frmMain2
     Friend WithEvents pnlConvertProject As HighlightPanel.HighlightPanel
     Friend WithEvents pnlConvertMultipleProjects As HighlightPanel.HighlightPanel
     Friend WithEvents pnlBuyProgram As HighlightPanel.HighlightPanel
-    Friend WithEvents conVbToCs As System.Data.OleDb.OleDbConnection
+    Friend WithEvents conVbToCs As JetOleDb.OleDbConnection
     Friend WithEvents pnlHelp As HighlightPanel.HighlightPanel
     Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
@@ -96,7 +96,7 @@ Partial Class frmMain2
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
         Me.mnuAbout = New System.Windows.Forms.MenuItem
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.conVbToCs = New System.Data.OleDb.OleDbConnection
+        Me.conVbToCs = New JetOleDb.OleDbConnection
         Me.BlendPanel1.SuspendLayout()
         CType(Me.AxWebBrowser1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.Panel1.SuspendLayout()

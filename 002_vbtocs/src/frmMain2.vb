@@ -1,7 +1,7 @@
 Imports vbtocsdll.Utility
 Imports vbtocsdll.ApplicationSettings
 Imports vbtocsdll
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports System.Runtime.InteropServices
 
 Partial Public NotInheritable Class frmMain2

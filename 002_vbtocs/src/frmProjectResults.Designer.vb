@@ -885,7 +885,7 @@ Partial Class frmProjectResults
         Me.UcResultsBrowser1.Location = New System.Drawing.Point(128, 42)
         Me.UcResultsBrowser1.Name = "UcResultsBrowser1"
         Me.UcResultsBrowser1.PanelHighlightColor = System.Drawing.Color.Salmon
-        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.ListView
+        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.List
         Me.UcResultsBrowser1.ShowCategories = True
         Me.UcResultsBrowser1.Size = New System.Drawing.Size(608, 369)
         Me.UcResultsBrowser1.Small1AllSpName = Nothing

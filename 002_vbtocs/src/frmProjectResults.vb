@@ -170,7 +170,7 @@ Public Class frmProjectResults
 
 		' For these two statuses the file panel and its reports are hidden too, and stacking
 		' restarts at the top margin.
-		If Project.ProjectStatus() = ModProjectStatus.ProjectStatus.AddedHeader OrElse Project.ProjectStatus() = ModProjectStatus.ProjectStatus.Checked Then
+		If Project.ProjectStatus() = ModProjectStatus.ProjectStatus.Not_Converted_Yet OrElse Project.ProjectStatus() = ModProjectStatus.ProjectStatus.Cant_Convert Then
 			Me.pnlFiles.Visible = False
 			Me.SetFileReportsVisibility(False)
 			top = topMargin
@@ -546,14 +546,14 @@ Public Class frmProjectResults
         ' The two toggle buttons are kept mutually exclusive.
         Me.tbbListView.Pushed = False
         Me.tbbGraphView.Pushed = True
-        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.GraphView
+        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.Graphs
         ' Redraw so the newly chosen view is filled.
         Me.UcResultsBrowser1.UpdateGraphs()
     End Sub
     Private Sub ListView()
         Me.tbbListView.Pushed = True
         Me.tbbGraphView.Pushed = False
-        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.ListView
+        Me.UcResultsBrowser1.ResultsView = ResultsBrowser.UcResultsBrowser.View.List
         Me.UcResultsBrowser1.UpdateGraphs()
     End Sub
 

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 
 ''' <summary>
 ''' Members take values 0 to 6 in declaration order, so inserting one renumbers every member after

@@ -155,14 +155,14 @@ Public Class frmConverting
 			UpdateEstimatedTimeLeft()
 
 			Select Case eventtype
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.GeneratingProject
+                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.StatusMessage
 					sbpConverting.Text = msg
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompilingStarting
-					' Reset so the errors counted by CompilingError cover only this compile run.
+                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompileStarted
+					' Reset so the errors counted by CompilerError cover only this compile run.
 					m_CompilerErrors = 0
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompilingFinished
+                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompileEnded
 					lblCsLines.Text = CType(Project.NbrTargetLines(), String)
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompilingError
+                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.CompilerError
 					m_CompilerErrors = m_CompilerErrors + 1
                 Case vbtocsdll.ModConversionEventTypes.ConversionEventType.TrialLimitExceeded
 					' This shows one of the error panels based on the error count, so both are
@@ -176,7 +176,6 @@ Public Class frmConverting
                 Case vbtocsdll.ModConversionEventTypes.ConversionEventType.ConversionNote
                     m_ConversionNotes = m_ConversionNotes + 1
                     lblConversionNotes.Text = CType(m_ConversionNotes, String)
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.TrialLimit
                 Case vbtocsdll.ModConversionEventTypes.ConversionEventType.ConversionDone
                     ' The compiler error count reaches the screen only here. Notes are shown as
                     ' they arrive.
@@ -201,13 +200,13 @@ Public Class frmConverting
                     ConfigureScreenAfterConversion()
                     UpdateStatus("Conversion Done")
 
-                    If vbtocsdll.ApplicationSettings.AfterConvertingAction = vbtocsdll.AfterConvertingActionType.ViewResults Then
+                    If vbtocsdll.ApplicationSettings.AfterConvertingAction = vbtocsdll.AfterConvertingActionType.Proceed_to_Conversion_Results Then
                         ViewResults()
                     End If
 
 
                 ' This event reports percent done
-                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.UnidentifiedEvent
+                Case vbtocsdll.ModConversionEventTypes.ConversionEventType.PctDone
 
                     ' obj1 is the fraction of the conversion done
                     Dim pctDone As Integer

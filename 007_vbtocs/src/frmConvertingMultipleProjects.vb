@@ -109,7 +109,7 @@ Public Class frmConvertingMultipleProjects
                 lblConvertingMsg.Refresh()
 
                 m_Checking = True
-                Project.FindVBCodeProblems(ProblemType.All)
+                Project.FindVBCodeProblems(ProblemType.Conversion_Problem)
                 m_Checking = False
                 If Project.HasCriticalProblems() Then
                     m_NbrNotConverted += 1
@@ -192,30 +192,26 @@ Public Class frmConvertingMultipleProjects
     ByVal msg As String) Handles m_Project.ConversionEvent
 
         ' The Static value persists across calls and across projects. It is reset only by
-        ' StartingConvertCodeToCs. At ConversionCompleted, a project with any ErrorWritingFile
+        ' CompileStarted. At ConversionDone, a project with any CompilerError
         ' since that reset counts as converted with errors.
         Static errors As Integer
         Try
             UpdateEstimatedTimeLeft()
             Select Case eventtype
-                Case ConversionEventType.CommandBox
+                Case ConversionEventType.StatusMessage
                     sbpConverting.Text = msg
 
-                Case ConversionEventType.StartingConvertCodeToCs
+                Case ConversionEventType.CompileStarted
                     'initialize the # of errors detected in the Convert routine.
                     errors = 0
 
-                Case ConversionEventType.ConvertingFileContents
-                    'do nothing
-                Case ConversionEventType.ErrorWritingFile
+                Case ConversionEventType.CompilerError
                     errors += 1
 
-                Case ConversionEventType.ProjectHasTooManyLinesToConvert
+                Case ConversionEventType.TrialLimitExceeded
                     m_NbrExceedingTrial += 1
                     lblProjectsExceedingTrialLimitation.Text = CStr(m_NbrExceedingTrial)
-                Case ConversionEventType.ConvertingFrom_To
-                    'do nothing
-                Case ConversionEventType.ConversionCompleted
+                Case ConversionEventType.ConversionDone
                     If errors > 0 Then
                         m_NbrWithErrors += 1
                         lblProjectsWithErrors.Text = CStr(m_NbrWithErrors)
@@ -224,15 +220,8 @@ Public Class frmConvertingMultipleProjects
                         lblProjectsSuccessful.Text = CStr(m_NbrSuccessful)
                     End If
 
-                Case ConversionEventType.ReadingOptions, ConversionEventType.ReadingProjectFile, ConversionEventType.ReadingRootForms, _
-                ConversionEventType.ReadingFile, ConversionEventType.DefiningClassModule, ConversionEventType.ParsingConstants, _
-                ConversionEventType.ParsingDeclarations, ConversionEventType.ParsingDependancyObjects, ConversionEventType.ParsingOtherCodeInProject, _
-                ConversionEventType.StartingConversion, ConversionEventType.ReadingCodeInFiles, _
-                ConversionEventType.MatchingApiCalls, ConversionEventType.ProcessingLookForCode, ConversionEventType.Info
-                    'do nothing
-
-                Case ConversionEventType.Progress
-                    ' The problem check raises Progress events too. m_Checking is set around
+                Case ConversionEventType.PctDone
+                    ' The problem check raises PctDone events too. m_Checking is set around
                     ' FindVBCodeProblems so that those events do not move the bar.
                     If m_Checking Then Exit Sub
 

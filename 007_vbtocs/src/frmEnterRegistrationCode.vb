@@ -61,9 +61,7 @@ Public NotInheritable Class frmEnterRegistrationCode
                 ' A tracking failure is swallowed because the registration is already saved and
                 ' must still finish.
                 Try
-                    If ModCSharp.TargetLanguage <> ModMain.TargetLanguageType.cpp Then
-                        Tracker.Track(TrackerMode.Register)
-                    End If
+                    Tracker.Track(TrackerMode.Register)
                 Catch
                 End Try
 

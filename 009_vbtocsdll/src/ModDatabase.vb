@@ -489,9 +489,9 @@ Public Module ModDatabase
     Public Function InsertProject(ByVal fileName As String) As Integer
         Try
             If TargetLanguage = TargetLanguageType.JSharp Then Return 0
-            ' The name after the last backslash. "C:\a\b.vbp" gives "b.vbp", and a name with no
-            ' backslash is kept whole.
-            Dim s() As String = Split(fileName, "\")
+            ' The name after the last backslash or slash. "C:\a\b.vbp" gives "b.vbp", and a name with no
+            ' separator is kept whole.
+            Dim s() As String = fileName.Split("\"c, "/"c)
             Dim fileNameWithoutDirectory As String = s(UBound(s))
 
             ExecStoredProcedure("InsertProject", _
