@@ -36,12 +36,12 @@ Public NotInheritable Class ProjectDefinition
             Dim s As String = pieces(5)
             ' A web project path drops its 17-character server prefix, is placed under the local
             ' web root, and has its slashes turned into backslashes. Any other path is taken as
-            ' relative to the solution directory.
+            ' relative to the solution directory, its backslashes turned into this system's separator.
             If s Like "http://localhost/*" Then
                 s = "c:\inetpub\wwwroot\" & Mid(s, 18)
                 s = Replace(s, "/", "\")
             Else
-                s = Me.SolutionFile.Directory & "\" & s
+                s = Me.SolutionFile.Directory & IO.Path.DirectorySeparatorChar & Replace(s, "\", IO.Path.DirectorySeparatorChar)
             End If
             Me.ProjectFileName = s
         End If

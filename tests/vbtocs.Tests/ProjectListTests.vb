@@ -1,0 +1,126 @@
+' Tests of the rules behind the project lists (frmOpenOrCreateProjectGroup, frmMultipleProjects)
+' and converting many projects (frmConvertingMultipleProjects), through the forms' own code. The
+' forms are never shown modally: private members are reached by reflection.
+Imports System.IO
+Imports System.Reflection
+Imports vbtocsdll
+
+<Collection("Database")>
+Public Class ProjectListTests
+	Implements IDisposable
+
+	Private ReadOnly m_Db As New DatabaseFixture
+	Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "vbtocs-lists-" & Guid.NewGuid().ToString("N"))
+
+	Public Sub Dispose() Implements IDisposable.Dispose
+		m_Db.Dispose()
+		If Directory.Exists(m_Dir) Then Directory.Delete(m_Dir, True)
+	End Sub
+
+	Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+
+	Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+		Return o.GetType().GetProperty(name, Flags).GetValue(o, Nothing)
+	End Function
+
+	' A small VB project (two files) in m_Dir\name\name.vbproj; with no files listed it has no VB
+	' files, a critical problem.
+	Private Function MakeProject(ByVal name As String, Optional ByVal withFiles As Boolean = True) As String
+		Dim dir As String = Path.Combine(m_Dir, name)
+		Directory.CreateDirectory(dir)
+		Dim files As String = ""
+		If withFiles Then
+			File.WriteAllText(Path.Combine(dir, "Counter.vb"), "Public Class Counter" & vbCrLf & "    Private m_N As Integer" & vbCrLf & "    Public Sub Add()" & vbCrLf & "        m_N = m_N + 1" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf)
+			File.WriteAllText(Path.Combine(dir, "Module1.vb"), "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & "        Dim c As New Counter" & vbCrLf & "        c.Add()" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf)
+			files = "<File RelPath = ""Counter.vb"" SubType = ""Code"" BuildAction = ""Compile"" />" & vbCrLf & _
+				"<File RelPath = ""Module1.vb"" SubType = ""Code"" BuildAction = ""Compile"" />" & vbCrLf
+		End If
+		Dim fileName As String = Path.Combine(dir, name & ".vbproj")
+		File.WriteAllText(fileName, "<VisualStudioProject>" & vbCrLf & "<VisualBasic ProjectType = ""Local"" ProductVersion = ""7.10.3077"" SchemaVersion = ""2.0"" >" & vbCrLf & _
+			"<Build><Settings AssemblyName = """ & name & """ OutputType = ""Library"" RootNamespace = """ & name & """ OptionStrict = ""Off"" OptionExplicit = ""On"" >" & vbCrLf & _
+			"<Config Name = ""Debug"" OutputPath = ""bin\"" /></Settings>" & vbCrLf & _
+			"<References><Reference Name = ""System"" AssemblyName = ""System"" /></References></Build>" & vbCrLf & _
+			"<Files><Include>" & vbCrLf & files & "</Include></Files>" & vbCrLf & "</VisualBasic>" & vbCrLf & "</VisualStudioProject>" & vbCrLf)
+		Return fileName
+	End Function
+
+	' The name offered for a new list is the first UntitledN that no saved list has.
+	<Fact>
+	Public Sub NewListName_IsFirstFreeUntitledN()
+		ModDatabase.InsertProjectGroup("Untitled1")
+		ModDatabase.InsertProjectGroup("Untitled2")
+		ModDatabase.InsertProjectGroup("Untitled4")
+		Using frm As New vbtocs.frmOpenOrCreateProjectGroup(True, True)
+			frm.GetType().GetMethod("LoadUntitled", Flags).Invoke(frm, Nothing)
+			Assert.Equal("Untitled3", CType(Member(frm, "txtName"), TextBox).Text)
+		End Using
+	End Sub
+
+	' Add Projects in Solution takes the solution's VB projects only, each by its full path on
+	' this system.
+	<Fact>
+	Public Sub Solution_GivesItsVBProjectsByFullPath()
+		MakeProject("Sol1")
+		MakeProject("Sol2")
+		Directory.CreateDirectory(Path.Combine(m_Dir, "CsLib"))
+		File.WriteAllText(Path.Combine(m_Dir, "CsLib", "CsLib.csproj"), "<Project/>")
+		Dim sln As String = Path.Combine(m_Dir, "Both.sln")
+		File.WriteAllText(sln, "Microsoft Visual Studio Solution File, Format Version 8.00" & vbCrLf & _
+			"Project(""{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"") = ""Sol1"", ""Sol1\Sol1.vbproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D41}""" & vbCrLf & "EndProject" & vbCrLf & _
+			"Project(""{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}"") = ""CsLib"", ""CsLib\CsLib.csproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D43}""" & vbCrLf & "EndProject" & vbCrLf & _
+			"Project(""{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"") = ""Sol2"", ""Sol2\Sol2.vbproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D42}""" & vbCrLf & "EndProject" & vbCrLf & _
+			"Global" & vbCrLf & "EndGlobal" & vbCrLf)
+		Dim found As New List(Of String)
+		For Each definition As ProjectDefinition In New SolutionFile(sln).ProjectDefinitions
+			If definition.IsVBProject Then found.Add(definition.ProjectFileName)
+		Next
+		Assert.Equal(New String() {Path.Combine(m_Dir, "Sol1", "Sol1.vbproj"), Path.Combine(m_Dir, "Sol2", "Sol2.vbproj")}, found.ToArray())
+	End Sub
+
+	' Each row of the list comes from GetProjectsInProjectGroup: status, project name, and a
+	' colour by status.
+	<Fact>
+	Public Sub ListRows_ShowStatusNameAndColour()
+		Dim group As Integer = ModDatabase.InsertProjectGroup("Rows")
+		Dim alpha As Integer = ModDatabase.InsertProjectGroupProject(group, MakeProject("Alpha"))
+		Dim beta As Integer = ModDatabase.InsertProjectGroupProject(group, MakeProject("Beta"))
+		ModDatabase.UpdateProjectStatus(beta, ModProjectStatus.ProjectStatus.Cant_Convert)
+		Using frm As New vbtocs.frmMultipleProjects(group)
+			Dim lv As ListView = CType(Member(frm, "lvProjects"), ListView)
+			Assert.Equal(2, lv.Items.Count)
+			Assert.Equal("Alpha.vbproj", lv.Items(0).SubItems(1).Text)
+			Assert.Equal("Not Converted Yet", lv.Items(0).Text)
+			Assert.Equal(Color.White, lv.Items(0).BackColor)
+			Assert.Equal(alpha, CInt(lv.Items(0).Tag))
+			Assert.Equal("Can't Convert", lv.Items(1).Text)
+			Assert.Equal(Color.Salmon, lv.Items(1).BackColor)
+			Assert.Equal("Project List - Rows", frm.Text)
+		End Using
+	End Sub
+
+	' Convert All checks each project: one with a critical problem is not converted, one over the
+	' trial limit is counted and marked (the limit lowered here so that a small project exceeds it).
+	<Fact>
+	Public Sub ConvertAll_SkipsCriticalAndCountsTrialLimit()
+		Dim group As Integer = ModDatabase.InsertProjectGroup("Convert")
+		Dim broken As Integer = ModDatabase.InsertProjectGroupProject(group, MakeProject("Broken", False))
+		Dim small As Integer = ModDatabase.InsertProjectGroupProject(group, MakeProject("Small"))
+		Dim oldDir As String = Directory.GetCurrentDirectory()
+		Dim oldLimit As Integer = ModMain.TrialLines
+		Try
+			ModMain.DetermineIfTrialVersion()
+			Assert.True(ModMain.IsTrialVersion)
+			ModMain.TrialLines = 5
+			Using frm As New vbtocs.frmConvertingMultipleProjects(group)
+				frm.GetType().GetMethod("frmConvertingMultipleProjects_Activated", Flags).Invoke(frm, New Object() {frm, EventArgs.Empty})
+				Assert.Equal("1", CType(Member(frm, "lblProjectsWithProblems"), Label).Text)
+				Assert.Equal("1", CType(Member(frm, "lblProjectsExceedingTrialLimitation"), Label).Text)
+			End Using
+		Finally
+			ModMain.TrialLines = oldLimit
+			Directory.SetCurrentDirectory(oldDir)
+		End Try
+		Assert.Equal(CInt(ModProjectStatus.ProjectStatus.Cant_Convert), CInt(ModDatabase.GetProject(broken)("ProjectStatusId")))
+		Assert.Equal(CInt(ModProjectStatus.ProjectStatus.Trial_Limit_Exceeded), CInt(ModDatabase.GetProject(small)("ProjectStatusId")))
+	End Sub
+End Class
