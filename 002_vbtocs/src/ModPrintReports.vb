@@ -25,10 +25,10 @@ Module ModPrintReports
                 orderBy = "[C# Compiler Errors] desc"
             Case ProjectReportType.ByNbrNotes
                 strTitle = "Projects by Nbr of Conversion Notes"
-                orderBy = "Notes desc"
+                orderBy = "[p.Notes] desc"
             Case ProjectReportType.ByNbrProblems
                 strTitle = "Projects by Nbr of Potential Problems"
-                orderBy = "Problems desc"
+                orderBy = "[p.Problems] desc"
             Case ProjectReportType.ByProjectName
                 strTitle = "Projects by Project Name"
                 orderBy = "ProjectName"
@@ -419,9 +419,7 @@ Module ModPrintReports
             Dim cs_file_lines(-1) As String
             Try
                 Dim vbtr As New StreamReader(file.FileName)
-                ' Lines are split on CR LF only, so a file with bare LF endings comes back as a
-                ' single element.
-                vb_file_lines = Split(vbtr.ReadToEnd, vbCrLf)
+                vb_file_lines = Split(vbtr.ReadToEnd.Replace(vbCrLf, vbLf), vbLf)
                 vbtr.Close()
                 vbtr = Nothing
             Catch ex As Exception
@@ -431,7 +429,7 @@ Module ModPrintReports
                 ' TargetDirectory is joined to the file name with no separator added, so it must
                 ' end with one.
                 Dim csfr As New System.IO.StreamReader(file.Project.TargetDirectory & file.TargetFileName)
-                cs_file_lines = Split(csfr.ReadToEnd, vbCrLf)
+                cs_file_lines = Split(csfr.ReadToEnd.Replace(vbCrLf, vbLf), vbLf)
                 csfr.Close()
                 csfr = Nothing
             Catch ex As Exception
