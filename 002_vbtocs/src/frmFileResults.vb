@@ -135,9 +135,8 @@ Public Class frmFileResults
         Dim sr As StreamReader = New StreamReader(fileName)
         Dim input As String = sr.ReadToEnd()
         sr.Close()
-        ' The text is split on CR LF only. A file with bare LF line ends comes out as a single
-        ' numbered line.
-        Dim codeArray() As String = Split(input, vbNewLine)
+        ' The text is split on CR LF or bare LF line ends.
+        Dim codeArray() As String = Split(input.Replace(vbCrLf, vbLf), vbLf)
         Dim result As System.Text.StringBuilder = New System.Text.StringBuilder
         ' Prefixes each line with its 1-based number and two spaces. For example, "a" CR LF "b"
         ' gives "1  a", "2  b". Text that ends in CR LF gets one more numbered empty line.

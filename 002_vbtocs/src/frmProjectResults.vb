@@ -566,7 +566,7 @@ Public Class frmProjectResults
     End Sub
 
     Private Sub mnuOpenCSharpProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpenCSharpProject.Click
-        StartFile(Project.TargetFileName)
+        StartFile(Project.TargetDirectory & Project.TargetFileName)
     End Sub
 
     Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click

@@ -704,7 +704,6 @@ Partial Public Class UcResultsBrowser
             'add the category id
             cmd.Parameters.Add(New OleDbParameter("category_id", CType(lvi.Tag, Integer)))
             lvDetails.BeginUpdate()
-            lvDetails.Visible = False
             lvDetails.Items.Clear()
 
             Dim dr As OleDbDataReader
@@ -743,9 +742,9 @@ Partial Public Class UcResultsBrowser
                 For j = 2 To dr.FieldCount - 1
                     col = dr.GetValue(j).ToString.Trim
                     ' The column name is upper-cased first, so "Pct x" also matches. FormatPercent
-                    ' treats the value as a fraction and scales it by 100: 0.125 becomes 12.50.
+                    ' treats the value as a fraction and scales it by 100: 0.125 becomes 12.50%.
                     If dr.GetName(j).Trim.ToUpper Like "PCT *" AndAlso IsNumeric(col) Then
-                        col = FormatPercent(CType(col, Double), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) & "%"
+                        col = FormatPercent(CType(col, Double), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
                     End If
                     If j = 2 Then
                         lvidetail.Text = col
@@ -903,6 +902,7 @@ Partial Public Class UcResultsBrowser
 
             'adjust the containing size of the top section 
             pnlTop.Height = 0
+            pnlTop.Visible = False
 
             'make it a floating column
             lvCategory.Dock = DockStyle.None
@@ -965,6 +965,7 @@ Partial Public Class UcResultsBrowser
             splDetails.Visible = True
             splMainHorizontal.Visible = True
             pnlTop.Height = 204
+            pnlTop.Visible = True
 
         End If
 

@@ -238,6 +238,10 @@ namespace HighlightPanel
 		{
 			HighlightPanel sdr = this;
 
+			// A border change recreates the window under Mono, which raises a leave while the
+			// pointer is still over the panel; that leave is not a real one.
+			if (sdr.ClientRectangle.Contains(sdr.PointToClient(Cursor.Position)))
+				return;
 			sdr.Unhighlight();
 		}
 

@@ -604,7 +604,7 @@ Partial Class frmConverting
         Me.Label37.Size = New System.Drawing.Size(144, 56)
         Me.Label37.TabIndex = 0
         Me.Label37.Text = "Unfortunately, your project could not be converted because it is longer than the " & _
-            "trial limit of 600 lines.  "
+            "trial limit of 700 lines.  "
         '
         'btnViewResults
         '
