@@ -1,10 +1,11 @@
-' Tests of the reports of ModPrintReports on a converted project. Every Print* function ends in a
-' modal print preview, so each report family's query is run here as the function runs it (its given
-' SQL, through the same ModDatabase helpers and table classes), and its rows are checked against the
-' project and against the columns that the function and the report's layout (reports\<name>.xml)
-' read. A small project is converted once for the class, as frmConvertingMultipleProjects converts
-' (VBProjectFile, FindVBCodeProblems, DoConversion), in a fresh database, into a project list.
+' Tests of the reports of ModPrintReports on a converted project. Each report is run by calling its
+' Print function, which ends in a modal print preview of a daReport.DaPrintDocument: while the preview
+' is open, a timer takes the parameters and the "printTable" rows handed to the document, then closes
+' the preview. A small project is converted once for the class, as frmConvertingMultipleProjects
+' converts (VBProjectFile, FindVBCodeProblems, DoConversion), in a fresh database, into a project list.
 Imports System.IO
+Imports System.Reflection
+Imports vbtocs
 Imports vbtocsdll
 
 Public Class ConvertedProjectFixture
@@ -14,9 +15,19 @@ Public Class ConvertedProjectFixture
 	Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vbtocs-print-" & Guid.NewGuid().ToString("N"))
 	Public ReadOnly Project As VBProjectFile
 	Public ReadOnly GroupId As Integer
+	' The Print functions read their layouts from ApplicationStartupPath() & "reports\"; in the test host
+	' that is the SDK's test host folder, so the layouts of the test output are put there for the class.
+	Private ReadOnly m_Reports As String = Path.Combine(Application.StartupPath, "reports")
+	Private ReadOnly m_CopiedReports As Boolean = Not Directory.Exists(m_Reports)
 
 	Public Sub New()
 		Directory.CreateDirectory(Folder)
+		If m_CopiedReports Then
+			Directory.CreateDirectory(m_Reports)
+			For Each layout As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reports"))
+				File.Copy(layout, Path.Combine(m_Reports, Path.GetFileName(layout)))
+			Next
+		End If
 		File.WriteAllText(Path.Combine(Folder, "Module1.vb"), "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & _
 			"        Dim c As New Counter" & vbCrLf & "        c.Value = 2" & vbCrLf & "        MsgBox(New Checker().Sign(c.Value))" & vbCrLf & _
 			"    End Sub" & vbCrLf & "End Module" & vbCrLf)
@@ -56,6 +67,7 @@ Public Class ConvertedProjectFixture
 	Public Sub Dispose() Implements IDisposable.Dispose
 		Db.Dispose()
 		Directory.Delete(Folder, True)
+		If m_CopiedReports Then Directory.Delete(m_Reports, True)
 	End Sub
 End Class
 
@@ -76,28 +88,53 @@ Public Class PrintReportsTests
 		End Get
 	End Property
 
-	' The rows of a report's query; each column of the report's layout must find one of its fields
-	' among them, and so must the columns the Print function itself reads.
-	Private Shared Function Rows(ByVal dt As DataTable, ByVal layout As String, ByVal ParamArray readColumns() As String) As DataTable
-		Assert.NotNull(dt)
-		Dim doc As New Xml.XmlDocument
-		doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reports", layout & ".xml"))
-		For Each column As Xml.XmlElement In doc.SelectNodes("/report/table/column")
-			Dim fields() As String = column.GetAttribute("field").Split("|"c)
-			Assert.True(Array.Exists(fields, Function(f As String) dt.Columns.Contains(f) OrElse Array.IndexOf(readColumns, "+" & f) >= 0), layout & ": no column " & column.GetAttribute("field"))
+	' What a Print function handed its DaPrintDocument.
+	Private Class Printed
+		Public Parms As Hashtable
+		Public Table As DataTable
+		Public Layout As Xml.XmlElement
+	End Class
+
+	' Runs print on this thread; a timer here finds the preview it opens, reads its document and closes
+	' it. A modal form still open after 30 s is closed, so that the test fails instead of hanging.
+	Private Shared Function Preview(ByVal print As Action) As Printed
+		Dim result As Printed = Nothing
+		Dim watch As Stopwatch = Stopwatch.StartNew()
+		Dim before() As Form = Application.OpenForms.Cast(Of Form).ToArray()
+		Using timer As New Timer
+			timer.Interval = 100
+			AddHandler timer.Tick, Sub()
+				For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+					Dim dlg As PrintPreviewDialog = TryCast(frm, PrintPreviewDialog)
+					If dlg IsNot Nothing AndAlso dlg.Visible AndAlso result Is Nothing Then
+						result = New Printed With {.Parms = DocField(dlg.Document, "m_Parameters"), .Table = DocField(dlg.Document, "m_Tables")("printTable"), .Layout = DocField(dlg.Document, "m_Layout")}
+						dlg.Close()
+					ElseIf frm.Modal AndAlso watch.Elapsed.TotalSeconds > 30 Then
+						frm.Close()
+					End If
+				Next
+			End Sub
+			timer.Start()
+			print()
+		End Using
+		' Nothing disposes the closed preview (nor the printing status form it may leave); they would stay in Application.OpenForms.
+		For Each frm As Form In Application.OpenForms.Cast(Of Form).Except(before).ToArray()
+			frm.Dispose()
 		Next
-		For Each name As String In readColumns
-			If Not name.StartsWith("+") Then Assert.True(dt.Columns.Contains(name), layout & ": no column " & name)
+		Assert.True(result IsNot Nothing, "no print preview opened")
+		' Each column of the report's layout (reports\<name>.xml, read by setXML) must find one of its fields.
+		For Each column As Xml.XmlElement In result.Layout.SelectNodes("table/column")
+			Assert.True(Array.Exists(column.GetAttribute("field").Split("|"c), Function(f As String) result.Table.Columns.Contains(f)), "no column " & column.GetAttribute("field"))
 		Next
-		Return dt
+		Return result
+	End Function
+
+	Private Shared Function DocField(ByVal doc As Object, ByVal name As String) As Object
+		Return GetType(daReport.DaPrintDocument).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(doc)
 	End Function
 
 	Private Shared Function Column(ByVal dt As DataTable, ByVal name As String) As String()
-		Dim values As New List(Of String)
-		For Each row As DataRow In dt.Rows
-			values.Add(row(name).ToString())
-		Next
-		Return values.ToArray()
+		Return dt.Rows.Cast(Of DataRow).Select(Function(row As DataRow) row(name).ToString()).ToArray()
 	End Function
 
 	Private Shared Function Scalar(ByVal sql As String) As Integer
@@ -112,162 +149,109 @@ Public Class PrintReportsTests
 		Return Scalar("select Id from File where NameWithoutDirectory = '" & name & "'")
 	End Function
 
-	' PrintProjectsInGroup's query with each of its sorts; the function totals p.Problems and p.Notes
-	' and adds Problems and Notes columns for the total row.
+	Private ReadOnly Property NProblems() As Integer
+		Get
+			Return Scalar("select count(*) from Problem where ProjectId = " & Project.Id)
+		End Get
+	End Property
+
+	' The default sort, and the bracketed [p.Notes] one; the function adds a TOTAL row last.
 	<Theory>
-	<InlineData("ElapsedTime desc")>
-	<InlineData("[VB Lines] desc")>
-	<InlineData("[C# Compiler Errors] desc")>
-	<InlineData("[p.Notes] desc")>
-	<InlineData("[p.Problems] desc")>
-	<InlineData("ProjectName")>
-	<InlineData("ProjectStatus")>
-	Public Sub ProjectsInList_ListTheConvertedProject(ByVal orderBy As String)
-		Dim dt As DataTable = Rows(ExecSqlReturnDataTable("SELECT p.* " & _
-		"FROM projectgroup AS pg, vprojects AS p, projectgroupproject AS pgp" & _
-		" WHERE pg.id = " & m_Converted.GroupId & _
-		" And pg.id = pgp.projectgroupid And pgp.projectid = p.id order by " & orderBy), "rptProjects", _
-			"VB Lines", "C# Lines", "p.Problems", "p.Notes", "C# Compiler Errors", "ElapsedTime", "ProjectStatus", "ProjectNameWithoutDirectory", "ProjectName", "+Problems", "+Notes")
-		Assert.Equal(New String() {"Printed.vbproj"}, Column(dt, "ProjectNameWithoutDirectory"))
-		Assert.Equal(Scalar("select count(*) from Problem where ProjectId = " & Project.Id).ToString(), dt.Rows(0)("p.Problems").ToString())
-		Assert.Equal("1", dt.Rows(0)("p.Notes").ToString())
-		Assert.Equal("1", dt.Rows(0)("C# Compiler Errors").ToString())
+	<InlineData(ProjectReportType.ByProjectName)>
+	<InlineData(ProjectReportType.ByNbrNotes)>
+	Public Sub ProjectsInGroup_ListTheProjectAndATotal(ByVal reportType As ProjectReportType)
+		Dim p As Printed = Preview(Sub() PrintProjectsInGroup(m_Converted.GroupId, reportType))
+		Assert.Equal("Printed", p.Parms("projectListName"))
+		Assert.Equal(New String() {"Printed.vbproj", ""}, Column(p.Table, "ProjectNameWithoutDirectory"))
+		Dim total As DataRow = p.Table.Rows(1)
+		Assert.Equal("TOTAL", total("ProjectStatus"))
+		Assert.Equal(NProblems.ToString(), total("Problems").ToString())
+		Assert.Equal("1", total("Notes").ToString())
+		Assert.Equal("1", total("C# Compiler Errors").ToString())
+		Assert.Equal(p.Table.Rows(0)("VB Lines").ToString(), total("VB Lines").ToString())
 	End Sub
 
-	<Theory>
-	<InlineData("ProjectNameWithoutDirectory")>
-	<InlineData("Severity")>
-	<InlineData("Problem")>
-	Public Sub GroupProblems_ListTheProjectsProblems(ByVal orderBy As String)
-		Dim dt As DataTable = Rows(ExecSqlReturnDataTable("SELECT pb.* " & _
-		"FROM projectgroup AS pg, vprojects AS p, projectgroupproject AS pgp, vproblems as pb" & _
-		" WHERE pg.id=" & m_Converted.GroupId & " And pg.id=pgp.projectgroupid And pgp.projectid=p.id and pb.projectid = p.id" & _
-		" order by pb." & orderBy), "rptGroupProblems")
-		Assert.Equal(Scalar("select count(*) from Problem where ProjectId = " & Project.Id), dt.Rows.Count)
-		Assert.Contains("Event Declaration", Column(dt, "Problem"))
-	End Sub
-
-	<Theory>
-	<InlineData("ProjectNameWithoutDirectory")>
-	<InlineData("Severity")>
-	<InlineData("NoteType")>
-	Public Sub GroupNotes_ListTheProjectsNotes(ByVal orderBy As String)
-		Dim dt As DataTable = Rows(ExecSqlReturnDataTable("SELECT n.* " & _
-		"FROM projectgroup AS pg, vprojects AS p, projectgroupproject AS pgp, vnotes as n" & _
-		" WHERE pg.id=" & m_Converted.GroupId & " And pg.id=pgp.projectgroupid And pgp.projectid=p.id and n.projectid = p.id" & _
-		" order by n." & orderBy), "rptGroupNotes")
-		Assert.Equal(New String() {"Return inserted"}, Column(dt, "NoteType"))
-		Assert.Equal(New String() {"Checker.vb"}, Column(dt, "FileName"))
-	End Sub
-
-	' FixProjectErrorsDataTable reads File, C# Line Text and VB Line Text.
-	<Theory>
-	<InlineData("p.ProjectNameWithoutDirectory")>
-	<InlineData("e.Severity")>
-	<InlineData("[e.error nbr]")>
-	Public Sub GroupErrors_ListTheProjectsCompilerErrors(ByVal orderBy As String)
-		Dim dt As DataTable = Rows(ExecSqlReturnDataTable("SELECT e.*, p.* " & _
-		"FROM projectgroup AS pg, vprojects AS p, projectgroupproject AS pgp, " & _
-		" vcompilererrors as e" & _
-		" WHERE pg.id=" & m_Converted.GroupId & " And pg.id=pgp.projectgroupid And pgp.projectid=p.id" & _
-		" and e.projectid = p.id order by " & orderBy), "rptGroupErrors", "File", "C# Line Text", "VB Line Text")
-		Assert.Equal(New String() {"CS0103"}, Column(dt, "Error Nbr"))
-		Assert.Equal(New String() {"Printed.vbproj"}, Column(dt, "ProjectNameWithoutDirectory"))
-	End Sub
-
-	' PrintFilesInProject adds up the five counts with CInt and fills the total row by position.
 	<Fact>
-	Public Sub FilesInProject_ListEachFileWithItsCounts()
-		Dim dt As DataTable = Rows(ExecStoredProcedureReturnDataTable("GetFilesInProject", New Object() {"proj_id", Project.Id}), "rptFilesInProject", "+Action")
-		Assert.Equal(New String() {"FileName", "VBLinesOfCode", "CSLinesOfCode", "Problems", "Notes", "Errors"}, Array.ConvertAll(dt.Columns.Cast(Of DataColumn).ToArray(), Function(c As DataColumn) c.ColumnName))
-		Assert.Equal(New String() {"Checker.vb", "Counter.vb", "Module1.vb"}, Column(dt, "FileName"))
-		Assert.Equal(New String() {"0", "2", "0"}, Column(dt, "Problems"))
-		Assert.Equal(New String() {"1", "0", "0"}, Column(dt, "Notes"))
-		Assert.Equal(New String() {"0", "0", "1"}, Column(dt, "Errors"))
-		For Each row As DataRow In dt.Rows
-			Assert.True(CInt(row("VBLinesOfCode")) > 0 AndAlso CInt(row("CSLinesOfCode")) > 0)
-		Next
+	Public Sub GroupReports_ListTheProjectsProblemsNotesAndErrors()
+		Dim p As Printed = Preview(Sub() PrintGroupProblems(m_Converted.GroupId, GroupProblemsReportType.BySeverity))
+		Assert.Equal(NProblems, p.Table.Rows.Count)
+		Assert.Contains("Event Declaration", Column(p.Table, "Problem"))
+		p = Preview(Sub() PrintGroupNotes(m_Converted.GroupId, GroupNotesReportType.ByType))
+		Assert.Equal(New String() {"Return inserted"}, Column(p.Table, "NoteType"))
+		Assert.Equal(New String() {"Checker.vb"}, Column(p.Table, "FileName"))
+		p = Preview(Sub() PrintGroupErrors(m_Converted.GroupId, GroupErrorsReportType.ByErrorCode))
+		Assert.Equal(New String() {"CS0103"}, Column(p.Table, "Error Nbr"))
+		Assert.Equal(New String() {"Printed.vbproj"}, Column(p.Table, "ProjectNameWithoutDirectory"))
+	End Sub
+
+	<Fact>
+	Public Sub FilesInProject_ListEachFileAndATotal()
+		Dim p As Printed = Preview(Sub() PrintFilesInProject(Project))
+		Assert.Equal(New String() {"Checker.vb", "Counter.vb", "Module1.vb", ""}, Column(p.Table, "FileName"))
+		Assert.Equal(New String() {"0", "2", "0", "2"}, Column(p.Table, "Problems"))
+		Assert.Equal(New String() {"1", "0", "0", "1"}, Column(p.Table, "Notes"))
+		Assert.Equal(New String() {"0", "0", "1", "1"}, Column(p.Table, "Errors"))
+		Assert.Equal(New String() {"Convert", "Convert", "Convert", "TOTAL"}, Column(p.Table, "Action"))
 	End Sub
 
 	' The project's reports of frmProjectResults, and with a file id those of frmFileResults.
 	<Fact>
 	Public Sub ProjectProblems_ListTheirRows_AndAFileOnlyItsOwn()
-		Dim nProblems As Integer = Scalar("select count(*) from Problem where ProjectId = " & Project.Id)
-		For Each sql As String In New String() {"select * from vproblems" & " where " & "projectid = " & Project.Id & " order by severity", _
-		                                        "select * from vproblems" & " where " & "projectid = " & Project.Id & " order by problem", _
-		                                        "select * from vproblems where projectid=" & Project.Id & " order by file"}
-			Assert.Equal(nProblems, Rows(ExecSqlReturnDataTable(sql), "rptProjectProblems").Rows.Count)
+		For Each print As Action In New Action() {Sub() PrintProblemsBySeverity(Project), Sub() PrintProblemsByType(Project), Sub() PrintProblemsByFile(Project)}
+			Assert.Equal(NProblems, Preview(print).Table.Rows.Count)
 		Next
-		Dim dt As DataTable = Rows(ExecSqlReturnDataTable("select * from vproblems" & " where " & "projectid = " & Project.Id & " and fileid = " & FileId("Counter.vb") & " order by problem"), "rptProjectProblems")
-		Assert.Equal(New String() {"Event Declaration", "Raise Event"}, Column(dt, "Problem"))
-		Assert.Equal(New String() {"Counter.vb", "Counter.vb"}, Column(dt, "File"))
+		Dim p As Printed = Preview(Sub() PrintProblemsByType(Project, FileId("Counter.vb")))
+		Assert.Equal(New String() {"Event Declaration", "Raise Event"}, Column(p.Table, "Problem"))
+		Assert.Equal(New String() {"Counter.vb", "Counter.vb"}, Column(p.Table, "File"))
 	End Sub
 
 	<Fact>
 	Public Sub ProjectNotes_ListTheirRows_AndAFileOnlyItsOwn()
-		For Each sql As String In New String() {"select * from vnotes where " & "projectid = " & Project.Id & " order by severity", _
-		                                        "select * from vnotes where " & "projectid = " & Project.Id & " order by notetype", _
-		                                        "select * from vnotes where projectid=" & Project.Id & " order by filename", _
-		                                        "select * from vnotes where " & "projectid = " & Project.Id & " and fileid = " & FileId("Checker.vb") & " order by severity"}
-			Dim dt As DataTable = Rows(ExecSqlReturnDataTable(sql), "rptProjectNotes")
-			Assert.Equal(New String() {"Return inserted"}, Column(dt, "NoteType"))
-			Assert.Equal(New String() {"Public Function Sign(ByVal x As Integer) As Integer"}, Column(dt, "VBLineText"))
+		For Each print As Action In New Action() {Sub() PrintNotesBySeverity(Project), Sub() PrintNotesByType(Project), Sub() PrintNotesByFile(Project), Sub() PrintNotesBySeverity(Project, FileId("Checker.vb"))}
+			Dim p As Printed = Preview(print)
+			Assert.Equal(New String() {"Return inserted"}, Column(p.Table, "NoteType"))
+			Assert.Equal(New String() {"Public Function Sign(ByVal x As Integer) As Integer"}, Column(p.Table, "VBLineText"))
 		Next
-		Assert.Equal(0, ExecSqlReturnDataTable("select * from vnotes where " & "projectid = " & Project.Id & " and fileid = " & FileId("Counter.vb") & " order by notetype").Rows.Count)
+		Assert.Equal(0, Preview(Sub() PrintNotesByType(Project, FileId("Counter.vb"))).Table.Rows.Count)
 	End Sub
 
-	' c.projectid and c.fileid are the view's fields so called (Jet's reading of the given SQL).
 	<Fact>
 	Public Sub ProjectErrors_ListTheirRows_AndAFileOnlyItsOwn()
-		Dim moduleId As Integer = FileId("Module1.vb")
-		For Each sql As String In New String() {"select * from vcompilererrors where " & "c.projectid = " & Project.Id & " order by severity", _
-		                                        "select * from vcompilererrors where " & "c.projectid = " & Project.Id & " order by [error nbr]", _
-		                                        "select * from vcompilererrors where " & "c.projectid = " & Project.Id & " order by file", _
-		                                        "select * from vcompilererrors where " & "c.projectid = " & Project.Id & " and c.fileid = " & moduleId & " order by [error nbr]"}
-			Dim dt As DataTable = Rows(ExecSqlReturnDataTable(sql), "rptProjectErrors", "File", "C# Line Text", "VB Line Text")
-			Assert.Equal(New String() {"CS0103"}, Column(dt, "Error Nbr"))
-			Assert.Contains("MessageBox", dt.Rows(0)("C# Line Text").ToString())
-			Assert.Equal("MsgBox(New Checker().Sign(c.Value))", dt.Rows(0)("VB Line Text").ToString().Trim())
+		For Each print As Action In New Action() {Sub() PrintCompilerErrorsBySeverity(Project), Sub() PrintCompilerErrorsByErrorCode(Project), Sub() PrintCompilerErrorsByFile(Project), Sub() PrintCompilerErrorsByErrorCode(Project, FileId("Module1.vb"))}
+			Dim p As Printed = Preview(print)
+			Assert.Equal(New String() {"CS0103"}, Column(p.Table, "Error Nbr"))
+			Assert.Contains("MessageBox", p.Table.Rows(0)("C# Line Text").ToString())
+			Assert.Equal("MsgBox(New Checker().Sign(c.Value))", p.Table.Rows(0)("VB Line Text").ToString())
 		Next
-		Assert.Equal(0, ExecSqlReturnDataTable("select * from vcompilererrors where " & "c.projectid = " & Project.Id & " and c.fileid = " & FileId("Counter.vb") & " order by severity").Rows.Count)
+		Assert.Equal(0, Preview(Sub() PrintCompilerErrorsBySeverity(Project, FileId("Counter.vb"))).Table.Rows.Count)
 	End Sub
 
-	' PrintSideBySideCode reads the file's line cross reference (pairs of numbers), the VB file and
-	' the C# file at TargetDirectory & TargetFileName.
 	<Fact>
-	Public Sub SideBySide_HasTheLinePairsAndBothFiles()
+	Public Sub SideBySide_PairsTheVBAndCSharpLines()
 		Dim checker As VBFile = Project.FileForId(FileId("Checker.vb"))
-		Dim xref() As String = checker.LineCrossRef
-		Assert.NotNull(xref)
-		Assert.Equal(0, xref.Length Mod 2)
-		Dim vbLines() As String = Split(File.ReadAllText(checker.FileName).Replace(vbCrLf, vbLf), vbLf)
-		Dim csLines() As String = Split(File.ReadAllText(checker.Project.TargetDirectory & checker.TargetFileName).Replace(vbCrLf, vbLf), vbLf)
-		Dim pairs As New List(Of String)
-		For idx As Integer = 0 To xref.Length - 1 Step 2
-			If CInt(xref(idx + 1)) <> 0 Then pairs.Add(vbLines(CInt(xref(idx)) - 1).Trim & " | " & csLines(CInt(xref(idx + 1)) - 1).Trim)
-		Next
+		Dim p As Printed = Preview(Sub() PrintSideBySideCode(checker))
+		Assert.Equal(checker.FileName, p.Parms("fileName"))
+		Dim pairs() As String = p.Table.Rows.Cast(Of DataRow).Select(Function(row As DataRow) row("VBLineText").ToString().Trim() & " | " & row("CSLineText").ToString().Trim()).ToArray()
 		Assert.Contains("Public Function Sign(ByVal x As Integer) As Integer | public int Sign(int x)", pairs)
 		Assert.Contains("Return 1 | return 1;", pairs)
 	End Sub
 
-	' Print on frmCompilerError, frmNote and frmProblem: one item's sheet, from the fields that
-	' PrintCompilerError, PrintConversionNote and PrintProblem read.
+	' Print on frmCompilerError, frmNote and frmProblem: one item's sheet, from parameters only.
 	<Fact>
-	Public Sub SingleItems_HaveTheFieldsTheirSheetsPrint()
-		Dim ce As New CompilerErrorTable(Scalar("select Id from vcompilererrors where ProjectId = " & Project.Id))
-		Assert.Equal("Error", ce.CompilerErrorSeverity.Description)
-		Assert.Equal("CS0103", ce.ErrorNumber)
-		Assert.Equal("Module1.vb", Path.GetFileName(ce.File.Name.Replace("\", "/")))
-		Assert.Equal("MsgBox(New Checker().Sign(c.Value))", ce.VBLineText.Trim)
-		Assert.Contains("MessageBox", ce.AfterLineText)
-		Dim cn As New ConversionNoteTable(Scalar("select Id from ConversionNote where ProjectId = " & Project.Id))
-		Assert.Equal("Return inserted", cn.ConversionNoteType.ShortDescription)
-		Assert.Equal(Project.FileName, cn.Project.Name)
-		Assert.Equal("Public Function Sign(ByVal x As Integer) As Integer", cn.VBLineText.Trim)
-		Dim pb As New ProblemTable(Scalar("select pb.Id from Problem pb join ProblemType pt on pt.Id = pb.ProblemTypeId where pt.ShortDescription = 'Raise Event' and pb.ProjectId = " & Project.Id))
-		Assert.Equal("Low", pb.ProblemSeverity.Description)
-		Assert.Equal("Counter.vb", Path.GetFileName(pb.File.Name.Replace("\", "/")))
-		Assert.Equal("RaiseEvent Changed(value)", pb.Line.Trim)
+	Public Sub SingleItems_SheetsGetTheItemsFields()
+		Dim p As Printed = Preview(Sub() PrintCompilerError(Scalar("select Id from vcompilererrors where ProjectId = " & Project.Id)))
+		Assert.Equal("Error", p.Parms("severity"))
+		Assert.Equal("CS0103", p.Parms("errorNbr"))
+		Assert.Equal("MsgBox(New Checker().Sign(c.Value))", p.Parms("vbLine"))
+		Assert.Contains("MessageBox", CStr(p.Parms("csLine")))
+		p = Preview(Sub() PrintConversionNote(Scalar("select Id from ConversionNote where ProjectId = " & Project.Id)))
+		Assert.Equal("Return inserted", p.Parms("type"))
+		Assert.Equal(Project.FileName, p.Parms("projectName"))
+		Assert.Equal("Public Function Sign(ByVal x As Integer) As Integer", p.Parms("vbLine"))
+		p = Preview(Sub() PrintProblem(Scalar("select pb.Id from Problem pb join ProblemType pt on pt.Id = pb.ProblemTypeId where pt.ShortDescription = 'Raise Event' and pb.ProjectId = " & Project.Id)))
+		Assert.Equal("Low", p.Parms("severity"))
+		Assert.Equal("Counter.vb", Path.GetFileName(p.Parms("fileName").Replace("\", "/")))
+		Assert.Equal("RaiseEvent Changed(value)", p.Parms("vbLine"))
 	End Sub
 
 End Class
