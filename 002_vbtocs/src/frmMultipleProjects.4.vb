@@ -485,7 +485,8 @@ Partial Public Class frmMultipleProjects
                 Return
             End If
 
-            System.Diagnostics.Process.Start(targetFileName)
+            ' The library keeps the target path in its \CS\ form; the opener is handed this system's separators.
+            System.Diagnostics.Process.Start(Replace(targetFileName, "\", Path.DirectorySeparatorChar))
 
         Catch ex As Exception
             HandleException(ex)

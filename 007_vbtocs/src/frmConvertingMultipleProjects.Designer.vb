@@ -167,7 +167,7 @@ Partial Class frmConvertingMultipleProjects
         Me.Label37.Size = New System.Drawing.Size(144, 56)
         Me.Label37.TabIndex = 0
         Me.Label37.Text = "Unfortunately, your project could not be converted because it is longer than the " & _
-            "trial limit of 600 lines.  "
+            "trial limit of 700 lines.  "
         '
         'pnlCompilerErrors
         '
@@ -291,7 +291,8 @@ Partial Class frmConvertingMultipleProjects
         Me.llClose.TabIndex = 66
         Me.llClose.TabStop = True
         Me.llClose.Text = "Close"
-        Me.llClose.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        ' Mono places a LinkLabel's right-aligned text outside the label (nothing drawn, nothing to click).
+        Me.llClose.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.llClose.Visible = False
         '
         'Label5

@@ -122,8 +122,9 @@ Public Class frmOpenOrCreateProjectGroup
         End If
         Me.ProjectGroupId = vbtocsdll.ModDatabase.GetOrInsertProjectGroupNamed(name)
         ' Hiding instead of closing keeps the form for the caller, which can then read
-        ' ProjectGroupId.
+        ' ProjectGroupId. Mono gives back the windows ShowDialog disabled only when a DialogResult ends it.
         If m_HideWhenDone Then
+            Me.DialogResult = DialogResult.OK
             Me.Hide()
         Else
             Dim frm As New frmMultipleProjects(Me.ProjectGroupId)
