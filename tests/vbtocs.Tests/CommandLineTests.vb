@@ -8,7 +8,7 @@ Imports System.Diagnostics
 Public Class CommandLineTests
 	Implements IDisposable
 
-	Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "vbtocscmd-test-" & Guid.NewGuid().ToString("N"))
+	Private ReadOnly m_Folder As String = TempFolder("vbtocscmd-test-")
 
 	Public Sub New()
 		Directory.CreateDirectory(m_Folder)
@@ -36,33 +36,8 @@ Public Class CommandLineTests
 		Return sw.ToString().Replace(vbBack, "")
 	End Function
 
-	' A VS2002/2003 project file (one attribute a line, as VS wrote them) with the given .vb files.
-	Private Function MakeProject(ByVal name As String, ByVal ParamArray files() As String) As String
-		Dim dir As String = Path.Combine(m_Folder, name)
-		Directory.CreateDirectory(dir)
-		Dim fileItems As String = ""
-		For i As Integer = 0 To files.Length - 1 Step 2
-			File.WriteAllText(Path.Combine(dir, files(i)), files(i + 1))
-			fileItems &= "<File" & vbLf & "RelPath = """ & files(i) & """" & vbLf & "SubType = ""Code""" & vbLf & "BuildAction = ""Compile""" & vbLf & "/>" & vbLf
-		Next
-		Dim text As String = _
-			"<VisualStudioProject>" & vbLf & "<VisualBasic" & vbLf & "ProjectType = ""Local""" & vbLf & "ProductVersion = ""7.10.3077""" & vbLf & _
-			"SchemaVersion = ""2.0""" & vbLf & "ProjectGuid = ""{" & Guid.NewGuid().ToString().ToUpper() & "}""" & vbLf & ">" & vbLf & _
-			"<Build>" & vbLf & "<Settings" & vbLf & "AssemblyName = """ & name & """" & vbLf & "OutputType = ""Exe""" & vbLf & _
-			"OptionExplicit = ""On""" & vbLf & "OptionStrict = ""On""" & vbLf & "RootNamespace = """ & name & """" & vbLf & _
-			"StartupObject = """ & name & ".Module1""" & vbLf & ">" & vbLf & "<Config" & vbLf & "Name = ""Debug""" & vbLf & _
-			"DefineConstants = """"" & vbLf & "DefineDebug = ""true""" & vbLf & "DefineTrace = ""true""" & vbLf & "OutputPath = ""bin\""" & vbLf & "/>" & vbLf & _
-			"</Settings>" & vbLf & "<References>" & vbLf & "<Reference" & vbLf & "Name = ""System""" & vbLf & "AssemblyName = ""System""" & vbLf & "/>" & vbLf & "</References>" & vbLf & _
-			"<Imports>" & vbLf & "<Import Namespace = ""Microsoft.VisualBasic"" />" & vbLf & "<Import Namespace = ""System"" />" & vbLf & "</Imports>" & vbLf & _
-			"</Build>" & vbLf & "<Files>" & vbLf & "<Include>" & vbLf & fileItems & "</Include>" & vbLf & "</Files>" & vbLf & _
-			"</VisualBasic>" & vbLf & "</VisualStudioProject>" & vbLf
-		Dim fileName As String = Path.Combine(dir, name & ".vbproj")
-		File.WriteAllText(fileName, text)
-		Return fileName
-	End Function
-
 	Private Function MakeSmallProject(ByVal name As String) As String
-		Return MakeProject(name, _
+		Return MakeProject(Path.Combine(m_Folder, name), name, "On", _
 			"Module1.vb", "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & "        Dim c As New Counter" & vbCrLf & _
 				"        c.Add(2)" & vbCrLf & "        If c.Total > 1 Then" & vbCrLf & "            Console.WriteLine(""big"")" & vbCrLf & _
 				"        End If" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf, _
@@ -188,7 +163,7 @@ Public Class CommandLineTests
 			text.Append("        Console.WriteLine(" & i & ")" & vbCrLf)
 		Next
 		text.Append("    End Sub" & vbCrLf & "End Module" & vbCrLf)
-		Dim projectFile As String = MakeProject("Big", "Module1.vb", text.ToString())
+		Dim projectFile As String = MakeProject(Path.Combine(m_Folder, "Big"), "Big", "On", "Module1.vb", text.ToString())
 		Dim output As String = Run(projectFile)
 		Assert.Contains("Error - Trial Limit of 700 Lines Exceeded", output)
 		Assert.Contains("0 projects converted.  1 projects not converted", output)

@@ -16,10 +16,6 @@ Public Class ConvertProjectTests
 		ModDatabase.Con = converted.Db.Connection
 	End Sub
 
-	Private Shared Function Find(ByVal frm As Form, ByVal name As String) As Control
-		Return frm.Controls.Find(name, True)(0)
-	End Function
-
 	' The rows of a saved query for this project (and a category id where the query takes one).
 	Private Function Rows(ByVal queryName As String, ByVal ParamArray values() As Integer) As ArrayList
 		Dim cmd As New JetOleDb.OleDbCommand(queryName, ModDatabase.Con)

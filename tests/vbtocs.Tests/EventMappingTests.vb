@@ -9,7 +9,7 @@ Public Class EventMappingTests
 	Implements IDisposable
 
 	Private ReadOnly m_Db As New DatabaseFixture
-	Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "vbtocs-events-" & Guid.NewGuid().ToString("N"))
+	Private ReadOnly m_Dir As String = TempFolder("vbtocs-events-")
 	Private ReadOnly m_OldDir As String = Directory.GetCurrentDirectory()
 
 	' The check makes the project's folder the working folder.
@@ -25,18 +25,9 @@ Public Class EventMappingTests
 
 	' Option Strict Off is a high severity problem, an event declaration and a RaiseEvent are low.
 	Private Function MakeProject() As String
-		Directory.CreateDirectory(m_Dir)
-		File.WriteAllText(Path.Combine(m_Dir, "Counter.vb"), "Public Class Counter" & vbCrLf & "    Public Event Changed(ByVal n As Integer)" & vbCrLf & _
+		Return TestHelpers.MakeProject(m_Dir, "Events", "Off", "Counter.vb", "Public Class Counter" & vbCrLf & "    Public Event Changed(ByVal n As Integer)" & vbCrLf & _
 			"    Private m_N As Integer" & vbCrLf & "    Public Sub Add()" & vbCrLf & "        m_N = m_N + 1" & vbCrLf & "        RaiseEvent Changed(m_N)" & vbCrLf & _
 			"    End Sub" & vbCrLf & "End Class" & vbCrLf)
-		Dim fileName As String = Path.Combine(m_Dir, "Events.vbproj")
-		File.WriteAllText(fileName, "<VisualStudioProject>" & vbCrLf & "<VisualBasic ProjectType = ""Local"" ProductVersion = ""7.10.3077"" SchemaVersion = ""2.0"" >" & vbCrLf & _
-			"<Build><Settings AssemblyName = ""Events"" OutputType = ""Library"" RootNamespace = ""Events"" OptionStrict = ""Off"" OptionExplicit = ""On"" >" & vbCrLf & _
-			"<Config Name = ""Debug"" OutputPath = ""bin\"" /></Settings>" & vbCrLf & _
-			"<References><Reference Name = ""System"" AssemblyName = ""System"" /></References></Build>" & vbCrLf & _
-			"<Files><Include>" & vbCrLf & "<File RelPath = ""Counter.vb"" SubType = ""Code"" BuildAction = ""Compile"" />" & vbCrLf & _
-			"</Include></Files>" & vbCrLf & "</VisualBasic>" & vbCrLf & "</VisualStudioProject>" & vbCrLf)
-		Return fileName
 	End Function
 
 	' FileParsed adds each file's lines, PctDone moves the bar, ConversionProblem counts by

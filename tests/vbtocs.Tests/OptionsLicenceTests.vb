@@ -8,10 +8,6 @@ Imports vbtocsdll
 <Collection("Database")>
 Public Class OptionsLicenceTests
 
-	Private Shared Function Find(ByVal frm As Form, ByVal name As String) As Control
-		Return frm.Controls.Find(name, True)(0)
-	End Function
-
 	' Shows the form without blocking and lets its Load and Activated handlers run.
 	Private Shared Sub ShowAndActivate(ByVal frm As Form, ByVal activated As String)
 		frm.Show()

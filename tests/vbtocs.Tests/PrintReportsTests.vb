@@ -12,7 +12,7 @@ Public Class ConvertedProjectFixture
 	Implements IDisposable
 
 	Public ReadOnly Db As New DatabaseFixture
-	Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vbtocs-print-" & Guid.NewGuid().ToString("N"))
+	Public ReadOnly Folder As String = TempFolder("vbtocs-print-")
 	Public ReadOnly Project As VBProjectFile
 	Public ReadOnly GroupId As Integer
 	' The Print functions read their layouts from ApplicationStartupPath() & "reports\"; in the test host
@@ -21,40 +21,24 @@ Public Class ConvertedProjectFixture
 	Private ReadOnly m_CopiedReports As Boolean = Not Directory.Exists(m_Reports)
 
 	Public Sub New()
-		Directory.CreateDirectory(Folder)
 		If m_CopiedReports Then
 			Directory.CreateDirectory(m_Reports)
 			For Each layout As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reports"))
 				File.Copy(layout, Path.Combine(m_Reports, Path.GetFileName(layout)))
 			Next
 		End If
-		File.WriteAllText(Path.Combine(Folder, "Module1.vb"), "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & _
+		Dim projectFile As String = MakeProject(Folder, "Printed", "On", _
+			"Module1.vb", "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & _
 			"        Dim c As New Counter" & vbCrLf & "        c.Value = 2" & vbCrLf & "        MsgBox(New Checker().Sign(c.Value))" & vbCrLf & _
-			"    End Sub" & vbCrLf & "End Module" & vbCrLf)
-		File.WriteAllText(Path.Combine(Folder, "Counter.vb"), "Public Class Counter" & vbCrLf & "    Private m_Value As Integer" & vbCrLf & _
+			"    End Sub" & vbCrLf & "End Module" & vbCrLf, _
+			"Counter.vb", "Public Class Counter" & vbCrLf & "    Private m_Value As Integer" & vbCrLf & _
 			"    Public Event Changed(ByVal newValue As Integer)" & vbCrLf & "    Public Property Value() As Integer" & vbCrLf & _
 			"        Get" & vbCrLf & "            Return m_Value" & vbCrLf & "        End Get" & vbCrLf & "        Set(ByVal value As Integer)" & vbCrLf & _
 			"            m_Value = value" & vbCrLf & "            RaiseEvent Changed(value)" & vbCrLf & "        End Set" & vbCrLf & _
-			"    End Property" & vbCrLf & "End Class" & vbCrLf)
-		File.WriteAllText(Path.Combine(Folder, "Checker.vb"), "Public Class Checker" & vbCrLf & _
+			"    End Property" & vbCrLf & "End Class" & vbCrLf, _
+			"Checker.vb", "Public Class Checker" & vbCrLf & _
 			"    Public Function Sign(ByVal x As Integer) As Integer" & vbCrLf & "        If x > 0 Then" & vbCrLf & "            Return 1" & vbCrLf & _
 			"        End If" & vbCrLf & "    End Function" & vbCrLf & "End Class" & vbCrLf)
-		Dim fileItems As String = ""
-		For Each name As String In New String() {"Module1.vb", "Counter.vb", "Checker.vb"}
-			fileItems &= "<File" & vbLf & "RelPath = """ & name & """" & vbLf & "SubType = ""Code""" & vbLf & "BuildAction = ""Compile""" & vbLf & "/>" & vbLf
-		Next
-		Dim projectFile As String = Path.Combine(Folder, "Printed.vbproj")
-		File.WriteAllText(projectFile, _
-			"<VisualStudioProject>" & vbLf & "<VisualBasic" & vbLf & "ProjectType = ""Local""" & vbLf & "ProductVersion = ""7.10.3077""" & vbLf & _
-			"SchemaVersion = ""2.0""" & vbLf & "ProjectGuid = ""{" & Guid.NewGuid().ToString().ToUpper() & "}""" & vbLf & ">" & vbLf & _
-			"<Build>" & vbLf & "<Settings" & vbLf & "AssemblyName = ""Printed""" & vbLf & "OutputType = ""Exe""" & vbLf & _
-			"OptionExplicit = ""On""" & vbLf & "OptionStrict = ""On""" & vbLf & "RootNamespace = ""Printed""" & vbLf & _
-			"StartupObject = ""Printed.Module1""" & vbLf & ">" & vbLf & "<Config" & vbLf & "Name = ""Debug""" & vbLf & _
-			"DefineConstants = """"" & vbLf & "DefineDebug = ""true""" & vbLf & "DefineTrace = ""true""" & vbLf & "OutputPath = ""bin\""" & vbLf & "/>" & vbLf & _
-			"</Settings>" & vbLf & "<References>" & vbLf & "<Reference" & vbLf & "Name = ""System""" & vbLf & "AssemblyName = ""System""" & vbLf & "/>" & vbLf & "</References>" & vbLf & _
-			"<Imports>" & vbLf & "<Import Namespace = ""Microsoft.VisualBasic"" />" & vbLf & "<Import Namespace = ""System"" />" & vbLf & "</Imports>" & vbLf & _
-			"</Build>" & vbLf & "<Files>" & vbLf & "<Include>" & vbLf & fileItems & "</Include>" & vbLf & "</Files>" & vbLf & _
-			"</VisualBasic>" & vbLf & "</VisualStudioProject>" & vbLf)
 		Dim currentDirectory As String = Directory.GetCurrentDirectory()
 		ModMain.DetermineIfTrialVersion()
 		GroupId = InsertProjectGroup("Printed")

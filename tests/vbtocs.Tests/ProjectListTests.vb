@@ -10,7 +10,7 @@ Public Class ProjectListTests
 	Implements IDisposable
 
 	Private ReadOnly m_Db As New DatabaseFixture
-	Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "vbtocs-lists-" & Guid.NewGuid().ToString("N"))
+	Private ReadOnly m_Dir As String = TempFolder("vbtocs-lists-")
 
 	Public Sub Dispose() Implements IDisposable.Dispose
 		m_Db.Dispose()
@@ -26,22 +26,13 @@ Public Class ProjectListTests
 	' A small VB project (two files) in m_Dir\name\name.vbproj; with no files listed it has no VB
 	' files, a critical problem.
 	Private Function MakeProject(ByVal name As String, Optional ByVal withFiles As Boolean = True) As String
-		Dim dir As String = Path.Combine(m_Dir, name)
-		Directory.CreateDirectory(dir)
-		Dim files As String = ""
+		Dim files() As String = {}
 		If withFiles Then
-			File.WriteAllText(Path.Combine(dir, "Counter.vb"), "Public Class Counter" & vbCrLf & "    Private m_N As Integer" & vbCrLf & "    Public Sub Add()" & vbCrLf & "        m_N = m_N + 1" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf)
-			File.WriteAllText(Path.Combine(dir, "Module1.vb"), "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & "        Dim c As New Counter" & vbCrLf & "        c.Add()" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf)
-			files = "<File RelPath = ""Counter.vb"" SubType = ""Code"" BuildAction = ""Compile"" />" & vbCrLf & _
-				"<File RelPath = ""Module1.vb"" SubType = ""Code"" BuildAction = ""Compile"" />" & vbCrLf
+			files = New String() { _
+				"Counter.vb", "Public Class Counter" & vbCrLf & "    Private m_N As Integer" & vbCrLf & "    Public Sub Add()" & vbCrLf & "        m_N = m_N + 1" & vbCrLf & "    End Sub" & vbCrLf & "End Class" & vbCrLf, _
+				"Module1.vb", "Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf & "        Dim c As New Counter" & vbCrLf & "        c.Add()" & vbCrLf & "    End Sub" & vbCrLf & "End Module" & vbCrLf}
 		End If
-		Dim fileName As String = Path.Combine(dir, name & ".vbproj")
-		File.WriteAllText(fileName, "<VisualStudioProject>" & vbCrLf & "<VisualBasic ProjectType = ""Local"" ProductVersion = ""7.10.3077"" SchemaVersion = ""2.0"" >" & vbCrLf & _
-			"<Build><Settings AssemblyName = """ & name & """ OutputType = ""Library"" RootNamespace = """ & name & """ OptionStrict = ""Off"" OptionExplicit = ""On"" >" & vbCrLf & _
-			"<Config Name = ""Debug"" OutputPath = ""bin\"" /></Settings>" & vbCrLf & _
-			"<References><Reference Name = ""System"" AssemblyName = ""System"" /></References></Build>" & vbCrLf & _
-			"<Files><Include>" & vbCrLf & files & "</Include></Files>" & vbCrLf & "</VisualBasic>" & vbCrLf & "</VisualStudioProject>" & vbCrLf)
-		Return fileName
+		Return TestHelpers.MakeProject(Path.Combine(m_Dir, name), name, "Off", files)
 	End Function
 
 	' The name offered for a new list is the first UntitledN that no saved list has.

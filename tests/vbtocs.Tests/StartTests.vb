@@ -12,7 +12,7 @@ Public Class StartTests
 
 	<Fact>
 	Public Sub Main_ReachesTheMainWindowInTrialState()
-		Dim dir As String = Path.Combine(Path.GetTempPath(), "vbtocs-start-" & Guid.NewGuid().ToString("N"))
+		Dim dir As String = TempFolder("vbtocs-start-")
 		Directory.CreateDirectory(dir)
 		DatabaseFixture.MakeDatabase(Path.Combine(dir, "vbtocs2.mdb"))
 		Dim oldDir As String = Directory.GetCurrentDirectory()
