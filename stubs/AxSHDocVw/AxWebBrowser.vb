@@ -118,6 +118,8 @@ Public Class AxWebBrowser
                     dialog.Document = PrintDocument()
                     dialog.ShowDialog(Me)
                 End Using
+                ' The preview leaves its own print controller on the document: the next preview or print would draw into it.
+                PrintDocument().PrintController = New StandardPrintController
         End Select
     End Sub
 
