@@ -82,11 +82,12 @@ Public Class frmCheckingStatus
                     Me.UpdateStatus("Reading " + currentFile.FileNameWithoutDirectory)
 
                     'Update our project line count
-                    Me.lblLines.Text = CInt(CInt(Me.lblLines.Text) + CInt(obj2))
+                    Dim linesBefore As Integer = CInt(Me.lblLines.Text)
+                    Me.lblLines.Text = CInt(linesBefore + CInt(obj2))
                     If ModMain.IsTrialVersion Then
                         ' The limit is tested against the running total after each file, so the
                         ' dialog appears on the first file that crosses it.
-                        If CInt(Me.lblLines.Text) > ModMain.TrialLines Then
+                        If linesBefore <= ModMain.TrialLines AndAlso CInt(Me.lblLines.Text) > ModMain.TrialLines Then
                             'Exceeded trial limit
                             Dim dlg As New frmTrialLimitExceeded
                             dlg.ShowDialog()
