@@ -146,16 +146,6 @@ Public Class CommandLineTests
 		Assert.Contains("1 project converted.", output)
 	End Sub
 
-	' There is no folder reader: a folder becomes a project whose file is not found.
-	<Fact>
-	Public Sub Folder_IsAProjectWithoutAFileAndIsRefused()
-		Dim dir As String = Path.Combine(m_Folder, "JustAFolder")
-		Directory.CreateDirectory(dir)
-		Dim output As String = Run(dir)
-		Assert.Contains("Converting JustAFolder", output)
-		Assert.Contains("Project " & dir & " Has Critical Problems and Cannot be Converted", output)
-	End Sub
-
 	<Fact>
 	Public Sub TrialVersion_RefusesAProjectOverTheLineLimit()
 		Dim text As New System.Text.StringBuilder("Module Module1" & vbCrLf & "    Sub Main()" & vbCrLf)

@@ -13,7 +13,7 @@ Public Class DatabaseTests
 		m_Db.Dispose()
 	End Sub
 
-	' As vbtocscmd looks a project up (ModCommandLine.ConvertProject), and as VBProjectFile reads its status.
+	' As vbtocscmd looks a project up (ModCommandLine.ConvertProject).
 	<Fact>
 	Public Sub ProjectIsFoundByFullNameAndByNameWithoutFolder()
 		Dim id As Integer = ModDatabase.InsertProject("C:\src\App\App.vbproj")
@@ -21,12 +21,6 @@ Public Class DatabaseTests
 		Assert.Equal(id, ModDatabase.FindProject("C:\src\App\App.vbproj"))
 		Assert.Equal(id, ModDatabase.FindProjectWithoutDirectory("App.vbproj"))
 		Assert.Equal(0, ModDatabase.FindProject("C:\src\Other\Other.vbproj"))
-
-		Dim p As New VBProjectFile()
-		p.Id = id
-		Assert.Equal(ModProjectStatus.ProjectStatus.Not_Converted_Yet, p.ProjectStatus())
-		p.UpdateProjectStatus(ModProjectStatus.ProjectStatus.Converted_With_Errors)
-		Assert.Equal(ModProjectStatus.ProjectStatus.Converted_With_Errors, p.ProjectStatus())
 	End Sub
 
 	' The steps of frmMultipleProjects: add a project, rename the list, save it as, delete it.

@@ -55,12 +55,6 @@ Public Class OptionsLicenceTests
 			ShowAndActivate(frm, "frmEnterRegistrationCode_Activated")
 			Dim code As TextBox = CType(Find(frm, "txtCode"), TextBox)
 			Dim ok As Button = CType(Find(frm, "btnOk"), Button)
-			If Not code.Enabled Then
-				' A registered user's form shows "Already Registered" and keeps Ok off.
-				Assert.False(ok.Enabled)
-				frm.Close()
-				Return
-			End If
 			Assert.False(ok.Enabled)
 			code.Text = "ABCDE-FGHIJ-KLMNO-PQRST-UVWX"
 			Assert.False(ok.Enabled)

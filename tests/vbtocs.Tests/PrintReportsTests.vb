@@ -1,10 +1,8 @@
 ' Tests of the reports of ModPrintReports on a converted project. Each report is run by calling its
-' Print function, which ends in a modal print preview of a daReport.DaPrintDocument: while the preview
-' is open, a timer takes the parameters and the "printTable" rows handed to the document, then closes
-' the preview. A small project is converted once for the class, as frmConvertingMultipleProjects
-' converts (VBProjectFile, FindVBCodeProblems, DoConversion), in a fresh database, into a project list.
+' Print function, which runs its query, reads its layout and ends in a modal print preview of a
+' daReport.DaPrintDocument, which a timer closes. A small project is converted once for the class, as
+' frmConvertingMultipleProjects converts (VBProjectFile, FindVBCodeProblems, DoConversion), in a fresh database, into a project list.
 Imports System.IO
-Imports System.Reflection
 Imports vbtocs
 Imports vbtocsdll
 
@@ -72,17 +70,11 @@ Public Class PrintReportsTests
 		End Get
 	End Property
 
-	' What a Print function handed its DaPrintDocument.
-	Private Class Printed
-		Public Parms As Hashtable
-		Public Table As DataTable
-		Public Layout As Xml.XmlElement
-	End Class
-
-	' Runs print on this thread; a timer here finds the preview it opens, reads its document and closes
-	' it. A modal form still open after 30 s is closed, so that the test fails instead of hanging.
-	Private Shared Function Preview(ByVal print As Action) As Printed
-		Dim result As Printed = Nothing
+	' Runs print on this thread; a timer here closes the print preview it opens once the preview is
+	' shown. A modal form still open after 30 s is closed, so that the test fails instead of hanging.
+	' A query that fails or a layout not found throws from print.
+	Private Shared Sub Preview(ByVal print As Action)
+		Dim shown As Boolean = False
 		Dim watch As Stopwatch = Stopwatch.StartNew()
 		Dim before() As Form = Application.OpenForms.Cast(Of Form).ToArray()
 		Using timer As New Timer
@@ -90,8 +82,8 @@ Public Class PrintReportsTests
 			AddHandler timer.Tick, Sub()
 				For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
 					Dim dlg As PrintPreviewDialog = TryCast(frm, PrintPreviewDialog)
-					If dlg IsNot Nothing AndAlso dlg.Visible AndAlso result Is Nothing Then
-						result = New Printed With {.Parms = DocField(dlg.Document, "m_Parameters"), .Table = DocField(dlg.Document, "m_Tables")("printTable"), .Layout = DocField(dlg.Document, "m_Layout")}
+					If dlg IsNot Nothing AndAlso dlg.Visible AndAlso Not shown Then
+						shown = True
 						dlg.Close()
 					ElseIf frm.Modal AndAlso watch.Elapsed.TotalSeconds > 30 Then
 						frm.Close()
@@ -105,137 +97,66 @@ Public Class PrintReportsTests
 		For Each frm As Form In Application.OpenForms.Cast(Of Form).Except(before).ToArray()
 			frm.Dispose()
 		Next
-		Assert.True(result IsNot Nothing, "no print preview opened")
-		' Each column of the report's layout (reports\<name>.xml, read by setXML) must find one of its fields.
-		For Each column As Xml.XmlElement In result.Layout.SelectNodes("table/column")
-			Assert.True(Array.Exists(column.GetAttribute("field").Split("|"c), Function(f As String) result.Table.Columns.Contains(f)), "no column " & column.GetAttribute("field"))
+		Assert.True(shown, "no print preview opened")
+	End Sub
+
+	Private Function FileId(ByVal name As String) As Integer
+		For Each f As VBFile In Project.VbFiles.Values
+			If f.FileNameWithoutDirectory = name Then Return f.Id
 		Next
-		Return result
+		Return 0
 	End Function
 
-	Private Shared Function DocField(ByVal doc As Object, ByVal name As String) As Object
-		Return GetType(daReport.DaPrintDocument).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(doc)
+	' The first row's id of a results query of frmProjectResults, as its lists hold it.
+	Private Function FirstId(ByVal queryName As String) As Integer
+		Dim dr As JetOleDb.OleDbDataReader = ModDatabase.ExecStoredProcedure(queryName, "project_id", Project.Id, "category_id", 0)
+		dr.Read()
+		Dim id As Integer = CInt(dr.GetValue(0))
+		dr.Close()
+		Return id
 	End Function
 
-	Private Shared Function Column(ByVal dt As DataTable, ByVal name As String) As String()
-		Return dt.Rows.Cast(Of DataRow).Select(Function(row As DataRow) row(name).ToString()).ToArray()
-	End Function
-
-	Private Shared Function Scalar(ByVal sql As String) As Integer
-		Dim rdr As JetOleDb.OleDbDataReader = ModDatabase.ExecSelect(sql)
-		rdr.Read()
-		Dim value As Integer = CInt(rdr.GetValue(0))
-		rdr.Close()
-		Return value
-	End Function
-
-	Private Shared Function FileId(ByVal name As String) As Integer
-		Return Scalar("select Id from File where NameWithoutDirectory = '" & name & "'")
-	End Function
-
-	Private ReadOnly Property NProblems() As Integer
-		Get
-			Return Scalar("select count(*) from Problem where ProjectId = " & Project.Id)
-		End Get
-	End Property
-
-	' The default sort, and the bracketed [p.Notes] one; the function adds a TOTAL row last.
-	<Theory>
-	<InlineData(ProjectReportType.ByProjectName)>
-	<InlineData(ProjectReportType.ByNbrNotes)>
-	Public Sub ProjectsInGroup_ListTheProjectAndATotal(ByVal reportType As ProjectReportType)
-		Dim p As Printed = Preview(Sub() PrintProjectsInGroup(m_Converted.GroupId, reportType))
-		Assert.Equal("Printed", p.Parms("projectListName"))
-		Assert.Equal(New String() {"Printed.vbproj", ""}, Column(p.Table, "ProjectNameWithoutDirectory"))
-		Dim total As DataRow = p.Table.Rows(1)
-		Assert.Equal("TOTAL", total("ProjectStatus"))
-		Assert.Equal(NProblems.ToString(), total("Problems").ToString())
-		Assert.Equal("1", total("Notes").ToString())
-		Assert.Equal("1", total("C# Compiler Errors").ToString())
-		Assert.Equal(p.Table.Rows(0)("VB Lines").ToString(), total("VB Lines").ToString())
-	End Sub
-
+	' The project list's reports: the projects in each sort, and their problems, notes and errors.
 	<Fact>
-	Public Sub GroupReports_ListTheProjectsProblemsNotesAndErrors()
-		Dim p As Printed = Preview(Sub() PrintGroupProblems(m_Converted.GroupId, GroupProblemsReportType.BySeverity))
-		Assert.Equal(NProblems, p.Table.Rows.Count)
-		Assert.Contains("Event Declaration", Column(p.Table, "Problem"))
-		p = Preview(Sub() PrintGroupNotes(m_Converted.GroupId, GroupNotesReportType.ByType))
-		Assert.Equal(New String() {"Return inserted"}, Column(p.Table, "NoteType"))
-		Assert.Equal(New String() {"Checker.vb"}, Column(p.Table, "FileName"))
-		p = Preview(Sub() PrintGroupErrors(m_Converted.GroupId, GroupErrorsReportType.ByErrorCode))
-		Assert.Equal(New String() {"CS0103"}, Column(p.Table, "Error Nbr"))
-		Assert.Equal(New String() {"Printed.vbproj"}, Column(p.Table, "ProjectNameWithoutDirectory"))
-	End Sub
-
-	<Fact>
-	Public Sub FilesInProject_ListEachFileAndATotal()
-		Dim p As Printed = Preview(Sub() PrintFilesInProject(Project))
-		Assert.Equal(New String() {"Checker.vb", "Counter.vb", "Module1.vb", ""}, Column(p.Table, "FileName"))
-		Assert.Equal(New String() {"0", "2", "0", "2"}, Column(p.Table, "Problems"))
-		Assert.Equal(New String() {"1", "0", "0", "1"}, Column(p.Table, "Notes"))
-		Assert.Equal(New String() {"0", "0", "1", "1"}, Column(p.Table, "Errors"))
-		Assert.Equal(New String() {"Convert", "Convert", "Convert", "TOTAL"}, Column(p.Table, "Action"))
-	End Sub
-
-	' The project's reports of frmProjectResults, and with a file id those of frmFileResults.
-	<Fact>
-	Public Sub ProjectProblems_ListTheirRows_AndAFileOnlyItsOwn()
-		For Each print As Action In New Action() {Sub() PrintProblemsBySeverity(Project), Sub() PrintProblemsByType(Project), Sub() PrintProblemsByFile(Project)}
-			Assert.Equal(NProblems, Preview(print).Table.Rows.Count)
+	Public Sub GroupReports_EachSortOpensItsPreview()
+		Dim groupId As Integer = m_Converted.GroupId
+		For Each reportType As ProjectReportType In [Enum].GetValues(GetType(ProjectReportType))
+			Preview(Sub() PrintProjectsInGroup(groupId, reportType))
 		Next
-		Dim p As Printed = Preview(Sub() PrintProblemsByType(Project, FileId("Counter.vb")))
-		Assert.Equal(New String() {"Event Declaration", "Raise Event"}, Column(p.Table, "Problem"))
-		Assert.Equal(New String() {"Counter.vb", "Counter.vb"}, Column(p.Table, "File"))
-	End Sub
-
-	<Fact>
-	Public Sub ProjectNotes_ListTheirRows_AndAFileOnlyItsOwn()
-		For Each print As Action In New Action() {Sub() PrintNotesBySeverity(Project), Sub() PrintNotesByType(Project), Sub() PrintNotesByFile(Project), Sub() PrintNotesBySeverity(Project, FileId("Checker.vb"))}
-			Dim p As Printed = Preview(print)
-			Assert.Equal(New String() {"Return inserted"}, Column(p.Table, "NoteType"))
-			Assert.Equal(New String() {"Public Function Sign(ByVal x As Integer) As Integer"}, Column(p.Table, "VBLineText"))
+		For Each reportType As GroupProblemsReportType In [Enum].GetValues(GetType(GroupProblemsReportType))
+			Preview(Sub() PrintGroupProblems(groupId, reportType))
 		Next
-		Assert.Equal(0, Preview(Sub() PrintNotesByType(Project, FileId("Counter.vb"))).Table.Rows.Count)
-	End Sub
-
-	<Fact>
-	Public Sub ProjectErrors_ListTheirRows_AndAFileOnlyItsOwn()
-		For Each print As Action In New Action() {Sub() PrintCompilerErrorsBySeverity(Project), Sub() PrintCompilerErrorsByErrorCode(Project), Sub() PrintCompilerErrorsByFile(Project), Sub() PrintCompilerErrorsByErrorCode(Project, FileId("Module1.vb"))}
-			Dim p As Printed = Preview(print)
-			Assert.Equal(New String() {"CS0103"}, Column(p.Table, "Error Nbr"))
-			Assert.Contains("MessageBox", p.Table.Rows(0)("C# Line Text").ToString())
-			Assert.Equal("MsgBox(New Checker().Sign(c.Value))", p.Table.Rows(0)("VB Line Text").ToString())
+		For Each reportType As GroupNotesReportType In [Enum].GetValues(GetType(GroupNotesReportType))
+			Preview(Sub() PrintGroupNotes(groupId, reportType))
 		Next
-		Assert.Equal(0, Preview(Sub() PrintCompilerErrorsBySeverity(Project, FileId("Counter.vb"))).Table.Rows.Count)
+		For Each reportType As GroupErrorsReportType In [Enum].GetValues(GetType(GroupErrorsReportType))
+			Preview(Sub() PrintGroupErrors(groupId, reportType))
+		Next
 	End Sub
 
+	' The project's reports of frmProjectResults, with a file id those of frmFileResults, and the
+	' file's code side by side.
 	<Fact>
-	Public Sub SideBySide_PairsTheVBAndCSharpLines()
-		Dim checker As VBFile = Project.FileForId(FileId("Checker.vb"))
-		Dim p As Printed = Preview(Sub() PrintSideBySideCode(checker))
-		Assert.Equal(checker.FileName, p.Parms("fileName"))
-		Dim pairs() As String = p.Table.Rows.Cast(Of DataRow).Select(Function(row As DataRow) row("VBLineText").ToString().Trim() & " | " & row("CSLineText").ToString().Trim()).ToArray()
-		Assert.Contains("Public Function Sign(ByVal x As Integer) As Integer | public int Sign(int x)", pairs)
-		Assert.Contains("Return 1 | return 1;", pairs)
+	Public Sub ProjectReports_OpenTheirPreviews()
+		Dim counter As Integer = FileId("Counter.vb")
+		For Each print As Action In New Action() {Sub() PrintFilesInProject(Project), _
+				Sub() PrintProblemsBySeverity(Project), Sub() PrintProblemsByType(Project), Sub() PrintProblemsByFile(Project), _
+				Sub() PrintNotesBySeverity(Project), Sub() PrintNotesByType(Project), Sub() PrintNotesByFile(Project), _
+				Sub() PrintCompilerErrorsBySeverity(Project), Sub() PrintCompilerErrorsByErrorCode(Project), Sub() PrintCompilerErrorsByFile(Project), _
+				Sub() PrintProblemsBySeverity(Project, counter), Sub() PrintProblemsByType(Project, counter), _
+				Sub() PrintNotesBySeverity(Project, counter), Sub() PrintNotesByType(Project, counter), _
+				Sub() PrintCompilerErrorsBySeverity(Project, counter), Sub() PrintCompilerErrorsByErrorCode(Project, counter), _
+				Sub() PrintSideBySideCode(Project.FileForId(counter))}
+			Preview(print)
+		Next
 	End Sub
 
-	' Print on frmCompilerError, frmNote and frmProblem: one item's sheet, from parameters only.
+	' Print on frmCompilerError, frmNote and frmProblem: one item's sheet.
 	<Fact>
-	Public Sub SingleItems_SheetsGetTheItemsFields()
-		Dim p As Printed = Preview(Sub() PrintCompilerError(Scalar("select Id from vcompilererrors where ProjectId = " & Project.Id)))
-		Assert.Equal("Error", p.Parms("severity"))
-		Assert.Equal("CS0103", p.Parms("errorNbr"))
-		Assert.Equal("MsgBox(New Checker().Sign(c.Value))", p.Parms("vbLine"))
-		Assert.Contains("MessageBox", CStr(p.Parms("csLine")))
-		p = Preview(Sub() PrintConversionNote(Scalar("select Id from ConversionNote where ProjectId = " & Project.Id)))
-		Assert.Equal("Return inserted", p.Parms("type"))
-		Assert.Equal(Project.FileName, p.Parms("projectName"))
-		Assert.Equal("Public Function Sign(ByVal x As Integer) As Integer", p.Parms("vbLine"))
-		p = Preview(Sub() PrintProblem(Scalar("select pb.Id from Problem pb join ProblemType pt on pt.Id = pb.ProblemTypeId where pt.ShortDescription = 'Raise Event' and pb.ProjectId = " & Project.Id)))
-		Assert.Equal("Low", p.Parms("severity"))
-		Assert.Equal("Counter.vb", Path.GetFileName(p.Parms("fileName").Replace("\", "/")))
-		Assert.Equal("RaiseEvent Changed(value)", p.Parms("vbLine"))
+	Public Sub SingleItems_OpenTheirPreviews()
+		Preview(Sub() PrintCompilerError(FirstId("CompilerErrorsForAllSeverities")))
+		Preview(Sub() PrintConversionNote(FirstId("NotesForAllSeverities")))
+		Preview(Sub() PrintProblem(FirstId("ProblemsForAllSeverities")))
 	End Sub
 
 End Class

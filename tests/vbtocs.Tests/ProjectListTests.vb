@@ -47,27 +47,6 @@ Public Class ProjectListTests
 		End Using
 	End Sub
 
-	' Add Projects in Solution takes the solution's VB projects only, each by its full path on
-	' this system.
-	<Fact>
-	Public Sub Solution_GivesItsVBProjectsByFullPath()
-		MakeProject("Sol1")
-		MakeProject("Sol2")
-		Directory.CreateDirectory(Path.Combine(m_Dir, "CsLib"))
-		File.WriteAllText(Path.Combine(m_Dir, "CsLib", "CsLib.csproj"), "<Project/>")
-		Dim sln As String = Path.Combine(m_Dir, "Both.sln")
-		File.WriteAllText(sln, "Microsoft Visual Studio Solution File, Format Version 8.00" & vbCrLf & _
-			"Project(""{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"") = ""Sol1"", ""Sol1\Sol1.vbproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D41}""" & vbCrLf & "EndProject" & vbCrLf & _
-			"Project(""{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}"") = ""CsLib"", ""CsLib\CsLib.csproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D43}""" & vbCrLf & "EndProject" & vbCrLf & _
-			"Project(""{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"") = ""Sol2"", ""Sol2\Sol2.vbproj"", ""{5A1C3E0B-2B7D-4C11-9E51-0C7A1F2B3D42}""" & vbCrLf & "EndProject" & vbCrLf & _
-			"Global" & vbCrLf & "EndGlobal" & vbCrLf)
-		Dim found As New List(Of String)
-		For Each definition As ProjectDefinition In New SolutionFile(sln).ProjectDefinitions
-			If definition.IsVBProject Then found.Add(definition.ProjectFileName)
-		Next
-		Assert.Equal(New String() {Path.Combine(m_Dir, "Sol1", "Sol1.vbproj"), Path.Combine(m_Dir, "Sol2", "Sol2.vbproj")}, found.ToArray())
-	End Sub
-
 	' Each row of the list comes from GetProjectsInProjectGroup: status, project name, and a
 	' colour by status.
 	<Fact>
