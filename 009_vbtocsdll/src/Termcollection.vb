@@ -205,8 +205,8 @@ Public NotInheritable Class TermCollection
 
         'Change term if necessary.
         If first.k = "" Then
-            'This will happen with something like <This.Me?.Type.Name>
-            Return retval
+            'A member of the preceding expression, e.g. G().ToString: only the later terms are written
+            GoTo LaterTerms
         End If
 
         'special case conversion of My namespace.
@@ -251,6 +251,7 @@ Public NotInheritable Class TermCollection
             pastTerms.Add(t1)
         Next
 
+LaterTerms:
         For a = 1 To ContentsCount - 1
             Dim t As Term = CType(Contents(a), Term)
 

@@ -79,4 +79,22 @@ Public Class ConversionTests
 		Assert.Equal(2, p.Compiler.PassNbr)
 	End Sub
 
+	' A member after a call, as in G().ToString(), is written after the call's text.
+	<Fact>
+	Public Sub MemberAfterACall_KeepsItsName()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Calc", _
+			"    Public Function G() As Double", _
+			"        Return 2.5", _
+			"    End Function", _
+			"    Public Function Show(ByVal r As Calc) As String", _
+			"        Dim c As String = G().ToString()", _
+			"        Return c & ""c"" & r.G().ToString()", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("string c = G().ToString();", cs)
+		Assert.Contains("return c + ""c"" + r.G().ToString();", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
 End Class
