@@ -268,9 +268,8 @@ End Function
     Dim t As Token = PrevLogicalToken
     'If prev token is "New" AndAlso next token is not a parenthesis then we need to add parentheses
     If Not t Is Nothing AndAlso t.IsNewToken Then
-      ' At the end of the line no parens are requested, since there is no next token.
       t = NextLogicalToken
-      If Not t Is Nothing AndAlso Not t.IsLeftParenToken Then
+      If t Is Nothing OrElse Not t.IsLeftParenToken Then
         Return True
       End If
     End If

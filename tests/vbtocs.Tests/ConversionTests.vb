@@ -97,4 +97,23 @@ Public Class ConversionTests
 		Assert.Contains("return c + ""c"" + r.G().ToString();", cs)
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
+
+	' New with no argument list ending a line, as With New T or Throw New T, gets "()".
+	<Fact>
+	Public Sub NewEndingALine_GetsParentheses()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Maker", _
+			"    Public Function Build(ByVal a As String) As String", _
+			"        If a = """" Then Throw New System.Exception", _
+			"        With New System.Text.StringBuilder", _
+			"            .Append(a)", _
+			"            Return .ToString()", _
+			"        End With", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("System.Text.StringBuilder with_1 = new System.Text.StringBuilder();", cs)
+		Assert.Contains("throw (new System.Exception());", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
 End Class
