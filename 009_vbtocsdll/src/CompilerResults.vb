@@ -1,4 +1,5 @@
 Imports System.CodeDom.Compiler
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Wraps compiler output as a list of project-aware errors, keeping only those whose ShouldIgnore
@@ -8,6 +9,33 @@ Public NotInheritable Class CompilerResults
     Inherits VBConverterObject
 
 #Region "Constructors"
+
+    ' The errors whose fixes read a text or a column that Mono's mcs gives otherwise than csc. A
+    ' row: error number; mcs's text (quoted as csc quotes) and csc's text for it; a pattern ending
+    ' at mcs's column whose first group starts at csc's column; "" where the two agree. mcs places
+    ' a member access at its last name ("a.b.C"), csc at its start; an error in a cast at the
+    ' operand, csc at the cast's "(" (CS0030) or, as its fix reads it, at the type (CS0221).
+    Private Const Dotted As String = "((\w+\.)+)$"
+    Private Const InCast As String = "\(([\w.\[\]*]+\)[\s(-]*(\w+\.)*)$"
+    Private Const AtCast As String = "(\([\w.\[\]*]+\)[\s(-]*(\w+\.)*)$"
+    Private Shared ReadOnly McsForms(,) As String = { _
+        {"CS0012", "Consider adding a reference to assembly '(.*)'$", "You must add a reference to assembly '$1'.", ""}, _
+        {"CS0019", "", "", Dotted}, _
+        {"CS0023", "^The '(.*)' operator cannot be applied to operand of type '(.*)'$", "Operator '$1' cannot be applied to operand of type '$2'", ""}, _
+        {"CS0029", "", "", Dotted}, _
+        {"CS0030", "", "", AtCast}, _
+        {"CS0117", "", "", Dotted}, _
+        {"CS0120", "^An object reference is required to access non-static member '(.*)'$", "An object reference is required for the non-static field, method, or property '$1'", ""}, _
+        {"CS0176", "", "", Dotted}, _
+        {"CS0221", "", "", InCast}, _
+        {"CS0234", "^The type or namespace name '(.*)' does not exist in the namespace '(.*)'\. Are you missing an assembly reference\?$", "The type or namespace name '$1' does not exist in the class or namespace '$2' (are you missing an assembly reference?)", ""}, _
+        {"CS0252", "^Possible unintended reference comparison\. Consider casting the left side expression to type '(.*)' to get value comparison$", "Possible unintended reference comparison; to get a value comparison, cast the left hand side to type '$1'", ""}, _
+        {"CS0253", "^Possible unintended reference comparison\. Consider casting the right side expression to type '(.*)' to get value comparison$", "Possible unintended reference comparison; to get a value comparison, cast the right hand side to type '$1'", ""}, _
+        {"CS0266", "", "", Dotted}, _
+        {"CS0572", "^'(.*)': cannot reference a type through an expression\. Consider using '(.*)' instead$", "'$1': cannot reference a type through an expression; try '$2' instead", ""}, _
+        {"CS0592", "", "", Dotted}, _
+        {"CS1503", "^Argument '#(\d+)' cannot convert '(.*)' expression to type '(.*)'$", "Argument '$1': cannot convert from '$2' to '$3'", Dotted}, _
+        {"CS1620", "^Argument '#(\d+)' is missing '(\w+)' modifier$", "Argument '$1' must be passed with the '$2' keyword", Dotted}}
 
     Public Sub New()
     End Sub
@@ -27,9 +55,19 @@ Public NotInheritable Class CompilerResults
         Dim ce As CompilerError
 
         For Each cerr As System.CodeDom.Compiler.CompilerError In UnderlyingResults.Errors
-            ' Mono's compiler quotes names as `x'; the fixes read csc's quoting, 'x'.
-            cerr.ErrorText = Replace(cerr.ErrorText, "`", "'")
+            ' Mono's compiler quotes names as `x' and starts a warning taken as an error with
+            ' "Warning as Error: "; the fixes read csc's quoting, 'x', and its bare text.
+            cerr.ErrorText = Replace(Replace(cerr.ErrorText, "`", "'"), "Warning as Error: ", "")
+            Dim row As Integer = -1
+            For i As Integer = 0 To McsForms.GetUpperBound(0)
+                If McsForms(i, 0) = cerr.ErrorNumber Then row = i
+            Next
+            If row >= 0 AndAlso McsForms(row, 1) <> "" Then cerr.ErrorText = Regex.Replace(cerr.ErrorText, McsForms(row, 1), McsForms(row, 2))
             ce = CompilerError.CreateCompilerErrorClass(cerr, project)
+            If row >= 0 AndAlso McsForms(row, 3) <> "" AndAlso cerr.Column > 1 Then
+                Dim m As Match = Regex.Match(Left(ce.LineText, cerr.Column - 1), McsForms(row, 3))
+                If m.Success Then cerr.Column = m.Groups(1).Index + 1
+            End If
             If Not ce.ShouldIgnore Then
                 Me.CompilerErrors.Add(ce)
             End If

@@ -79,4 +79,81 @@ Public Class ConversionTests
 		Assert.Equal(2, p.Compiler.PassNbr)
 	End Sub
 
+	' Mono's mcs reports CS1620 as "Argument `#1' is missing `ref' modifier" at ToInt32, then CS1503 in
+	' its own words; read in csc's words and at the argument's start, the fixes pass a temporary by ref.
+	<Fact>
+	Public Sub CompileAndFix_PassesAConvertedArgumentByRefThroughATemporary()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Counter", _
+			"    Public Sub Bump(ByRef n As Integer)", _
+			"        n = n + 1", _
+			"    End Sub", _
+			"    Public Function UseBump() As Long", _
+			"        Dim big As Long = 5", _
+			"        Bump(big)", _
+			"        Return big", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("object temp_object = System.Convert.ToInt32(big);", cs)
+		Assert.Contains("Bump(ref temp_int);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' CS0252 (a warning taken as an error) and CS0023, which mcs words otherwise than csc.
+	<Fact>
+	Public Sub CompileAndFix_ReadsMcsTextsInCscWords()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Words", _
+			"    Private m_Text As String = ""12""", _
+			"    Public Function Same(ByVal o As Object, ByVal s As String) As Boolean", _
+			"        If o Is s Then Return True", _
+			"        Return Not m_Text.Length", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("if ((string) o == s)", cs)
+		Assert.Contains("~ m_Text.Length", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' mcs places CS0266 and CS0176 at a member access's last name; csc at its start.
+	<Fact>
+	Public Sub CompileAndFix_FixesAMemberAccessFromItsStart()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Members", _
+			"    Private m_Long As Long = 3", _
+			"    Private m_Text As String = ""{0}""", _
+			"    Public Function Narrow() As Integer", _
+			"        Dim i As Integer = Me.m_Long", _
+			"        Return i", _
+			"    End Function", _
+			"    Public Function Shown() As String", _
+			"        Return m_Text.Format(m_Text, 1)", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("(int) this.m_Long;", cs)
+		Assert.Contains("return string.Format(m_Text, 1);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' mcs places CS0030 and CS0221 at the cast's operand; the fixes read them at the cast.
+	<Fact>
+	Public Sub CompileAndFix_FixesACastFromTheCast()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Casts", _
+			"    Public Function Chars(ByVal s As String) As Char()", _
+			"        Return CType(s, Char())", _
+			"    End Function", _
+			"    Public Function Low() As Short", _
+			"        Return CType(&HFFFFS, Short)", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("return (s.ToCharArray ());", cs)
+		Assert.Contains("return ( unchecked((short) (0xFFFF)));", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
