@@ -14,10 +14,12 @@ Public NotInheritable Class CompilerResults
     ' row: error number; mcs's text (quoted as csc quotes) and csc's text for it; a pattern ending
     ' at mcs's column whose first group starts at csc's column; "" where the two agree. mcs places
     ' a member access at its last name ("a.b.C"), csc at its start; an error in a cast at the
-    ' operand, csc at the cast's "(" (CS0030) or, as its fix reads it, at the type (CS0221).
+    ' operand, csc at the cast's "(" (CS0030) or, as its fix reads it, at the type (CS0221); an
+    ' attribute's at its name, where the fixes read the "[" before it.
     Private Const Dotted As String = "((\w+\.)+)$"
     Private Const InCast As String = "\(([\w.\[\]*]+\)[\s(-]*(\w+\.)*)$"
     Private Const AtCast As String = "(\([\w.\[\]*]+\)[\s(-]*(\w+\.)*)$"
+    Private Const AtBracket As String = "(\[[^\[]*)$"
     Private Shared ReadOnly McsForms(,) As String = { _
         {"CS0012", "Consider adding a reference to assembly '(.*)'$", "You must add a reference to assembly '$1'.", ""}, _
         {"CS0019", "", "", Dotted}, _
@@ -34,6 +36,8 @@ Public NotInheritable Class CompilerResults
         {"CS0266", "", "", Dotted}, _
         {"CS0572", "^'(.*)': cannot reference a type through an expression\. Consider using '(.*)' instead$", "'$1': cannot reference a type through an expression; try '$2' instead", ""}, _
         {"CS0592", "", "", Dotted}, _
+        {"CS0657", "", "", AtBracket}, _
+        {"CS0662", "", "", AtBracket}, _
         {"CS1503", "^Argument '#(\d+)' cannot convert '(.*)' expression to type '(.*)'$", "Argument '$1': cannot convert from '$2' to '$3'", Dotted}, _
         {"CS1620", "^Argument '#(\d+)' is missing '(\w+)' modifier$", "Argument '$1' must be passed with the '$2' keyword", Dotted}}
 

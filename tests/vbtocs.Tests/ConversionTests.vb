@@ -156,4 +156,18 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' mcs places CS0662 at the attribute's name; the fix reads the "[" before it.
+	<Fact>
+	Public Sub CompileAndFix_FixesAnAttributeFromItsBracket()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System.Runtime.InteropServices", _
+			"Public Class Filler", _
+			"    Public Sub Fill(<Out()> ByRef a As Integer)", _
+			"        a = 1", _
+			"    End Sub", _
+			"End Class")
+		Assert.Contains("Fill([ In, Out() ]ref int a)", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
