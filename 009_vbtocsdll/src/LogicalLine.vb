@@ -1218,21 +1218,21 @@ Public MustInherit Class LogicalLine
             Dim openAggregateCount As Integer = 0
             While openAggregateCount >= 0
                 If line Is Nothing Then Return
-                'internally referenced labels can not cause a dead code region
-                If line.IsConditionalLine OrElse line.IsLabelLine Then
+                If line.IsConditionalLine Then
                     line = line.NextSigificantLine
                     Continue While
                 End If
 
-                'Can not use a catch statement or the else portion of any kind of statement having an else portion
+                'Can not use a catch statement, the next case, or the else portion of any kind of statement having an else portion
                 If openAggregateCount = 0 Then
                     'catch is the statement closed by an EndConditionalLine when openAggregateCount = 0, 
                     ' so we should handle that case here.
                     If line.IsCatchLine Then
                         Exit While
                     ElseIf line.IsLabelLine Then
+                        'internally referenced labels can not cause a dead code region
                         Return
-                    ElseIf line.IsElseLineAbstract Then
+                    ElseIf line.IsElseLineAbstract OrElse line.IsCaseLine Then
                         Return
                     ElseIf line.IsFinallyLine Then
                         Return

@@ -79,4 +79,57 @@ Public Class ConversionTests
 		Assert.Equal(2, p.Compiler.PassNbr)
 	End Sub
 
+	' A Return ends its Case branch only: the next Case (plain, Is, To or Else) is live.
+	<Fact>
+	Public Sub SelectCase_BranchesAfterAReturnStayLive()
+		Dim cs As String = Convert( _
+			"Public Class A", _
+			"    Public Function F(ByVal n As Integer) As String", _
+			"        Select Case n", _
+			"            Case 1", _
+			"                Return ""one""", _
+			"            Case 2, 3", _
+			"                Return ""few""", _
+			"            Case Else", _
+			"                Return ""many""", _
+			"        End Select", _
+			"    End Function", _
+			"    Public Function G(ByVal n As Integer) As String", _
+			"        Select Case n", _
+			"            Case Is < 0", _
+			"                Return ""neg""", _
+			"            Case 0 To 20", _
+			"                Return ""small""", _
+			"            Case Else", _
+			"                Return ""big""", _
+			"        End Select", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.DoesNotContain("//", cs)
+		Assert.Contains("case 3:", cs)
+		Assert.Contains("return ""many"";", cs)
+		Assert.Contains("if (n >= 0 & n <= 20)", cs)
+		Assert.Contains("return ""big"";", cs)
+	End Sub
+
+	' A label ends the dead region after a Return: its lines stay live and the braces balance.
+	<Fact>
+	Public Sub LabelAfterAReturn_StaysLive()
+		Dim cs As String = Convert( _
+			"Public Class Account", _
+			"    Private m_Balance As Decimal", _
+			"    Public Function Deposit(ByVal amount As Decimal) As Decimal", _
+			"        On Error GoTo Failed", _
+			"        m_Balance = m_Balance + amount", _
+			"        Return m_Balance", _
+			"    Failed:", _
+			"        MsgBox(""Deposit failed: "" & Err.Description)", _
+			"        Return m_Balance", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.DoesNotContain("//", cs)
+		Assert.DoesNotContain("@", cs)
+		Assert.Contains("Failed:", cs)
+	End Sub
+
 End Class
