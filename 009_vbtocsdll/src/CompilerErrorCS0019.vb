@@ -28,8 +28,13 @@ Public NotInheritable Class CompilerErrorCS0019
         CurrentLine = LineText()
         ' Column is 1-based, so Mid takes the text from the error character on and Left takes
         ' everything before it.
-        TextAfterErrorChar = Trim(Mid(CurrentLine, Column))
-        LineBeforeErrorChar = Left(CurrentLine, Column - 1)
+        ' mcs points at the last name of a dotted operand such as a.b(x), csc at its start.
+        Dim col As Integer = Column
+        Do While col > 1 AndAlso Mid(CurrentLine, col - 1, 1) Like "[.A-Za-z0-9_]"
+            col -= 1
+        Loop
+        TextAfterErrorChar = Trim(Mid(CurrentLine, col))
+        LineBeforeErrorChar = Left(CurrentLine, col - 1)
 
 
         'This applies to both the int/bool and bool/int error

@@ -16,7 +16,8 @@ Public NotInheritable Class CompilerErrorCS0151
                 Return MyBase.FixLine()
             ElseIf Me.TargetLine.LogicalLine.IsSelectLine Then
                 ' A switch expression is wrapped in Convert.ToString, and no conversion note is
-                ' added.
+                ' added. mcs points at the switch keyword, csc at the expression: both start after "(".
+                pre = Left(LineText, InStr(LineText, "(")) : post = Mid(LineText, pre.Length + 1)
                 pre += "System.Convert.ToString(" + Left(post, ExpressionLength(post)) + ")" + Right(post, post.Length - ExpressionLength(post))
                 Fixed = True
                 Return pre

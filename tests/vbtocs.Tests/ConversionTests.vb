@@ -112,6 +112,29 @@ Public Class ConversionTests
 		Assert.Contains("return ""big"";", cs)
 	End Sub
 
+	' C# cannot switch on a Double: the fixes wrap the switch expression, then the left operand of
+	' the case moved into an if, though mcs points at the switch keyword and at ToString.
+	<Fact>
+	Public Sub SelectOnADouble_SwitchesOnItsString()
+		Dim cs As String = Convert( _
+			"Public Class C", _
+			"    Private m_C As Double", _
+			"    Public Sub SetC(ByVal c As Double)", _
+			"        m_C = c", _
+			"    End Sub", _
+			"    Public Function H() As String", _
+			"        Select Case m_C", _
+			"            Case 1", _
+			"                Return ""one""", _
+			"            Case Else", _
+			"                Return ""other""", _
+			"        End Select", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.Contains("switch (System.Convert.ToString(m_C))", cs)
+		Assert.Contains("if (System.Convert.ToInt32(System.Convert.ToString(m_C)) == 1)", cs)
+	End Sub
+
 	' A label ends the dead region after a Return: its lines stay live and the braces balance.
 	<Fact>
 	Public Sub LabelAfterAReturn_StaysLive()
