@@ -208,4 +208,80 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A Return ends its Case branch only: the next Case (plain, Is, To or Else) is live.
+	<Fact>
+	Public Sub SelectCase_BranchesAfterAReturnStayLive()
+		Dim cs As String = Convert( _
+			"Public Class A", _
+			"    Public Function F(ByVal n As Integer) As String", _
+			"        Select Case n", _
+			"            Case 1", _
+			"                Return ""one""", _
+			"            Case 2, 3", _
+			"                Return ""few""", _
+			"            Case Else", _
+			"                Return ""many""", _
+			"        End Select", _
+			"    End Function", _
+			"    Public Function G(ByVal n As Integer) As String", _
+			"        Select Case n", _
+			"            Case Is < 0", _
+			"                Return ""neg""", _
+			"            Case 0 To 20", _
+			"                Return ""small""", _
+			"            Case Else", _
+			"                Return ""big""", _
+			"        End Select", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.DoesNotContain("//", cs)
+		Assert.Contains("case 3:", cs)
+		Assert.Contains("return ""many"";", cs)
+		Assert.Contains("if (n >= 0 & n <= 20)", cs)
+		Assert.Contains("return ""big"";", cs)
+	End Sub
+
+	' C# cannot switch on a Double: the fixes wrap the switch expression, then the left operand of
+	' the case moved into an if, though mcs points at the switch keyword and at ToString.
+	<Fact>
+	Public Sub SelectOnADouble_SwitchesOnItsString()
+		Dim cs As String = Convert( _
+			"Public Class C", _
+			"    Private m_C As Double", _
+			"    Public Sub SetC(ByVal c As Double)", _
+			"        m_C = c", _
+			"    End Sub", _
+			"    Public Function H() As String", _
+			"        Select Case m_C", _
+			"            Case 1", _
+			"                Return ""one""", _
+			"            Case Else", _
+			"                Return ""other""", _
+			"        End Select", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.Contains("switch (System.Convert.ToString(m_C))", cs)
+		Assert.Contains("if (System.Convert.ToInt32(System.Convert.ToString(m_C)) == 1)", cs)
+	End Sub
+
+	' A label ends the dead region after a Return: its lines stay live and the braces balance.
+	<Fact>
+	Public Sub LabelAfterAReturn_StaysLive()
+		Dim cs As String = Convert( _
+			"Public Class Account", _
+			"    Private m_Balance As Decimal", _
+			"    Public Function Deposit(ByVal amount As Decimal) As Decimal", _
+			"        On Error GoTo Failed", _
+			"        m_Balance = m_Balance + amount", _
+			"        Return m_Balance", _
+			"    Failed:", _
+			"        MsgBox(""Deposit failed: "" & Err.Description)", _
+			"        Return m_Balance", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.DoesNotContain("//", cs)
+		Assert.DoesNotContain("@", cs)
+		Assert.Contains("Failed:", cs)
+	End Sub
+
 End Class
