@@ -342,7 +342,7 @@ Partial Public Class frmMultipleProjects
             MouseBusy()
 
             Dim item As ListViewItem
-            For Each item In Me.lvProjects.Items
+            For Each item In New ArrayList(Me.lvProjects.Items)
 
                 sbpPathName.Text = "Removing Project " & item.SubItems(1).Text
 

@@ -114,4 +114,26 @@ Public Class ProjectListTests
 		Assert.Equal(CInt(ModProjectStatus.ProjectStatus.Cant_Convert), CInt(ModDatabase.GetProject(broken)("ProjectStatusId")))
 		Assert.Equal(CInt(ModProjectStatus.ProjectStatus.Trial_Limit_Exceeded), CInt(ModDatabase.GetProject(small)("ProjectStatusId")))
 	End Sub
+
+	' Clear Project List, answered Yes, removes every row of the list and every link in the database.
+	<Fact>
+	Public Sub ClearList_RemovesEveryProject()
+		Dim group As Integer = ModDatabase.InsertProjectGroup("Five")
+		For i As Integer = 1 To 5
+			ModDatabase.InsertProjectGroupProject(group, MakeProject("P" & i, False))
+		Next
+		Using frm As New vbtocs.frmMultipleProjects(group), timer As New Timer
+			timer.Interval = 100
+			AddHandler timer.Tick, Sub()
+				For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+					If f.Modal Then f.DialogResult = DialogResult.Yes
+				Next
+			End Sub
+			timer.Start()
+			Assert.Equal(5, CType(Member(frm, "lvProjects"), ListView).Items.Count)
+			frm.GetType().GetMethod("ClearList", Flags).Invoke(frm, Nothing)
+			Assert.Equal(0, CType(Member(frm, "lvProjects"), ListView).Items.Count)
+		End Using
+		Assert.Equal(0, ModDatabase.GetProjectsInProjectGroup(group).Count)
+	End Sub
 End Class
