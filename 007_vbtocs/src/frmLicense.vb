@@ -27,14 +27,13 @@ Public NotInheritable Class frmLicense
     End Sub
 
     ''' <summary>
-    ''' Activated fires on every return of focus, so the file is reloaded each time, and the
-    ''' relative path depends on the current directory.
+    ''' Activated fires on every return of focus, so the file is reloaded each time.
     ''' </summary>
     Private Sub frmLicense_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' This form is shown before the main form and it is supposed to be modal.
         ' However, if the main form has AlwaysOnTop set to true, then the main form will be on top of this form.
         ' So, instead just load the license file in the form's activated event.
-        Me.RichTextBox1.LoadFile("eula.rtf")
+        Me.RichTextBox1.LoadFile(ModCSharp.ApplicationStartupPath() & "eula.rtf")
         ' Lets the loaded text paint before the handler returns.
         System.Windows.Forms.Application.DoEvents()
     End Sub

@@ -1,6 +1,7 @@
 ' The conversion options form, the registration form and the trial nag screen. Mono keeps the settings
 ' in $HOME/.mono/registry: a test changes only an option the program itself writes and puts the old
 ' value back; the licence, registration and trial settings are only read.
+Imports System.IO
 Imports System.Reflection
 Imports vbtocsdll
 
@@ -95,4 +96,23 @@ Public Class OptionsLicenceTests
 			frm.Dispose()
 		End Try
 	End Sub
+
+	' The licence text is read beside the program, whatever the current folder (a file dialog moves it).
+	<Fact>
+	Public Sub License_ShowsItsTextFromAnyCurrentFolder()
+		Dim oldDir As String = Directory.GetCurrentDirectory()
+		Dim eula As String = CopyLicenceBesideTestHost()
+		Directory.SetCurrentDirectory(Path.GetTempPath())
+		Try
+			Using frm As New vbtocs.frmLicense
+				ShowAndActivate(frm, "frmLicense_Activated")
+				Assert.Contains("End User Licence Agreement", Find(frm, "RichTextBox1").Text)
+				frm.Close()
+			End Using
+		Finally
+			Directory.SetCurrentDirectory(oldDir)
+			If eula IsNot Nothing Then File.Delete(eula)
+		End Try
+	End Sub
+
 End Class

@@ -46,6 +46,8 @@ Public Class StartTests
 				Next
 			End Sub
 		Directory.SetCurrentDirectory(dir)
+		' The licence form, shown to a user who has not agreed yet, reads its text beside the program.
+		Dim eula As String = CopyLicenceBesideTestHost()
 		Try
 			timer.Start()
 			vbtocs.frmMain2.Main()
@@ -53,6 +55,7 @@ Public Class StartTests
 			timer.Dispose()
 			Directory.SetCurrentDirectory(oldDir)
 			Directory.Delete(dir, True)
+			If eula IsNot Nothing Then File.Delete(eula)
 		End Try
 
 		Assert.True(ModMain.IsTrialVersion)

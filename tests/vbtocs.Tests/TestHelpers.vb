@@ -39,4 +39,14 @@ Public Module TestHelpers
 		File.WriteAllText(fileName, text)
 		Return fileName
 	End Function
+
+	' The program reads eula.rtf from ApplicationStartupPath(), in the test host the SDK's test host
+	' folder: puts the test output's copy there if none is there. Returns its path there, or Nothing
+	' when one was there already; the caller deletes the copy.
+	Public Function CopyLicenceBesideTestHost() As String
+		Dim target As String = Path.Combine(Application.StartupPath, "eula.rtf")
+		If File.Exists(target) Then Return Nothing
+		File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "eula.rtf"), target)
+		Return target
+	End Function
 End Module
