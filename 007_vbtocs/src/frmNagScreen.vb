@@ -112,7 +112,7 @@ Public NotInheritable Class frmNagScreen
             ' An expired trial quits the whole application unless it has been registered in the
             ' meantime.
             If ApplicationSettings.Registered = False Then
-                Application.Exit()
+                EndProgram()
             End If
         End If
     End Sub

@@ -1,6 +1,8 @@
 ' The conversion options form, the registration form and the trial nag screen. Mono keeps the settings
 ' in $HOME/.mono/registry: a test changes only an option the program itself writes and puts the old
-' value back; the licence, registration and trial settings are only read.
+' value back; the licence, registration and trial settings are only read (an expired trial is tried
+' in a process of the program's own, with a HOME of its own).
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports vbtocsdll
@@ -115,4 +117,41 @@ Public Class OptionsLicenceTests
 		End Try
 	End Sub
 
+	' Closing an expired trial's nag screen (Alt+F4, through the window manager) ends the program at
+	' once. The program runs in a process of its own, with a HOME of its own whose trial was installed
+	' 20 days ago; xdotool agrees to the licence and closes the nag screen.
+	<Fact>
+	Public Sub NagScreen_ClosingAnExpiredTrialEndsTheProgram()
+		Dim home As String = TempFolder("vbtocs-expired-")
+		Dim settings As String = Path.Combine(home, ".mono/registry/CurrentUser/software/vb and vba program settings/vbtocs/settings")
+		Directory.CreateDirectory(settings)
+		File.WriteAllText(Path.Combine(settings, "values.xml"), "<values><value name=""" & CInt(SettingsField.InstallationDate) & """ type=""string"">" & Now.AddDays(-20) & "</value></values>")
+		DatabaseFixture.MakeDatabase(Path.Combine(home, "vbtocs2.mdb"))
+		Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vbtocs.exe") & """")
+		psi.UseShellExecute = False
+		psi.WorkingDirectory = home
+		psi.EnvironmentVariables("HOME") = home
+		Using p As Process = Process.Start(psi)
+			Try
+				' Tried again each second: a click or key can come before the window takes it.
+				For i As Integer = 1 To 20
+					Xdotool("search --onlyvisible --name ""^I Have Read"" mousemove --window %1 5 5 click 1")
+					Xdotool("search --onlyvisible --name ""^Trial Version$"" windowactivate --sync key alt+F4")
+					If p.WaitForExit(1000) Then Exit For
+				Next
+				Assert.True(p.HasExited, "the program still runs")
+				Assert.Equal(0, p.ExitCode)
+			Finally
+				If Not p.HasExited Then p.Kill()
+				Directory.Delete(home, True)
+			End Try
+		End Using
+	End Sub
+
+	' Runs xdotool, for at most 20 s (a window searched for may never come).
+	Private Shared Sub Xdotool(ByVal args As String)
+		Using x As Process = Process.Start("xdotool", args)
+			If Not x.WaitForExit(20000) Then x.Kill()
+		End Using
+	End Sub
 End Class
