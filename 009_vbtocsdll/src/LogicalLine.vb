@@ -1218,7 +1218,8 @@ Public MustInherit Class LogicalLine
             Dim openAggregateCount As Integer = 0
             While openAggregateCount >= 0
                 If line Is Nothing Then Return
-                If line.IsConditionalLine Then
+                'internally referenced labels can not cause a dead code region; one at this line's level ends it
+                If line.IsConditionalLine OrElse (line.IsLabelLine AndAlso openAggregateCount > 0) Then
                     line = line.NextSigificantLine
                     Continue While
                 End If
@@ -1230,7 +1231,6 @@ Public MustInherit Class LogicalLine
                     If line.IsCatchLine Then
                         Exit While
                     ElseIf line.IsLabelLine Then
-                        'internally referenced labels can not cause a dead code region
                         Return
                     ElseIf line.IsElseLineAbstract OrElse line.IsCaseLine Then
                         Return
