@@ -32,7 +32,7 @@ Public Class ReportListView
 	Public Function ItemTagged(ByVal tag As String) As ListViewItem
 		For Each lvi As ListViewItem In Items
 			' Tags are matched trimmed and case-insensitively, and the first match wins.
-			If Trim(CStr(lvi.Tag).ToUpper()) = Trim(tag.ToUpper()) Then
+			If Trim(UCase(CStr(lvi.Tag))) = Trim(UCase(tag)) Then
 				Return lvi
 			End If
 		Next
