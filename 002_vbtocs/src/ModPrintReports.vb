@@ -448,7 +448,7 @@ Module ModPrintReports
             ' Leading lines are paired one to one while the VB line is an Imports and the C# line
             ' a using, or both are blank; the first other line ends the loop. After three such
             ' lines, vb_done and cs_idx are both 3.
-            For vb_idx = 0 To vb_file_lines.Length - 1
+            For vb_idx = 0 To Math.Min(vb_file_lines.Length, cs_file_lines.Length) - 1
                 Dim vb_line As String = vb_file_lines(vb_idx)
                 Dim cs_line As String = cs_file_lines(vb_idx)
                 If (vb_line.Trim.ToUpper Like "IMPORTS *" AndAlso cs_line.Trim.ToUpper Like "USING *") OrElse (vb_line.Trim = "" AndAlso cs_line.Trim = "") Then

@@ -159,4 +159,17 @@ Public Class PrintReportsTests
 		Preview(Sub() PrintProblem(FirstId("ProblemsForAllSeverities")))
 	End Sub
 
+	' The side by side report of a file whose C# file is gone still opens, with the VB side only.
+	<Fact>
+	Public Sub SideBySide_OpensWhenTheCSharpFileIsGone()
+		Dim checker As VBFile = Project.FileForId(FileId("Checker.vb"))
+		Dim csFile As String = checker.Project.TargetDirectory & checker.TargetFileName
+		File.Move(csFile, csFile & ".gone")
+		Try
+			Preview(Sub() PrintSideBySideCode(checker))
+		Finally
+			File.Move(csFile & ".gone", csFile)
+		End Try
+	End Sub
+
 End Class
