@@ -4,13 +4,14 @@ Public Class frmAlreadyConverted
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Shared, so the choice outlives each dialog and New never resets it; closing by the title bar
-    ''' button keeps the previous choice.
+    ''' Shared, so the choice outlives each dialog; New resets it, so closing by the title bar
+    ''' button means Don't Convert.
     ''' </summary>
     Public Shared Action As ActionList = ActionList.DontConvert
 
     Public Sub New()
         MyBase.New()
+        Action = ActionList.DontConvert
 
         '
         'Required by the Windows Form Designer

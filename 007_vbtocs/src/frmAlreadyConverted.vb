@@ -1,13 +1,14 @@
 Public Class frmAlreadyConverted
 
     ''' <summary>
-    ''' Shared and never reset here, so closing without a button keeps the last choice; DontConvert
-    ''' holds only until a button is first pressed.
+    ''' Shared, so the choice outlives each dialog; New resets it, so closing without a button
+    ''' means Don't Convert.
     ''' </summary>
     Public Shared Action As ActionList = ActionList.DontConvert
 
     Public Sub New()
         MyBase.New()
+        Action = ActionList.DontConvert
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()

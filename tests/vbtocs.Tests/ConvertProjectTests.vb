@@ -86,4 +86,38 @@ Public Class ConvertProjectTests
 			End Using
 		End Using
 	End Sub
+
+	' Convert Project on a project converted before asks first; closing that warning by its title bar
+	' converts nothing, though Convert Again was the last choice.
+	<Fact>
+	Public Sub AlreadyConverted_ClosingTheWarningConvertsNothing()
+		Dim oldPrompt As Boolean = ApplicationSettings.PromptIfAlreadyConverted
+		ApplicationSettings.PromptIfAlreadyConverted = True
+		vbtocs.frmAlreadyConverted.Action = vbtocs.ActionList.ConvertAgain
+		Dim warned As Boolean = False
+		Dim before() As Form = Application.OpenForms.Cast(Of Form).ToArray()
+		Try
+			Using timer As New Timer
+				timer.Interval = 100
+				AddHandler timer.Tick, Sub()
+					For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+						If TypeOf frm Is vbtocs.frmAlreadyConverted AndAlso frm.Visible Then
+							warned = True
+							frm.Close()
+						End If
+					Next
+				End Sub
+				timer.Start()
+				vbtocs.modVbtocs.ConvertProject(m_Converted.Project.FileName)
+			End Using
+			Dim opened() As Form = Application.OpenForms.Cast(Of Form).Except(before).ToArray()
+			For Each frm As Form In opened
+				frm.Dispose()
+			Next
+			Assert.True(warned, "no already-converted warning")
+			Assert.Empty(opened.OfType(Of vbtocs.frmCheckingStatus)())
+		Finally
+			ApplicationSettings.PromptIfAlreadyConverted = oldPrompt
+		End Try
+	End Sub
 End Class
