@@ -68,8 +68,11 @@ Public Class frmCheckingStatus
         Try
             ' Cancellation is noticed only when the next project event arrives.
             If m_IsCancelled Then
-                Me.Cursor = Cursors.Arrow
-                Me.Close()
+                If Not Me.IsDisposed Then
+                    Me.Cursor = Cursors.Arrow
+                    Me.Close()
+                End If
+                Exit Sub
             End If
 
             Select Case eventtype
@@ -207,7 +210,7 @@ Public Class frmCheckingStatus
                     Me.pbStatus.Refresh()
             End Select
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
