@@ -26,7 +26,7 @@ Partial Public Class frmCompilerError
     End Sub
 
     Private Function Project() As VBProjectFile
-        Return New VBProjectFile(m_Id)
+        Return New VBProjectFile(m_ProjectId)
     End Function
 
     ''' <summary>
