@@ -119,7 +119,7 @@ Public Class frmConverting
 
         ' Only the Minutes component (0-59) of the estimate is shown; whole hours are not
         ' included.
-        If estimatedRemainingTimeSpan.Minutes > 1 Then
+        If estimatedRemainingTimeSpan.Minutes >= 1 Then
             Me.lblEstimatedTimeLeft.Text = CStr(estimatedRemainingTimeSpan.Minutes) & " minutes"
         Else
             Me.lblEstimatedTimeLeft.Text = "Less than 1 minute"
