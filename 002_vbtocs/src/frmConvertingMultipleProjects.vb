@@ -28,6 +28,15 @@ Public Class frmConvertingMultipleProjects
 
     Public Sub New(ByVal projectGroupId As Integer)
         Me.New()
+
+        modVbtocs.SetLanguageName(lblYourProjectsBeingConverted)
+        modVbtocs.SetLanguageName(lblTotalTargetLines)
+        modVbtocs.SetLanguageName(lblTargetLinesInError)
+        modVbtocs.SetLanguageName(lblCongratulations)
+        modVbtocs.SetLanguageName(lblConvertingMultiple)
+        modVbtocs.SetLanguageName(lblCongratulations2)
+        modVbtocs.SetLanguageName(lblManuallyFixCompilerErrors)
+
         m_ProjectIds = ModDatabase.GetProjectIdsInProjectGroup(projectGroupId)
         Initialize()
     End Sub
@@ -315,7 +324,7 @@ Public Class frmConvertingMultipleProjects
         Dim ticks As Double = pctLeft * elapsedTimeSpan.Ticks / pctDone
         estimatedAdditionalTime = New System.TimeSpan(CLng(ticks))
         ' Only the Minutes component is compared and shown, so hours are not included.
-        If estimatedAdditionalTime.Minutes > 1 Then
+        If estimatedAdditionalTime.Minutes >= 1 Then
             lblEstimatedTimeLeft.Text = estimatedAdditionalTime.Minutes & " minutes"
         Else
             lblEstimatedTimeLeft.Text = "Less than 1 minute"
