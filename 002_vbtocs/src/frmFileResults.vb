@@ -406,18 +406,18 @@ Public Class frmFileResults
             Case "List View"
                 ListView()
             Case "Printable Report..."
-                ' BigTitle stays Nothing until a category view has been shown. In that case the
-                ' side by side report is printed.
-                If UcResultsBrowser1.BigTitle Is Nothing Then
+                ' BigTitle stays Nothing until a category view has been shown. In that case, or
+                ' while the side by side view is shown, the side by side report is printed.
+                If m_View = InitialView.SideBySide OrElse UcResultsBrowser1.BigTitle Is Nothing Then
                     PrintSideBySideCode()
                 Else
                     ' Each case must equal a title set by one of the Show methods. Any other title
                     ' stops in the debugger when one is attached, and otherwise nothing is
                     ' printed.
                     Select Case UcResultsBrowser1.BigTitle
-                        Case "Notes by Severity"
+                        Case "Conversion Notes by Severity"
                             PrintNotesBySeverity()
-                        Case "Notes by Type"
+                        Case "Conversion Notes by Type"
                             PrintNotesByType()
                         Case "Potential Problems by Severity"
                             PrintProblemsBySeverity()
