@@ -139,8 +139,9 @@ Public Class frmHelp
 		Try
 			MouseBusy ()
 			AxWebBrowser1.ExecWB(SHDocVw.OLECMDID.OLECMDID_PRINT, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT, 0, 0)
-			MouseNormal ()
 		Catch
+		Finally
+			MouseNormal ()
 		End Try
 	End Sub
 
@@ -148,8 +149,9 @@ Public Class frmHelp
 		Try
 			MouseBusy ()
 			AxWebBrowser1.ExecWB(SHDocVw.OLECMDID.OLECMDID_PRINTPREVIEW, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT, 0, 0)
-			MouseNormal ()
 		Catch
+		Finally
+			MouseNormal ()
 		End Try
 	End Sub
 
