@@ -179,7 +179,8 @@ Partial Public Class frmMultipleProjects
             CountProjects()
 
         Catch ex As Exception
-
+            HandleException(ex)
+            LoadProjectGroup(Me.ProjectGroupId)
         End Try
 
     End Sub
@@ -240,7 +241,9 @@ Partial Public Class frmMultipleProjects
             MouseNormal()
 
         Catch ex As Exception
-
+            HandleException(ex)
+            LoadProjectGroup(Me.ProjectGroupId)
+            MouseNormal()
         End Try
 
     End Sub
@@ -503,13 +506,13 @@ Partial Public Class frmMultipleProjects
 
 
             Dim item As ListViewItem = Me.lvProjects.SelectedItem
-            If item Is Nothing = True Then Return
+            If item Is Nothing = True Then MouseNormal() : Return
             Dim projectGroupProjectId As Integer = CType(item.Tag, Integer)
 
             Dim projectGroupProject As ProjectTable = New ProjectTable(projectGroupProjectId)
 
             Dim projectFileName As String = projectGroupProject.Name.Trim
-            If projectFileName = "" Then Return
+            If projectFileName = "" Then MouseNormal() : Return
 
             ' Converted projects open on the Files view, the others on the Problems view.
             If projectGroupProject.ProjectStatus.IsConverted = True Then
@@ -610,6 +613,7 @@ Partial Public Class frmMultipleProjects
             ' GetProjectGroupNamed returns a group id that is used here as a Boolean, so any
             ' nonzero id counts as True and 0 means no list has that name.
             If GetProjectGroupNamed(listName) Then
+                If GetProjectGroupNamed(listName) = Me.ProjectGroupId Then Return
                 If MsgBox("Project List Name " & listName & " Already Exists.  Do you want to Overwrite it?", MsgBoxStyle.YesNo, "Name Exists") = MsgBoxResult.No Then
                     Return
                 End If
@@ -637,7 +641,7 @@ Partial Public Class frmMultipleProjects
             Dim listName As String = InputBox("Enter New Project List Name: ", "Enter New Name")
             If listName.Trim = "" Then Return
 
-            If GetProjectGroupNamed(listName) Then
+            If GetProjectGroupNamed(listName) AndAlso GetProjectGroupNamed(listName) <> Me.ProjectGroupId Then
                 If MsgBox("Project List Name " & listName & " Already Exists.  Do you want to Overwrite it?", MsgBoxStyle.YesNo, "Name Exists") = MsgBoxResult.No Then
                     Return
                 End If
@@ -705,7 +709,8 @@ Partial Public Class frmMultipleProjects
             MouseNormal()
 
         Catch ex As Exception
-
+            HandleException(ex)
+            MouseNormal()
         End Try
 
     End Sub
@@ -769,7 +774,8 @@ Partial Public Class frmMultipleProjects
             MouseNormal()
 
         Catch ex As Exception
-
+            HandleException(ex)
+            MouseNormal()
         End Try
 
     End Sub

@@ -115,4 +115,39 @@ Public Class ProjectListTests
 		End Using
 		Assert.Equal(0, ModDatabase.GetProjectsInProjectGroup(group).Count)
 	End Sub
+
+	' Save As or Rename to the list's own name keeps the list and its projects (they were deleted),
+	' and Rename to its own name in other letter case renames it.
+	<Fact>
+	Public Sub SaveAsOrRenameToItsOwnName_KeepsTheList()
+		Dim group As Integer = ModDatabase.InsertProjectGroup("Mine")
+		ModDatabase.InsertProjectGroupProject(group, MakeProject("Alpha"))
+		ModDatabase.InsertProjectGroupProject(group, MakeProject("Beta"))
+		Dim answer As String = ""
+		Using frm As New vbtocs.frmMultipleProjects(group), timer As New Timer
+			timer.Interval = 100
+			AddHandler timer.Tick, Sub()
+				For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+					If f.Modal Then
+						For Each box As TextBox In f.Controls.OfType(Of TextBox)()
+							box.Text = answer
+						Next
+						f.DialogResult = If(f.Controls.OfType(Of TextBox)().Any(), DialogResult.OK, DialogResult.Yes)
+					End If
+				Next
+			End Sub
+			timer.Start()
+			For Each action As String In New String() {"SaveProjectListAs", "RenameProjectList"}
+				answer = "Mine"
+				frm.GetType().GetMethod(action, Flags).Invoke(frm, Nothing)
+				Assert.Equal(group, ModDatabase.GetProjectGroupNamed("Mine"))
+				Assert.Equal(2, ModDatabase.GetProjectsInProjectGroup(group).Count)
+			Next
+			answer = "MINE"
+			frm.GetType().GetMethod("RenameProjectList", Flags).Invoke(frm, Nothing)
+			Assert.Equal("Project List - MINE", frm.Text)
+		End Using
+		Assert.Equal(group, ModDatabase.GetProjectGroupNamed("MINE"))
+		Assert.Equal(2, ModDatabase.GetProjectsInProjectGroup(group).Count)
+	End Sub
 End Class
