@@ -119,6 +119,9 @@ Public Class frmOpenOrCreateProjectGroup
         Else
             s = Me.txtName.Text.Trim
         End If
+        If String.IsNullOrEmpty(s) Then
+            Return
+        End If
         ProjectGroupId = ModDatabase.GetOrInsertProjectGroupNamed(s)
 
         ' Hiding keeps the form so the caller can read ProjectGroupId.

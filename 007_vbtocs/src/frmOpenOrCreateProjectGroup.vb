@@ -120,6 +120,7 @@ Public Class frmOpenOrCreateProjectGroup
         Else
             name = Me.txtName.Text.Trim()
         End If
+        If name = "" Then Return
         Me.ProjectGroupId = vbtocsdll.ModDatabase.GetOrInsertProjectGroupNamed(name)
         ' Hiding instead of closing keeps the form for the caller, which can then read
         ' ProjectGroupId. Mono gives back the windows ShowDialog disabled only when a DialogResult ends it.
