@@ -78,6 +78,7 @@ Module modVbtocs
 
             ConvertProject(o.FileName)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Project")
         End Try
     End Sub
 
@@ -114,6 +115,7 @@ Module modVbtocs
             Dim fs As New frmCheckingStatus(fileName)
             fs.Show()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Project")
         End Try
     End Sub
 
