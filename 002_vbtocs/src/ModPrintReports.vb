@@ -543,6 +543,8 @@ Module ModPrintReports
         previewDialog.Document = printer
         previewDialog.Size = New Size(650, 600)
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
+        printer.Dispose()
     End Sub
 
     Public Sub PrintReport(ByVal reportXmlFile As String, ByVal parms As Hashtable, ByVal dt As DataTable)
@@ -554,6 +556,8 @@ Module ModPrintReports
         previewDialog.Document = printer
         previewDialog.Size = New Size(650, 600)
         previewDialog.ShowDialog()
+        previewDialog.Dispose()
+        printer.Dispose()
     End Sub
 
 End Module

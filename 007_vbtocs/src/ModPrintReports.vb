@@ -654,6 +654,7 @@ Public Module ModPrintReports
             'get cross reference info for this file
             crossRef = file.LineCrossRef
             If crossRef Is Nothing Then
+                MouseNormal()
                 Return
             End If
 
@@ -700,6 +701,7 @@ Public Module ModPrintReports
             ' blank line give 4.
             For lineFirst = 0 To vbLines.Length - 1
                 vbStr = vbLines(lineFirst)
+                If lineFirst > csLines.Length - 1 Then Exit For
                 csStr = csLines(lineFirst)
 
                 ' The empty Then branch lets a matching Imports/using pair fall through to the row
@@ -778,6 +780,7 @@ Public Module ModPrintReports
             PrintReport("rptSideBySide", parms, dt)
 
         Catch ex As Exception
+            MouseNormal()
             ModMain.HandleException(ex)
             MsgBox("Error - Can't Print Side by Side Code Report", MsgBoxStyle.Exclamation, "Can't Print Side by Side Report")
         End Try
@@ -807,6 +810,8 @@ Public Module ModPrintReports
         pp.Document = dadoc
         pp.Size = New System.Drawing.Size(650, 600)
         pp.ShowDialog()
+        pp.Dispose()
+        dadoc.Dispose()
     End Sub
 
     ''' <summary>
@@ -824,6 +829,8 @@ Public Module ModPrintReports
         pp.Document = dadoc
         pp.Size = New System.Drawing.Size(650, 600)
         pp.ShowDialog()
+        pp.Dispose()
+        dadoc.Dispose()
     End Sub
 
 #End Region

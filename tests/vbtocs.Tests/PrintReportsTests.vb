@@ -93,7 +93,7 @@ Public Class PrintReportsTests
 			timer.Start()
 			print()
 		End Using
-		' Nothing disposes the closed preview (nor the printing status form it may leave); they would stay in Application.OpenForms.
+		' Nothing disposes the printing status form a preview may leave; it would stay in Application.OpenForms.
 		For Each frm As Form In Application.OpenForms.Cast(Of Form).Except(before).ToArray()
 			frm.Dispose()
 		Next
