@@ -66,7 +66,7 @@ Public Class frmCheckingStatus
     End Sub
     'A general function called by the project object, whenever an event occurs.
     Public Sub CheckCodeEventHandler(ByVal eventtype As ConversionEventType, ByVal obj1 As Object, ByVal obj2 As Object, ByVal msg As String) Handles m_Project.ConversionEvent
-        ' Any exception in the cases below is caught and discarded, so it never propagates back
+        ' Any exception in the cases below is caught and reported, so it never propagates back
         ' into the project object that raised the event.
         Try
             If m_IsCancelled Then
@@ -213,7 +213,8 @@ Public Class frmCheckingStatus
             End Select
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Arrow
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -270,7 +271,7 @@ Public Class frmCheckingStatus
         If sp.TotalMinutes < 1 Then
             lblEstimatedTimeLeft.Text = "Less than 1 minute"
         Else
-            lblEstimatedTimeLeft.Text = sp.Minutes & " minutes"
+            lblEstimatedTimeLeft.Text = CInt(Math.Floor(sp.TotalMinutes)) & " minutes"
         End If
         lblEstimatedTimeLeft.Refresh()
     End Sub
