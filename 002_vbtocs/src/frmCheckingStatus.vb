@@ -271,12 +271,12 @@ Public Class frmCheckingStatus
         Dim difference As TimeSpan = New TimeSpan(Now().Ticks - m_StartTime.Ticks)
         Dim s As String = ""
 
-        ' Only the Minutes and Seconds parts are shown, so 65 minutes 3 seconds reads as 05:03.
-        If difference.Minutes < 10 Then
+        ' Whole minutes, hours included, and seconds are shown, so 65 minutes 3 seconds reads as 65:03.
+        If difference.TotalMinutes < 10 Then
             s = s & "0"
         End If
 
-        s = s & difference.Minutes.ToString & ":"
+        s = s & Int(difference.TotalMinutes).ToString & ":"
 
         If difference.Seconds < 10 Then
             s = s & "0"

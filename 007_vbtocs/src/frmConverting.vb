@@ -94,8 +94,8 @@ Public Class frmConverting
 		ts = Now.Subtract(m_StartTime)
 		elapsed_time = ""
 
-		If ts.Minutes < 10 Then elapsed_time &= "0"
-		elapsed_time &= ts.Minutes.ToString & ":"
+		If ts.TotalMinutes < 10 Then elapsed_time &= "0"
+		elapsed_time &= CInt(Math.Floor(ts.TotalMinutes)).ToString & ":"
 
 		If ts.Seconds < 10 Then elapsed_time &= "0"
 		elapsed_time &= ts.Seconds.ToString()
@@ -136,8 +136,8 @@ Public Class frmConverting
 		' For example, at 25% done after 30 seconds the estimate is (75 * 30 s) / 25 = 90 seconds
 		' left.
 		ts = New TimeSpan(CType(dblTikesToCompleteAll, Long))
-		If ts.Minutes > 1 Then
-			lblEstimatedTimeLeft.Text = ts.Minutes & " minutes"
+		If ts.TotalMinutes >= 1 Then
+			lblEstimatedTimeLeft.Text = CInt(Math.Floor(ts.TotalMinutes)) & " minutes"
 		Else
 			lblEstimatedTimeLeft.Text = "Less than 1 minute"
 		End If
