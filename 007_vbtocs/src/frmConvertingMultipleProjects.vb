@@ -43,6 +43,13 @@ Public Class frmConvertingMultipleProjects
 
     Public Sub New(ByVal projectGroupId As Integer)
         Me.New()
+        SetLanguageName(Me.lblYourProjectsBeingConverted)
+        SetLanguageName(Me.lblTotalTargetLines)
+        SetLanguageName(Me.lblTargetLinesInError)
+        SetLanguageName(Me.lblCongratulations)
+        SetLanguageName(Me.lblConvertingMultiple)
+        SetLanguageName(Me.lblCongratulations2)
+        SetLanguageName(Me.lblManuallyFixCompilerErrors)
 
         m_ProjectIds = GetProjectIdsInProjectGroup(projectGroupId)
         Initialize()
@@ -156,10 +163,10 @@ Public Class frmConvertingMultipleProjects
     Private Sub UpdatePctDone(ByVal currentProjectPctDone As Integer)
         Dim pctDone As Integer
 
-        ' m_CurrentProjectNbr already counts the project in progress, so the bar is not just
+        ' m_CurrentProjectNbr already counts the project in progress, so one is taken off to give
         ' completed projects plus a fraction. With 4 projects and the first at 40%, this gives 100
-        ' * (0.4 + 1) / 4 = 35.
-        pctDone = CInt(100 * (currentProjectPctDone / 100 + m_CurrentProjectNbr) / m_ProjectIds.Count)
+        ' * (0.4 + 0) / 4 = 10.
+        pctDone = CInt(100 * (currentProjectPctDone / 100 + m_CurrentProjectNbr - 1) / m_ProjectIds.Count)
 
         MouseBusy()
         If pctDone <> pbStatus.Value Then
@@ -266,11 +273,11 @@ Public Class frmConvertingMultipleProjects
         Dim ts As TimeSpan = Now.Subtract(m_StartTime)
 
         ElapsedTime = ""
-        ' Only the Minutes and Seconds components are used, so a run of 1:05:03 shows as "05:03".
-        If ts.Minutes < 10 Then
+        ' Whole minutes including hours are used, so a run of 1:05:03 shows as "65:03".
+        If ts.TotalMinutes < 10 Then
             ElapsedTime &= "0"
         End If
-        ElapsedTime &= ts.Minutes.ToString & ":"
+        ElapsedTime &= CStr(Int(ts.TotalMinutes)) & ":"
         If ts.Seconds < 10 Then
             ElapsedTime &= "0"
         End If
@@ -289,10 +296,9 @@ Public Class frmConvertingMultipleProjects
         ' minutes, this is 75 * 2 / 25 = 6 minutes.
         Dim ticks As Double = (100 - pctDone) * Now.Subtract(m_StartTime).Ticks / pctDone
         Dim tsleft As New System.TimeSpan(CLng(ticks))
-        ' TimeSpan.Minutes is the minutes component only, so hours are dropped. Only 2 or more
-        ' minutes are shown as a count.
-        If tsleft.Minutes > 1 Then
-            lblEstimatedTimeLeft.Text = CStr(tsleft.Minutes) & " minutes"
+        ' TimeSpan.TotalMinutes includes hours. Any whole minute or more is shown as a count.
+        If tsleft.TotalMinutes >= 1 Then
+            lblEstimatedTimeLeft.Text = CStr(Int(tsleft.TotalMinutes)) & " minutes"
         Else
             lblEstimatedTimeLeft.Text = "Less than 1 minute"
         End If
