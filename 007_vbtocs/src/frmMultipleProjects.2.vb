@@ -187,7 +187,9 @@ Partial Public Class frmMultipleProjects
             sbpPathName.Text = ""
             MouseNormal()
         Catch ex As Exception
-
+            HandleException(ex)
+            LoadProjectGroup(ProjectGroupId)
+            MouseNormal()
         End Try
     End Sub
 
@@ -391,7 +393,10 @@ Partial Public Class frmMultipleProjects
         Try
             MouseBusy()
             Dim item As ListViewItem = lvProjects.SelectedItem()
-            If item Is Nothing Then Exit Sub
+            If item Is Nothing Then
+                MouseNormal()
+                Exit Sub
+            End If
             Dim projectId As Integer = CType(item.Tag, Integer)
             Dim project As New ProjectTable(projectId)
             Dim vbName As String = project.Name.Trim
@@ -501,6 +506,7 @@ Partial Public Class frmMultipleProjects
             ' names stay unique.
             If GetProjectGroupNamed(projectGroupName) <> 0 Then
                 If MsgBox("Project List Name " & projectGroupName & " Already Exists.  Do you want to Overwrite it?", MsgBoxStyle.YesNo, "Name Exists") = MsgBoxResult.No Then Exit Sub
+                If GetProjectGroupNamed(projectGroupName) = ProjectGroupId Then Exit Sub
                 DeleteProjectGroup(GetProjectGroupNamed(projectGroupName))
             End If
             ' The projects are copied from the old id to the new one before the form switches ids.
@@ -527,7 +533,7 @@ Partial Public Class frmMultipleProjects
             If projectGroupName.Trim = "" Then Exit Sub
             ' Same overwrite rule as Save As. The other list with that name is deleted so the
             ' rename leaves one list per name.
-            If GetProjectGroupNamed(projectGroupName) <> 0 Then
+            If GetProjectGroupNamed(projectGroupName) <> 0 AndAlso GetProjectGroupNamed(projectGroupName) <> ProjectGroupId Then
                 If MsgBox("Project List Name " & projectGroupName & " Already Exists.  Do you want to Overwrite it?", MsgBoxStyle.YesNo, "Name Exists") = MsgBoxResult.No Then Exit Sub
                 DeleteProjectGroup(GetProjectGroupNamed(projectGroupName))
             End If
@@ -588,7 +594,8 @@ Partial Public Class frmMultipleProjects
             sbpPathName.Text = m_SolutionsBuilt & " Solutions Rebuilt"
             MouseNormal()
         Catch ex As Exception
-
+            HandleException(ex)
+            MouseNormal()
         End Try
     End Sub
 
@@ -636,7 +643,8 @@ Partial Public Class frmMultipleProjects
             sbpPathName.Text = m_VbProjectsBuilt & " VB.Net Projects Rebuilt"
             MouseNormal()
         Catch ex As Exception
-
+            HandleException(ex)
+            MouseNormal()
         End Try
     End Sub
 
