@@ -61,7 +61,11 @@ Public NotInheritable Class frmVbCompilerErrors
 
         ndx = CInt(lvi.Tag)
         f = New frmVBCompilerError(m_CompilerErrors.Item(ndx), lvi.SubItems(3).Text)
-        f.ShowDialog()
+        Try
+            f.ShowDialog()
+        Finally
+            f.Dispose()
+        End Try
 
     End Sub
 End Class
