@@ -77,6 +77,7 @@ Module modVbtocs
             ConvertProject(dialog.FileName)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Project")
         End Try
     End Sub
 
@@ -125,6 +126,7 @@ Module modVbtocs
             ' returned.
             check.Show()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Convert Project")
         End Try
     End Sub
 
