@@ -51,7 +51,7 @@ ElseIf t.IsCommaToken Then
 		' In name := value, the name and := are skipped and only the value is
 		' kept. With x at 4 and the comma at 7, tokens 4 to 6 are name, := and
 		' value, and x becomes 6.
-		If x + 2 >= y - 1 AndAlso tc.Token(x + 1).IsColonEqualsToken Then
+		If x + 2 <= y - 1 AndAlso tc.Token(x + 1).IsColonEqualsToken Then
 		'
 		'  This is a named argument.
 		'  the name will be VB and in c# it will be :=, so I just
@@ -70,7 +70,7 @@ ElseIf t.IsCommaToken Then
 ' The last argument has no trailing comma. An empty range such as () adds nothing,
 ' which leaves the collection empty.
 If x <= endIndex Then
-If x + 2 >= endIndex AndAlso tc.Token(x + 1).IsColonEqualsToken Then
+If x + 2 <= endIndex AndAlso tc.Token(x + 1).IsColonEqualsToken Then
 '
 '  This is a named argument.
 '  the name will be VB and in c# it will be :=, so I just

@@ -42,9 +42,8 @@ Public NotInheritable Class ArgumentCollection
                 arrayCount -= 1
             ElseIf t.IsCommaToken AndAlso parenCount = 0 AndAlso arrayCount = 0 Then
                 ' For a named argument "x := 5", the name and ":=" are skipped so that the value
-                ' starts at "5". This happens only when the argument spans at most three tokens; a
-                ' longer value keeps its name tokens.
-                If currentStartIndex + 2 >= i - 1 AndAlso tc.Token(currentStartIndex + 1).IsColonEqualsToken Then
+                ' starts at "5". A longer value, as in "x := a + b", loses its name tokens too.
+                If currentStartIndex + 2 <= i - 1 AndAlso tc.Token(currentStartIndex + 1).IsColonEqualsToken Then
                     currentStartIndex += 2
                 End If
                 Me.Contents.Add(New CallingArgumentTokenCollection(tc, currentStartIndex, i - 1))
@@ -54,7 +53,7 @@ Public NotInheritable Class ArgumentCollection
         ' Adds the argument after the last comma. Nothing is added when the range ends in a comma
         ' or startIndex is past endIndex.
         If currentStartIndex <= endIndex Then
-            If currentStartIndex + 2 >= endIndex AndAlso tc.Token(currentStartIndex + 1).IsColonEqualsToken Then
+            If currentStartIndex + 2 <= endIndex AndAlso tc.Token(currentStartIndex + 1).IsColonEqualsToken Then
                 currentStartIndex += 2
             End If
             Me.Contents.Add(New CallingArgumentTokenCollection(tc, currentStartIndex, endIndex))
