@@ -39,7 +39,7 @@ Public Class ArgumentDefinition
 MyBase.new(pi)
 
 Me.IsOptional = pi.IsOptional
-Me.IsByVal = pi.IsIn
+Me.IsByVal = Not pi.ParameterType.IsByRef
 
 Dim attributes As Object() = pi.GetCustomAttributes(True)
 Dim attr As Object
@@ -70,7 +70,7 @@ End Sub
 
 
     ''' <summary>
-    ''' The name is the first token that is neither Optional nor ByRef/ByVal. If every token is
+    ''' The name is the first token that is neither Optional, ByRef/ByVal nor ParamArray. If every token is
     ''' one of those, the loop leaves x at EndIndex + 1, and that value is returned.
     ''' </summary>
     Protected NotOverridable Overrides ReadOnly Property GetNameIndex() As Integer
@@ -80,7 +80,7 @@ End Sub
 
             For x = Me.StartIndex To Me.EndIndex
                 t = CType(Me.Line.Tokens.Contents.Item(x), Token)
-                If Not t.IsOptionalToken AndAlso Not t.IsByRefOrByValToken Then
+                If Not t.IsOptionalToken AndAlso Not t.IsByRefOrByValToken AndAlso Not t.IsParamArrayToken Then
                     Return x
                 End If
             Next
