@@ -96,13 +96,25 @@ Public NotInheritable Class ArgumentDefinitionCollection
 	Public Function IsClsCompliant() As Boolean
 		For Each argDef As ArgumentDefinition In Me.Contents
 			If Not argDef.Type Is Nothing Then
-				' A type whose C# text starts with U is treated as unsigned, which CLS does
-				' not allow.
-				If Left(argDef.Type.ToTargetLanguage.ToUpper, 1) = "U" Then Return False
+				' A type whose C# text names an unsigned type is not allowed by CLS.
+				If IsUnsignedTypeName(argDef.Type.ToTargetLanguage) Then Return False
 			End If
 		Next
 
 		Return True
+	End Function
+
+	Private Shared Function IsUnsignedTypeName(ByVal typeText As String) As Boolean
+		If typeText Is Nothing Then Return False
+		Dim name As String = typeText.Trim().ToUpperInvariant()
+		If name.StartsWith("SYSTEM.") Then name = name.Substring(7)
+		Dim cut As Integer = name.IndexOfAny(New Char() {"["c, "?"c, " "c})
+		If cut >= 0 Then name = name.Substring(0, cut)
+		Select Case name
+			Case "UINT", "ULONG", "USHORT", "UINT16", "UINT32", "UINT64", "UINTPTR"
+				Return True
+		End Select
+		Return False
 	End Function
 
 
