@@ -60,6 +60,8 @@ Public NotInheritable Class AttributeLine
                 Else
                     s &= t.ToTargetLanguage("")
                 End If
+            Else
+                s &= t.ToTargetLanguage("")
             End If
             
         Next
