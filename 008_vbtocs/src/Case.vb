@@ -113,7 +113,7 @@ Public NotInheritable Class CaseSplitter
             Return True
         End If
         If st.Length > 2 Then
-            If VB.Left(st, 3).ToUpper = "REM" Then
+            If VB.Left(st, 3).ToUpper = "REM" AndAlso (st.Length = 3 OrElse Char.IsWhiteSpace(st.Chars(3))) Then
                 Return True
             End If
         End If
@@ -422,7 +422,7 @@ Public NotInheritable Class CaseExpression
                 cref = VB.Right(cref, cref.Length - 3)
             Else
                 If VB.Left(cref, 2).ToUpper = "= " Then
-                    cref = VB.Right(cref, cref.Length - 3)
+                    cref = VB.Right(cref, cref.Length - 2)
                 Else
                     Exit While
                 End If
