@@ -123,10 +123,13 @@ Public NotInheritable Class CatchLine
             End If
         End If
         ' In C#, a variable whose References list exists but is empty is dropped, leaving only the
-        ' type. A References list of Nothing keeps the name.
+        ' type, or the argument-less form when there is no type. A References list of Nothing keeps the name.
         If Me.Name.References IsNot Nothing AndAlso _
                 Me.Name.References.ContentsCount = 0 AndAlso _
                 ModCSharp.TargetLanguage = vbtocs.ModMain.TargetLanguageType.CSharp Then
+            If ExType = "" Then
+                Return ModCSharp.TargetCatchWithNoArguments
+            End If
             Return "catch (" & ExType & ")"
         End If
         If ExType = "" Then

@@ -103,11 +103,12 @@ Public NotInheritable Class CatchLine
                 exceptionText = TargetExceptionClass
             End If
         End If
-        ' The name is dropped only when references were collected and none exist. If References is
-        ' Nothing, the name is kept.
+        ' The name is dropped only when references were collected and none exist, leaving the type
+        ' or, with no type, the argument-less catch. If References is Nothing, the name is kept.
         If Name.References IsNot Nothing AndAlso Name.References.ContentsCount = 0 AndAlso _
           TargetLanguage = ModMain.TargetLanguageType.CSharp Then
             'csc warning 168: you have declared a variable "e" as catch argument and do not use it
+            If exceptionText = "" Then Return TargetCatchWithNoArguments
             Return "catch (" & exceptionText & ")"
         End If
         If exceptionText = "" Then
