@@ -227,6 +227,7 @@ Public MustInherit Class CompilerError
                         fixedLine = s
                         Exit For
                     Next
+                    Fixed = True
                 Else
                     Return False
                 End If
