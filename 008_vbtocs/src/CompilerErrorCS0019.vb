@@ -133,15 +133,16 @@ Public NotInheritable Class CompilerErrorCS0019
         If Me.RightType() = Me.LeftType() Then
             Dim cs_temp As String
 
-            If op = "+" OrElse op = "*" OrElse op = "/" OrElse op = "-" OrElse op = "<=" OrElse op = ">=" OrElse op = "<" OrElse op = ">" Then
+            If (op = "+" OrElse op = "*" OrElse op = "/" OrElse op = "-" OrElse op = "<=" OrElse op = ">=" OrElse op = "<" OrElse op = ">") AndAlso Not (Me.RightType.ToUpper() = "STRING" AndAlso Me.LeftType.ToUpper() = "STRING" AndAlso op Like "[<>]*") Then
                 Fixed = True
                 InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
-                ' Operands of the same type are cast to int for arithmetic and ordering operators.
+                ' Operands of the same type are cast to int for arithmetic and ordering operators; two
+                ' strings are ordered below instead.
                 Return (condition & ModMain.ConvertToType(left_operand, "int", Me.LeftType) & op & ModMain.ConvertToType(right_operand, "int", Me.RightType) & remark)
             ElseIf op = "&" Then
                 Fixed = True
                 InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
-                Return (condition & "System.Convert.ToString(int) " & left_operand & op & " (int) " & right_operand & remark)
+                Return (condition & ModMain.ConvertToType(left_operand, "int", Me.LeftType) & op & ModMain.ConvertToType(right_operand, "int", Me.RightType) & remark)
             ElseIf Me.RightType.ToUpper() = "STRING" AndAlso Me.LeftType.ToUpper() = "STRING" Then
                 ' Both operands are strings
                 cs_temp = "(String.Compare(" & left_operand & ", " & right_operand & ")"

@@ -142,14 +142,14 @@ Public NotInheritable Class CompilerErrorCS0019
             InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
             Return LineBeforeErrorChar
         ElseIf (RightType() = LeftType()) Then
-            If (operatorText = "+") OrElse ( _
+            If Not (RightType().ToUpper = "STRING" AndAlso LeftType().ToUpper = "STRING" AndAlso operatorText Like "[<>]*") AndAlso ((operatorText = "+") OrElse ( _
             operatorText = "*") OrElse ( _
             operatorText = "/") OrElse ( _
             operatorText = "-") OrElse ( _
             operatorText = "<=") OrElse ( _
             operatorText = ">=") OrElse ( _
             operatorText = "<") OrElse ( _
-            operatorText = ">") Then
+            operatorText = ">")) Then
 
                 LineBeforeErrorChar = LineBeforeErrorChar & ModMain.ConvertToType(leftExpression, "int", LeftType()) & operatorText & ModMain.ConvertToType(rightExpression, "int", RightType()) & restOfLine
                 Fixed = True

@@ -284,4 +284,21 @@ Public Class ConversionTests
 		Assert.Contains("Failed:", cs)
 	End Sub
 
+	' Two strings ordered with < or >= are compared as strings, not converted to int.
+	<Fact>
+	Public Sub StringsOrdered_CompareAsStrings()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Names", _
+			"    Public Function Before(ByVal a As String, ByVal b As String) As Boolean", _
+			"        If a < b Then Return True", _
+			"        Return a >= b", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("string.Compare(a ,  b) < 0", cs)
+		Assert.Contains("string.Compare(a ,  b) >= 0", cs)
+		Assert.DoesNotContain("ToInt32", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
