@@ -67,6 +67,8 @@ Public NotInheritable Class CompilerErrorCS0023
         ElseIf op = "-" OrElse op = "+" OrElse op = "*" OrElse op = "/" Then
             pLength = ExpressionLength(targetExpr)
             targetBefore = targetBefore & ConvertToInt(Left(targetExpr, pLength), "")
+        Else
+            targetBefore = targetBefore & Left(targetExpr, pLength)
         End If
         targetBefore = targetBefore & Right(targetExpr, targetExpr.Length - pLength)
         Fixed = True

@@ -75,6 +75,8 @@ Public NotInheritable Class CompilerErrorCS0023
             ' Arithmetic unary operators measure a plain expression instead and convert it to int.
             length = ModMain.ExpressionLength(rightExpression)
             LineBeforeErrorChar = LineBeforeErrorChar & ModMain.ConvertToInt(Left(rightExpression, length), "")
+        Else
+            LineBeforeErrorChar = LineBeforeErrorChar & Left(rightExpression, length)
         End If
         LineBeforeErrorChar = LineBeforeErrorChar & Right(rightExpression, rightExpression.Length - length)
 
