@@ -24,10 +24,10 @@ Public NotInheritable Class CompilerErrorCS0029
         ' from the same text.
         FixGeneric()
         ' A bool target with '=' after the column is read as a VB equality test written as an
-        ' assignment. Replace doubles every '=' in the rest of the line.
-        If ToType() = "bool" AndAlso InStr(lineAfter, "=") > 0 Then
+        ' assignment. Each lone '=' in the rest of the line is doubled; existing comparisons stay.
+        If ToType() = "bool" AndAlso Regex.IsMatch(lineAfter, "(?<![=!<>])=(?![=>])") Then
             Dim newline As String
-            newline = lineBefore & Replace(lineAfter, "=", "==")
+            newline = lineBefore & Regex.Replace(lineAfter, "(?<![=!<>])=(?![=>])", "==")
             Fixed = True
             Return newline
         End If
@@ -52,10 +52,14 @@ Public NotInheritable Class CompilerErrorCS0029
         ' Zero assigned to a reference type offers null, and for 'Type name =' also a new instance
         ' of that type.
         If lineAfter = "0;" Then
-            AddAvailableLine(lineBefore & " = null;")
+            If Trim(lineBefore) Like "*=" Then
+                AddAvailableLine(lineBefore & " null;")
+            Else
+                AddAvailableLine(lineBefore & " = null;")
+            End If
             Dim s() As String = Split(Trim(lineBefore), " ")
             If UBound(s) = 2 AndAlso s(2) = "=" Then
-                AddAvailableLine(lineBefore & " = new " & s(0) & "();")
+                AddAvailableLine(lineBefore & " new " & s(0) & "();")
             End If
         End If
         ' For 'object[]' to 'string[]' with 'new object[5];', the array is created as 'new
