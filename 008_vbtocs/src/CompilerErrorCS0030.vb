@@ -56,6 +56,7 @@ Public NotInheritable Class CompilerErrorCS0030
             If Left(newLineAfterColumn, TypeTo().Length + 2).ToUpper = "(" & TypeTo().ToUpper & ")" Then
                 'we are in an if statement with a bracketed cast that needs to take out the right bracket
                 newLineBeforeColumn = beforeColumn
+                beforeColumn = beforeColumn & "("
                 ' "(int) x" with TypeTo "int" drops 5 characters and trims to "x". The text before
                 ' the column is kept whole.
                 newLineAfterColumn = Right(newLineAfterColumn, newLineAfterColumn.Length - TypeTo().Length - 2).Trim
@@ -179,7 +180,7 @@ Public NotInheritable Class CompilerErrorCS0030
         shortTypeFrom = nameAfterColumn.Split(New [Char]() {"."c})
         shortTypeTo = TypeTo.Split(New [Char]() {"."c})
         If shortTypeFrom(0) = shortTypeTo(0) Then
-            If shortTypeFrom(0) & "." & nameAfterColumn = TypeTo() Then
+            If shortTypeFrom.Length > 1 AndAlso shortTypeFrom(0) & "." & nameAfterColumn = TypeTo() Then
                 nameAfterColumn = shortTypeFrom(1)
                 For i = 2 To shortTypeFrom.Length - 1
                     nameAfterColumn = nameAfterColumn & "." & shortTypeFrom(i)

@@ -158,7 +158,7 @@ Public NotInheritable Class CompilerErrorCS0030
         If typeSeriesCurrent(0) = typeSeriesTo(0) Then
             ' they deal with the same package
             typeSeriesTarget = typeSeriesCurrent(0) & "." & Mid(lineAfter, 2, endParenIndex - 1)
-            If typeSeriesTarget = TypeTo() Then
+            If typeSeriesCurrent.Length > 1 AndAlso typeSeriesTarget = TypeTo() Then
                 typeSeriesTarget = typeSeriesCurrent(1)
 
                 For i As Integer = 2 To typeSeriesCurrent.Length - 1
