@@ -37,8 +37,8 @@ Public NotInheritable Class CompilerErrorCS0103
             Dim ll As LogicalLine = TargetLine.LogicalLine
             If ll IsNot Nothing Then
                 If Not ll.ContainingPropertySetLine Is Nothing Then
-                    newLine = LineBeforeColumn() & "value" & Right(nameAfterColumn, nameAfterColumn.Length - 6)
-                    Return False
+                    newLine = LineBeforeColumn() & "value" & Right(nameAfterColumn, nameAfterColumn.Length - 7)
+                    Return True
                 End If
             End If
 
