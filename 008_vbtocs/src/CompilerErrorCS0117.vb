@@ -90,6 +90,10 @@ Public NotInheritable Class CompilerErrorCS0117
         If TypeName() = "object" AndAlso IsStringMethod(errorIdentifier) Then
             correctName = "ToString()." & errorIdentifier
             FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
+            sb.Append(Left(s, i - 1) & correctName)
+            sb.Append(Right(s1, s1.Length - errorIdentifier.Length))
+            Fixed = True
+            Return sb.ToString
         ElseIf Mid(s, i + errorIdentifier.Length, 1) = "[" Then
             sb.Append(Left(s, i - 2))
             sb.Append(Right(s1, s1.Length - errorIdentifier.Length))
@@ -171,10 +175,10 @@ Public NotInheritable Class CompilerErrorCS0117
                 correctName = "Microsoft.VisualBasic.Constants.vbOK"
                 FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
             Case "VBOKONLY"
-                correctName = "Microsoft.VisualBasic.Constants.vbOkOnly"
+                correctName = "Microsoft.VisualBasic.Constants.vbOKOnly"
                 FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
             Case "VBOKCANCEL"
-                correctName = "Microsoft.VisualBasic.Constants.vbOkCancel"
+                correctName = "Microsoft.VisualBasic.Constants.vbOKCancel"
                 FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
             Case "VBYES"
                 correctName = "Microsoft.VisualBasic.Constants.vbYes"

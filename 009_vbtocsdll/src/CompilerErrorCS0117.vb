@@ -167,10 +167,10 @@ Public NotInheritable Class CompilerErrorCS0117
                     newName = "Microsoft.VisualBasic.Constants.vbOK"
                     FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
                 Case "VBOKONLY"
-                    newName = "Microsoft.VisualBasic.Constants.vbOkOnly"
+                    newName = "Microsoft.VisualBasic.Constants.vbOKOnly"
                     FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
                 Case "VBOKCANCEL"
-                    newName = "Microsoft.VisualBasic.Constants.vbOkCancel"
+                    newName = "Microsoft.VisualBasic.Constants.vbOKCancel"
                     FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case
                 Case "VBYES"
                     newName = "Microsoft.VisualBasic.Constants.vbYes"
