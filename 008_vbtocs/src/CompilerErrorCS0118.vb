@@ -103,6 +103,7 @@ Public NotInheritable Class CompilerErrorCS0118
 		Dim count As Integer
 		If pos = 0 Then
 			' Das würde bedeuten: Property reference passed as 'ref' or 'out' parameter: 'ComboBox.SelectedItem' denotes a 'property' where a 'variable' was expected
+			Fixed = False
 			Return MyBase.FixLine
 		End If
 		' "Foo()" becomes "Foo". Otherwise "Foo(a(1))" becomes "Foo[a(1)]", with the nesting count
@@ -136,8 +137,8 @@ Public NotInheritable Class CompilerErrorCS0118
 				End If
 			Next
 		End If
-		Fixed = True
-		Return sb.ToString
+		Fixed = False
+		Return MyBase.FixLine
 	End Function
 	
 	Private Function FixFoundPropertyWhereClassWasExpected() As String

@@ -118,7 +118,10 @@ Public NotInheritable Class CompilerErrorCS0118
         ' "Items[0].Name".
         i = InStr(remainder, "(")
         Dim result As New System.Text.StringBuilder
-        If i = 0 Then Return MyBase.FixLine()
+        If i = 0 Then
+            Fixed = False
+            Return MyBase.FixLine()
+        End If
 
         If Mid(remainder, i + 1, 1) = ")" Then
             ' chop off the parens
@@ -154,9 +157,9 @@ Public NotInheritable Class CompilerErrorCS0118
                 End Select
             Next
         End If
-        ' Reached when no ")" closes the opening one; the bracket stays unmatched.
-        Fixed = True
-        Return result.ToString
+        ' Reached when no ")" closes the opening one; the line is left to the generic base fix.
+        Fixed = False
+        Return MyBase.FixLine()
     End Function
 
     ''' <summary>
