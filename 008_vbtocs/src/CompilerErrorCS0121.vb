@@ -41,7 +41,7 @@ Public NotInheritable Class CompilerErrorCS0121
 		Dim targetArgs() As String = Split(targetArguments, ",")
 		Dim changedArgument As String = ""
 		Dim changedArgumentIndex As Integer = 0
-		For i = 0 To args.Length - 1
+		For i = 0 To System.Math.Min(args.Length, targetArgs.Length) - 1
 			' The first differing position picks which call argument gets a cast, e.g. "(int,
 			' string)" against "(int, object)" gives index 1 and "(string) ".
 			If args(i) <> targetArgs(i) Then

@@ -47,7 +47,7 @@ Public NotInheritable Class CompilerErrorCS0121
         cast = ""
         Dim pos As Integer
         pos = 0
-        For i = 0 To types.Length - 1
+        For i = 0 To System.Math.Min(types.Length, args.Length) - 1
             ' The cast uses the first position where the two lists differ, written with the type
             ' from the first list.
             If types(i) <> args(i) Then
