@@ -1,6 +1,7 @@
 Option Strict On
 Option Explicit On
 Imports System.CodeDom.Compiler
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Handles CS0133 (value given to a const is not constant).
@@ -31,9 +32,9 @@ Public NotInheritable Class CompilerErrorCS0133
 			' Outside a routine, the field becomes readonly static, which can hold a computed
 			' value. A local just loses the keyword, since C# has no readonly locals.
 			If IsNothing(enclosingRoutine) Then
-				newLine = Replace(beforeColumn, "const", "readonly static") & afterColumn
+				newLine = New Regex("\bconst\b").Replace(beforeColumn, "readonly static", 1) & afterColumn
 			Else
-				newLine = Replace(beforeColumn, "const", "") & afterColumn
+				newLine = New Regex("\bconst\b").Replace(beforeColumn, "", 1) & afterColumn
 			End If
 			Fixed = True
 			InsertConversionNote(ConversionNoteType.Const_keyword_removed)
