@@ -21,6 +21,7 @@ Public NotInheritable Class CompilerErrorCS0136
 		' The leading type identifier is dropped, so "int i = 0;" becomes "i = 0;". Indentation is
 		' lost.
 		part = Mid(part, IdentifierLength(part) + 1).Trim
+		If part.Length = 0 OrElse Not (Char.IsLetter(part(0)) OrElse part(0) = "_"c OrElse part(0) = "@"c) Then Return LineText()
 		Fixed = True
 		Return part
 	End Function

@@ -13,6 +13,7 @@ Public NotInheritable Class CompilerErrorCS0136
         ' The leading identifier of the trimmed line is dropped. "int i = 0;" becomes "i = 0;",
         ' and indentation is lost.
         s = Mid(s, IdentifierLength(s) + 1).Trim
+        If s.Length = 0 OrElse Not (Char.IsLetter(s(0)) OrElse s(0) = "_"c OrElse s(0) = "@"c) Then Return LineText()
         Fixed = True
         Return s
 
