@@ -105,7 +105,7 @@ Public NotInheritable Class CompilerErrorCS0165
 
 		' A bare "<type> returnValue;" as the function's last target line is rewritten to assign
 		' the default for the function's type.
-		If VarName() = "returnValue" AndAlso currentLine.IsFunctionLine Then
+		If VarName() = "returnValue" AndAlso Not IsNothing(currentLine) AndAlso currentLine.IsFunctionLine Then
 			Dim funcLine As FunctionLine
 			' Maybe there's an existing decl for returnValue that convert deleted
 			funcLine = CType(currentLine, FunctionLine)

@@ -98,7 +98,7 @@ Public NotInheritable Class CompilerErrorCS0165
 
         'hack so that "returnValue" is fixed up if the code is generated
         'by the converter.
-        If VarName() = "returnValue" AndAlso _
+        If VarName() = "returnValue" AndAlso Not IsNothing(tempTargetLine) AndAlso _
             tempTargetLine.IsFunctionLine Then
             ' This case applies only when the walk stopped on a function line and the variable is
             ' "returnValue".
