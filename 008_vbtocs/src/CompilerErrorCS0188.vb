@@ -25,6 +25,7 @@ Public NotInheritable Class CompilerErrorCS0188
             For Each t As Term In ll.TermsNamed(ident)
                 Dim idef As IIdentifierDefinition
                 idef = t.Definition
+                If IsNothing(idef) Then Continue For
                 Dim ll2 As vbtocs.LogicalLine
                 ll2 = idef.LogicalLine
                 If Not IsNothing(ll2) Then

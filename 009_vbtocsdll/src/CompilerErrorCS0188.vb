@@ -22,6 +22,7 @@ Public NotInheritable Class CompilerErrorCS0188
         If Not IsNothing(targetLogicalLine) Then
             For Each namedTerm As Term In targetLogicalLine.TermsNamed(targetTypeName)
                 Dim def As IIdentifierDefinition = namedTerm.Definition
+                If IsNothing(def) Then Continue For
                 Dim definitionLine As LogicalLine = def.LogicalLine
                 If Not IsNothing(definitionLine) Then
                     ' The definition's line leads to its containing structure line, whose target
