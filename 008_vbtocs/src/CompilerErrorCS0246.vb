@@ -117,8 +117,9 @@ Public NotInheritable Class CompilerErrorCS0246
         If Not IsNothing(VBFile()) Then
             tidr = IdentifierReferenceToken()
             If Not IsNothing(tidr) Then
-                ' The token's value is overwritten on each attempt, so after the loop it holds the
-                ' last name tried even when nothing resolves.
+                ' The token's value is overwritten on each attempt, and put back after the loop
+                ' when nothing resolves.
+                Dim originalValue As String = DirectCast(tidr, IdentifierToken).Value
                 For Each name As String In VBFile.DeletedImportNames
                     DirectCast(tidr, IdentifierToken).Value = name & "." & TypeName
                     tidr.ResolveIdentifier(False)
@@ -129,6 +130,10 @@ Public NotInheritable Class CompilerErrorCS0246
                         Return newLine
                     End If
                 Next
+                If DirectCast(tidr, IdentifierToken).Value <> originalValue Then
+                    DirectCast(tidr, IdentifierToken).Value = originalValue
+                    tidr.ResolveIdentifier(False)
+                End If
             End If
         End If
 
