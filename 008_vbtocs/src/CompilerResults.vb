@@ -86,6 +86,9 @@ Public NotInheritable Class CompilerResults
                 'macro errors and errors without line/col numbers
                 'begin with file name
                 errorDetail = errorString
+                If errorDetail Like "[A-Za-z]:\*" AndAlso InStr(4, errorDetail, ":") > 0 Then
+                    errorDetail = Mid(errorDetail, InStr(4, errorDetail, ":") + 1)
+                End If
             End If
 
             'Parse for Error Num
@@ -183,15 +186,15 @@ Public NotInheritable Class CompilerResults
 
     ''' <summary>
     ''' Keeps only digit characters: "CS0169" gives "0169", which is 169. A string with no digits
-    ''' leaves "", and CInt fails on it.
+    ''' leaves "", which gives 0.
     ''' </summary>
     Private Function ExtractNumber(ByVal s As String) As Integer
         Dim ns As String = ""
-        For i As Integer = 1 To s.Length
+        For i As Integer = 1 To Len(s)
             If IsNumeric(Mid(s, i, 1)) Then
                 ns = ns & Mid(s, i, 1)
             End If
         Next
-        Return CInt(ns)
+        Return CInt(Val(ns))
     End Function
 End Class
