@@ -63,15 +63,14 @@ Public Class ConstantDefinition
         End If
 
         If Not IsNothing(Type) Then
-            ' Square brackets are stripped from the type text. The Replace on the whole builder
-            ' also removes "]" from anything appended earlier, such as attributes.
-            telvetia.Append(Replace(Type.ToTargetLanguage, "[", ""))
-            telvetia.Replace("]", "")
+            ' Square brackets are stripped from the type text only, so anything appended earlier,
+            ' such as attributes, keeps its brackets.
+            telvetia.Append(Replace(Replace(Type.ToTargetLanguage, "[", ""), "]", ""))
 
         ElseIf Not IsNothing(Value) Then
             ' Without an As clause, the type comes from the value's first character: a double
-            ' quote gives string, a single quote char, a digit long. Any other start adds no type
-            ' name.
+            ' quote gives string, a single quote char, a digit long (double when the value has a
+            ' decimal point). Any other start adds no type name.
             Select Case Left(Value.ToTargetLanguage, 1)
                 Case Chr(34)
                     telvetia.Append("string")
@@ -79,7 +78,11 @@ Public Class ConstantDefinition
                     telvetia.Append("char")
                 Case Else
                     If IsNumeric(Left(Value.ToTargetLanguage, 1)) Then
-                        telvetia.Append("long") '! Default Type For Const
+                        If InStr(Value.ToTargetLanguage, ".") > 0 Then
+                            telvetia.Append("double")
+                        Else
+                            telvetia.Append("long") '! Default Type For Const
+                        End If
                     End If
             End Select
         End If
