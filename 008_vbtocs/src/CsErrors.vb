@@ -481,7 +481,7 @@ Public NotInheritable Class CompilerErrorCS0654
         Else
             'No brackets follow the method name, add empty parentheses.
             sb.Append("()")
-            sb.Append(Right(csLine, csLine.Length - mName.Length))
+            sb.Append(Mid(csLine, parameterPosition + mName.Length))
         End If
 
         Me.Fixed = True
@@ -633,10 +633,10 @@ Public Class CompilerErrorCS0628
             ' lost.
             targetLine = "public " & Mid(targetLine, 10)
             Me.Fixed = True
+            Me.InsertConversionNote(ModConversionNoteType.ConversionNoteType.New_protected_member_changed_to_public)
             Return targetLine
         End If
 
-        Me.InsertConversionNote(ModConversionNoteType.ConversionNoteType.New_protected_member_changed_to_public)
         Return MyBase.FixLine()
 
     End Function
