@@ -585,6 +585,8 @@ Public NotInheritable Class AssemblyReference
         If Project.IsVS2005 Then
             If AssemblyName <> "" Then
                 s.Append(" Include=" & Chr(34) & AssemblyName & Chr(34) & "/>")
+            Else
+                Return ""
             End If
         Else
             If Name <> "" Then
@@ -597,8 +599,12 @@ Public NotInheritable Class AssemblyReference
             End If
             If HintPath <> "" Then
                 s.Append(vbCrLf)
-                ' The stored hint path is written one directory up.
-                s.Append("          HintPath = " & Chr(34) & "..\" & HintPath & Chr(34))
+                ' A relative stored hint path is written one directory up.
+                If InStr(HintPath, ":") > 0 OrElse HintPath.StartsWith("\") Then
+                    s.Append("          HintPath = " & Chr(34) & HintPath & Chr(34))
+                Else
+                    s.Append("          HintPath = " & Chr(34) & "..\" & HintPath & Chr(34))
+                End If
             End If
             If Guid <> "" Then
                 s.Append(vbCrLf)
@@ -842,7 +848,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                 Select Case t
                     Case ", "
                         ' Only a comma at bracket depth 0 separates dimensions. Commas inside
-                        ' nested brackets stay part of the current bound expression.
+                        ' nested brackets or parentheses stay part of the current bound expression.
                         If DimStringLevel = 0 Then
                             s &= AddOneToDef(dimstring)
                             s &= t
@@ -851,9 +857,11 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                             dimstring &= t
                         End If
                     Case "("
-                        dimstring &= "["
+                        DimStringLevel += 1
+                        dimstring &= t
                     Case ")"
-                        dimstring &= "]"
+                        DimStringLevel -= 1
+                        dimstring &= t
                     Case "["
                         DimStringLevel += 1
                         dimstring &= t

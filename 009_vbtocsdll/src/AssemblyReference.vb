@@ -622,8 +622,12 @@ Public NotInheritable Class AssemblyReference
             End If
             If HintPath <> "" Then
                 sb.Append(ControlChars.NewLine)
-                ' Written relative to the parent directory by prefixing "..\".
-                sb.Append("          HintPath = ""..\" & HintPath & """")
+                ' A relative path is written relative to the parent directory by prefixing "..\".
+                If InStr(HintPath, ":") > 0 OrElse HintPath.StartsWith("\") Then
+                    sb.Append("          HintPath = """ & HintPath & """")
+                Else
+                    sb.Append("          HintPath = ""..\" & HintPath & """")
+                End If
             End If
             If [Guid] <> "" Then
                 sb.Append(ControlChars.NewLine)
