@@ -6,7 +6,7 @@ Public Class CustomToken
 
     ReadOnly Overrides Property Keyword() As String
         Get
-            Return "Custom  Custom"
+            Return "Custom"
         End Get
     End Property
 
