@@ -13,6 +13,7 @@ Public MustInherit Class DatabaseTable
         row = New System.Collections.Hashtable
     End Sub
     Public Sub New(ByVal id As Integer)
+        row = New System.Collections.Hashtable
         ReadRow(id)
     End Sub
     Public Sub New(ByVal row As System.Collections.Hashtable)
