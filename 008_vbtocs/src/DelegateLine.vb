@@ -166,7 +166,9 @@ Public Class DelegateLine
         If Not (IsNothing(Arguments)) Then sArgs = Arguments.ToTargetLanguage
 
         If Not (IsNothing(Type)) Then
-            s += Type.ToTargetLanguage() + " "
+            s += Type.ToTargetLanguage()
+            If Not (IsNothing(ArrayDefinition)) Then s += ArrayDefinition.ToTargetLanguage()
+            s += " "
         Else
             If IsSub Then
                 s += "void "

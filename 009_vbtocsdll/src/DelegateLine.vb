@@ -176,7 +176,9 @@ Public Class DelegateLine
         sb &= "delegate "
         If Not IsNothing(Me.Arguments) Then argumentsString = Me.Arguments.ToTargetLanguage()
         If Not IsNothing(Type) Then
-            sb &= Type.ToTargetLanguage() & " "
+            sb &= Type.ToTargetLanguage()
+            If Not IsNothing(ArrayDefinition) Then sb &= ArrayDefinition.ToTargetLanguage()
+            sb &= " "
         Else
             If IsSub Then
                 sb &= "void "

@@ -301,4 +301,16 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A delegate's array return type stays an array, with or without an argument list.
+	<Fact>
+	Public Sub DelegateReturningAnArray_ReturnsTheArray()
+		Dim cs As String = Convert( _
+			"Public Class Lists", _
+			"    Public Delegate Function GetNames(ByVal n As Integer) As String()", _
+			"    Public Delegate Function GetCounts As Integer()", _
+			"End Class").ConvertedText()
+		Assert.Contains("public delegate string[] GetNames(int n);", cs)
+		Assert.Contains("public delegate int[] GetCounts();", cs)
+	End Sub
+
 End Class
