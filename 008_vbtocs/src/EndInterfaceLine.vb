@@ -15,7 +15,7 @@ Public NotInheritable Class EndInterfaceLine
     '-------------------------------------------------------------------------------
     Public Overrides ReadOnly Property ClosesLine() As Type
         Get
-            Return GetType(NamespaceLine)
+            Return GetType(InterfaceLine)
         End Get
     End Property
     '-------------------------------------------------------------------------------
