@@ -113,6 +113,8 @@ Public NotInheritable Class EventLine
         ' Arguments stay Nothing when there are no parentheses or when the list is an empty "()".
         ' Output then has an empty parameter list.
         Dim leftParenIndex As Integer = Me(GetType(LeftParenToken), 0)
+        ' A parameter list opens right after the name. A parenthesis elsewhere belongs to the As type.
+        If leftParenIndex <> eventIndex + 2 Then leftParenIndex = -1
         Dim rightParenIndex As Integer = 0
         Dim hasEmptyArguments As Boolean = False
         If leftParenIndex <> -1 Then

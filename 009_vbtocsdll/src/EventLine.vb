@@ -104,9 +104,11 @@ Inherits NonAggregateLogicalLine
         Name = New EventNameToken(Tokens.Token(eventTokenPos + 1))
 
         Arguments = Nothing
-        ' The argument list spans from the first "(" to the last ")". Empty parentheses skip the
-        ' As check and go straight to Implements.
+        ' The argument list spans from a "(" right after the name to the last ")"; a parenthesis
+        ' elsewhere belongs to the As type. Empty parentheses skip the As check and go straight
+        ' to Implements.
         leftParenPos = IndexOfFirstTokenType(GetType(LeftParenToken), 0)
+        If leftParenPos <> eventTokenPos + 2 Then leftParenPos = -1
         rightParenPos = 0
         If leftParenPos <> -1 Then
             rightParenPos = IndexOfLastTokenType(GetType(RightParenToken))

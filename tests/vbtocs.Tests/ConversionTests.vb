@@ -313,4 +313,18 @@ Public Class ConversionTests
 		Assert.Contains("public delegate int[] GetCounts();", cs)
 	End Sub
 
+	' An event typed by a generic handler uses that type; its "(Of ...)" is no parameter list.
+	<Fact>
+	Public Sub EventOfAGenericHandlerType_IsNotGivenAParameterList()
+		Dim cs As String = Convert( _
+			"Public Class Source", _
+			"    Public Event Changed As System.EventHandler(Of System.EventArgs)", _
+			"    Public Sub Fire()", _
+			"        RaiseEvent Changed(Me, System.EventArgs.Empty)", _
+			"    End Sub", _
+			"End Class").ConvertedText()
+		Assert.DoesNotContain("ChangedEventHandler", cs)
+		Assert.Contains("event System.EventHandler", cs)
+	End Sub
+
 End Class
