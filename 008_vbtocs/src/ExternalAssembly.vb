@@ -55,7 +55,7 @@ Public NotInheritable Class ExternalAssembly : Inherits ExternalObject
     ''' </summary>
     Default Public ReadOnly Property StartingTerm(ByVal t As IdentifierReferenceToken) As Integer
         Get
-            If Name.ToUpper = Left(t.Value.ToUpper, Name.ToUpper.Length) Then Return Name.Split(New Char() {"."c}).Length
+            If Name.ToUpper = Left(t.Value.ToUpper, Name.ToUpper.Length) AndAlso (t.Value.Length = Name.Length OrElse Mid(t.Value, Name.Length + 1, 1) = ".") Then Return Name.Split(New Char() {"."c}).Length
             Return 0
         End Get
     End Property
@@ -269,13 +269,19 @@ ResolvedTerm:
                         For Each assemblyModule As [Module] In Assembly.GetModules
                             Try
                                 Dim assemblyClass As System.Type
-                                For Each assemblyClass In assemblyModule.GetTypes
-                                    If ExternalModule.IsModule(assemblyClass) Then
+                                Dim moduleTypes() As System.Type
+                                Try
+                                    moduleTypes = assemblyModule.GetTypes
+                                Catch loadEx As ReflectionTypeLoadException
+                                    moduleTypes = loadEx.Types
+                                End Try
+                                For Each assemblyClass In moduleTypes
+                                    If IsNothing(assemblyClass) = False AndAlso ExternalModule.IsModule(assemblyClass) Then
                                         m_ExternalModules.Add(New ExternalModule(assemblyClass))
                                     End If
                                 Next assemblyClass
                             Catch ex As Exception
-                                'This means there are no types in this module
+                                'The types of this module could not be read
                             End Try
                         Next assemblyModule
                     End If
@@ -316,11 +322,18 @@ ResolvedTerm:
                     m_Namespaces = New Hashtable
                     If IsNothing(Assembly) = False Then
                         Try
-                            ' If GetTypes throws, the table is left with whatever was added
+                            ' If some types fail to load, the types that did load are used.
+                            ' On any other failure the table is left with whatever was added
                             ' before the failure and is still cached, so the assembly is not
                             ' scanned again.
-                            For Each clrType As System.Type In Assembly.GetTypes
-                                If IsNothing(clrType.Namespace) = False Then
+                            Dim assemblyTypes() As System.Type
+                            Try
+                                assemblyTypes = Assembly.GetTypes
+                            Catch loadEx As ReflectionTypeLoadException
+                                assemblyTypes = loadEx.Types
+                            End Try
+                            For Each clrType As System.Type In assemblyTypes
+                                If IsNothing(clrType) = False AndAlso IsNothing(clrType.Namespace) = False Then
                                     If m_Namespaces.ContainsKey(clrType.Namespace.ToUpper) = False Then
                                         m_Namespaces.Add(clrType.Namespace.ToUpper, clrType.Namespace)
                                     End If

@@ -284,8 +284,8 @@ Public NotInheritable Class ExternalAssembly
 
     Private m_ExternalModules As ExternalModuleCollection
     ''' <summary>
-    ''' Built once, on first read. Modules whose types fail to load are skipped, and the result is
-    ''' an empty collection when there is no assembly.
+    ''' Built once, on first read. Of a module whose types partly fail to load, the types that
+    ''' loaded are used; the result is an empty collection when there is no assembly.
     ''' </summary>
     ReadOnly Property ExternalModules() As ExternalModuleCollection
         Get
@@ -296,8 +296,14 @@ Public NotInheritable Class ExternalAssembly
                     If Not IsNothing(Assembly) Then
                         For Each m As System.Reflection.Module In Assembly.GetModules
                             Try
-                                For Each t As System.Type In m.GetTypes
-                                    If ExternalModule.IsModule(t) Then
+                                Dim types() As System.Type
+                                Try
+                                    types = m.GetTypes
+                                Catch loadEx As ReflectionTypeLoadException
+                                    types = loadEx.Types
+                                End Try
+                                For Each t As System.Type In types
+                                    If Not IsNothing(t) AndAlso ExternalModule.IsModule(t) Then
                                         m_ExternalModules.Add(New ExternalModule(t))
                                     End If
                                 Next t
@@ -314,8 +320,9 @@ Public NotInheritable Class ExternalAssembly
 
     Private m_Namespaces As Hashtable
     ''' <summary>
-    ''' Built once, on first read. If GetTypes throws, the table stays partly filled and is not
-    ''' rebuilt. Setting Nothing forces a rebuild on the next read.
+    ''' Built once, on first read. If some types fail to load, the types that loaded are used; on
+    ''' any other failure the table stays partly filled and is not rebuilt. Setting Nothing forces
+    ''' a rebuild on the next read.
     ''' </summary>
     Property Namespaces() As Hashtable
         Get
@@ -326,10 +333,16 @@ Public NotInheritable Class ExternalAssembly
                     m_Namespaces = New Hashtable
                     If Not IsNothing(Assembly) Then
                         Try
-                            For Each t As System.Type In Assembly.GetTypes
+                            Dim types() As System.Type
+                            Try
+                                types = Assembly.GetTypes
+                            Catch loadEx As ReflectionTypeLoadException
+                                types = loadEx.Types
+                            End Try
+                            For Each t As System.Type In types
                                 ' Types in the global namespace are skipped. When names differ
                                 ' only in case, the casing seen first is kept.
-                                If Not IsNothing(t.Namespace) AndAlso Not m_Namespaces.ContainsKey(t.Namespace.ToUpper) Then
+                                If Not IsNothing(t) AndAlso Not IsNothing(t.Namespace) AndAlso Not m_Namespaces.ContainsKey(t.Namespace.ToUpper) Then
                                     m_Namespaces.Add(t.Namespace.ToUpper, t.Namespace)
                                 End If
                             Next
