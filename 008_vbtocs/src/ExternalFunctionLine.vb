@@ -62,7 +62,7 @@ Public NotInheritable Class ExternalFunctionLine : Inherits ExternalMethodLine
         ' The last As is used because parameters have their own As clauses, e.g. Declare
         ' Function GetValue Lib "mylib" (ByVal a As Integer) As Long gives Long.
         Dim i As Integer = IndexOfLastTokenType(GetType(AsToken))
-        If i = -1 Then Return True
+        If i = -1 OrElse i < IndexOfLastTokenType(GetType(RightParenToken)) Then Return True
         ' An As with nothing after it fails the parse, while no As at all still succeeds with
         ' ReturnType left as Nothing.
         If i = Tokens.ContentsCount - 1 Then Return False
@@ -71,6 +71,7 @@ Public NotInheritable Class ExternalFunctionLine : Inherits ExternalMethodLine
     End Function
 
     Protected Overrides Function TargetLanguageReturnType() As String
+        If ReturnType Is Nothing Then Return "object"
         Return ReturnType.ToTargetLanguage()
     End Function
 
