@@ -168,8 +168,11 @@ Public NotInheritable Class ExternalMemberInfo
 
     Public Overrides ReadOnly Property IsArray() As Boolean
         Get
-            ' This is decided by the declaring type, not by the member's own type.
+            ' For a field or property this is decided by the member's own type. Otherwise the
+            ' declaring type decides.
             Dim t As System.Type = MemberInfo.DeclaringType
+            If TypeOf MemberInfo Is FieldInfo Then t = CType(MemberInfo, FieldInfo).FieldType
+            If TypeOf MemberInfo Is PropertyInfo Then t = CType(MemberInfo, PropertyInfo).PropertyType
             If t.IsArray Then Return True
             Return False
         End Get
@@ -317,7 +320,12 @@ Public NotInheritable Class ExternalMemberInfo
             ' The result is computed once and cached. A failure is not cached, so the next call
             ' tries again.
             If _IsIndexableSet Then Return _IsIndexable
-            Dim t As ExternalType = ExternalType.InstanceFor(m_MemberInfo.GetType)
+            Dim t As ExternalType
+            If m_MemberInfo.MemberType = MemberTypes.Field Then
+                t = ExternalType.InstanceFor(CType(m_MemberInfo, FieldInfo).FieldType)
+            Else
+                t = ExternalType.InstanceFor(m_MemberInfo.GetType)
+            End If
             If t.IsIndexable Then
                 _IsIndexable = True
             ElseIf m_MemberInfo.MemberType = MemberTypes.Property Then

@@ -220,11 +220,13 @@ Public NotInheritable Class ExternalMemberInfo
     End Function
 
     ''' <summary>
-    ''' Tests the declaring type, not the member's own type.
+    ''' A field or property is tested by its own type, any other member by its declaring type.
     ''' </summary>
     Public Overloads Overrides ReadOnly Property IsArray() As Boolean
         Get
             Dim t As Type = MemberInfo.DeclaringType
+            If TypeOf MemberInfo Is FieldInfo Then t = CType(MemberInfo, FieldInfo).FieldType
+            If TypeOf MemberInfo Is PropertyInfo Then t = CType(MemberInfo, PropertyInfo).PropertyType
             If t.IsArray Then
                 Return True
             Else

@@ -327,4 +327,18 @@ Public Class ConversionTests
 		Assert.Contains("event System.EventHandler", cs)
 	End Sub
 
+	' An array field of a referenced type is indexed with brackets after its own name.
+	<Fact>
+	Public Sub ExternalArrayField_IsIndexedWithBrackets()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Paths", _
+			"    Public Function FirstBad() As Char", _
+			"        Dim c As Char = System.IO.Path.InvalidPathChars(0)", _
+			"        Return c", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("char c = System.IO.Path.InvalidPathChars[0];", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
