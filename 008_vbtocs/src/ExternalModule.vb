@@ -33,12 +33,14 @@ Public NotInheritable Class ExternalModule
     Public Shared ReadOnly Property IsModule(ByVal t As System.Type) As Boolean
         Get
             Try
-                ' A module must be a sealed class, and only its first custom attribute is compared
+                ' A module must be a sealed class, and each of its custom attributes is compared
                 ' with the standard module attribute name.
                 If Not t.IsSealed OrElse Not t.IsClass Then Return False
                 Dim attributes() As Object = t.GetCustomAttributes(False)
                 If attributes.Length = 0 Then Return False
-                If attributes(0).ToString = "Microsoft.VisualBasic.CompilerServices.StandardModuleAttribute" Then Return True
+                For Each attribute As Object In attributes
+                    If attribute.ToString = "Microsoft.VisualBasic.CompilerServices.StandardModuleAttribute" Then Return True
+                Next
                 Return False
             Catch ex As System.ExecutionEngineException
                 Return False

@@ -30,8 +30,8 @@ Public NotInheritable Class ExternalModule
     End Property
 
     ''' <summary>
-    ''' A standard module is a sealed class carrying StandardModuleAttribute. Only the first
-    ''' attribute is compared, by its type name. Any failure counts as not a module.
+    ''' A standard module is a sealed class carrying StandardModuleAttribute. Each attribute
+    ''' is compared, by its type name. Any failure counts as not a module.
     ''' </summary>
     Public Shared ReadOnly Property IsModule(ByVal t As Type) _
     As Boolean
@@ -41,12 +41,15 @@ Public NotInheritable Class ExternalModule
                 Return False
                 Dim a() As Object = t.GetCustomAttributes(False)
                 If a.Length = 0 Then Return False
-                If _
-                a(0).ToString = _
-                "Microsoft.VisualBasic.CompilerServices" & _
-                ".StandardModuleAttribute" _
-                Then _
-                Return True Else Return False
+                For Each o As Object In a
+                    If _
+                    o.ToString = _
+                    "Microsoft.VisualBasic.CompilerServices" & _
+                    ".StandardModuleAttribute" _
+                    Then _
+                    Return True
+                Next
+                Return False
             Catch ex As ExecutionEngineException
                 Return False
             Catch ex As Exception
