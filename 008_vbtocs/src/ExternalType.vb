@@ -260,7 +260,7 @@ NEXTTRY:
         bf = BindingFlags.IgnoreCase Or BindingFlags.Instance Or BindingFlags.Public
       End If
       ' The types array selects the property by its index parameter types.
-      Dim pi As PropertyInfo = m_Type.GetProperty(name, bf, Nothing, GetType(Object), types, Nothing)
+      Dim pi As PropertyInfo = m_Type.GetProperty(name, bf, Nothing, Nothing, types, Nothing)
       If pi Is Nothing Then Return Nothing
       Return ExternalMemberInfo.InstanceFor(pi)
     Catch ex As Exception
