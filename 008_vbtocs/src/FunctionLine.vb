@@ -124,8 +124,11 @@ Public Class FunctionLine
         result.Append(vbCrLf & "{")
         If GenerateReturnVariable AndAlso Not IsNothing(Me.Type) Then
             Dim arraySuffix As String = ""
+            If ReturnGenericDefinition IsNot Nothing Then
+                arraySuffix = ReturnGenericDefinition.ToTargetLanguage()
+            End If
             If ArrayDefinition IsNot Nothing Then
-                arraySuffix = ArrayDefinition.ToTargetLanguage()
+                arraySuffix &= ArrayDefinition.ToTargetLanguage()
             End If
             ' For example, return type Integer() gives "int[] returnValue;".
             result.Append(vbCrLf & Me.Type.ToTargetLanguage() & arraySuffix & " returnValue;")
