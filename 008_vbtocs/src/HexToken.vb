@@ -45,7 +45,13 @@ Public NotInheritable Class HexToken
     ''' digits.
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim digits As String = Replace(Me.Value, "&H", "")
+        Dim sign As String = ""
+        Dim digits As String = Me.Value
+        If HasLeadingSign(digits) Then
+            sign = Left(digits, 1)
+            digits = Mid(digits, 2)
+        End If
+        digits = Replace(digits, "&H", "")
         digits = Replace(digits, "&h", "")
         digits = Replace(digits, "&", "")
         digits = Replace(digits, "L", "")
@@ -53,6 +59,6 @@ Public NotInheritable Class HexToken
         digits = Replace(digits, "l", "")
         digits = Replace(digits, "s", "")
         digits = Replace(digits, "%", "")
-        Return "0x" & digits
+        Return sign & "0x" & digits
     End Function
 End Class
