@@ -447,7 +447,8 @@ MarkCollectionParens:
 
             ' A brute-force match does not need the namespace parts inserted by
             ' AddPreceedingNamespace. The token's terms are rebuilt without them and renumbered.
-            If ResolveTermBruteForce(term) AndAlso term.Token.Terms.HasManuallyAddedNamespace() Then
+            If ResolveTermBruteForce(term) Then
+                If term.Token.Terms.HasManuallyAddedNamespace() Then
                 'Delete manually added namespaces
                 Dim tmpTerms As New TermCollection()
                 For Each term2 As Term In term.Token.Terms.Contents
@@ -457,6 +458,7 @@ MarkCollectionParens:
                 Next term2
                 tmpTerms.RenumberTerms()
                 term.Token.Terms = tmpTerms
+                End If
                 Return
             End If
 
