@@ -36,9 +36,9 @@ Public NotInheritable Class InheritsLine
 						cl.GenericDefinition = New TokenCollection(Me.Tokens, lp.LogicalLineIndex, lp.MatchingRightParenToken.LogicalLineIndex)
 					End If
 				End If
-				DirectCast(cl.SuperclassToken, SuperclassReferenceToken).LogicalLineTokenCollection.Line = cl
-				Return True
 			End If
+			DirectCast(cl.SuperclassToken, SuperclassReferenceToken).LogicalLineTokenCollection.Line = cl
+			Return True
 		End If
 		If Parent.IsInterfaceLine Then
 			Dim t As Token = Me.LastLogicalToken

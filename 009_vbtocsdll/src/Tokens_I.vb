@@ -123,9 +123,9 @@ Public NotInheritable Class InheritsLine
 						End If
 					End If
 				End If
-				pcl.SuperclassToken.LogicalLineTokenCollection.Line = Parent
-				Return True
 			End If
+			pcl.SuperclassToken.LogicalLineTokenCollection.Line = Parent
+			Return True
 		End If
 
 		' For an interface every token from the second to the last is taken; the collection
