@@ -32,7 +32,7 @@ Public ReadOnly Property Match(ByVal token As String) As Boolean
 			digits = token
 		End If
 		If IsDigit(Left(digits, 1)) Then
-			If token.IndexOfAny("E.".ToCharArray()) >= 0 Then
+			If token.IndexOfAny("Ee.".ToCharArray()) >= 0 Then
 				Return False
 			End If
 			Return True
