@@ -23,7 +23,7 @@ Public Class LeftFunction
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim str As String
-        str = CallingArgument(0).ToTargetLanguage & ".Substring(0, " & CallingArgument(1).ToTargetLanguage & ")"
+        str = CallingArgument(0).ToTargetLanguage & ".Substring(0, Math.Min(" & CallingArgument(1).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length))"
         Return str
     End Function
 End Class

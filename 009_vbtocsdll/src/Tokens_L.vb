@@ -248,7 +248,7 @@ Public Class LeftFunction
                 Return False
             End If
             ' Matches only when the first token of the first argument is string-typed; Left(s, n)
-            ' gives s.Substring(0, n).
+            ' gives s.Substring(0, Math.Min(n, s.Length)), the whole string when n is past its end.
             If Not CallingArgument(0).Token(0).IsStringType Then
                 Return False
             End If
@@ -263,7 +263,7 @@ Public Class LeftFunction
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim ret As String
-        ret = CallingArgument(0).ToTargetLanguage & ".Substring(0, " & CallingArgument(1).ToTargetLanguage & ")"
+        ret = CallingArgument(0).ToTargetLanguage & ".Substring(0, Math.Min(" & CallingArgument(1).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length))"
         Return ret
 
     End Function

@@ -341,4 +341,18 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' Left with a length past the end of the string gives the whole string, as in VB.
+	<Fact>
+	Public Sub LeftPastTheEnd_GivesTheWholeString()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System", _
+			"Public Class Names", _
+			"    Public Function Short1(ByVal s As String) As String", _
+			"        Return Left(s, 3)", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("return s.Substring(0, Math.Min(3, s.Length));", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
