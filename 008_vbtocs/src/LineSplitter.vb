@@ -45,12 +45,14 @@ Public MustInherit Class LineSplitter
                 lineString = ""
             Else
                 Dim splitarray As ArrayList = SplitLine(lineString)
+                Dim origNbr As Object = Nothing
                 If converted Then
                     ' The shifted entries are gathered first and written afterwards, so a write
                     ' does not overwrite an entry that has not been read yet.
                     Dim newRefs As New Hashtable
                     Dim test As Integer = newLineCount + 1
-                    For y As Integer = test To Me.VBFile.OriginalLineNbr.Count - 1
+                    origNbr = Me.VBFile.OriginalLineNbr(test)
+                    For y As Integer = test To Me.VBFile.OriginalLineNbr.Count
                         ' Later entries move down by the number of extra parts. Splitting into 3
                         ' parts moves the entry at key 5 to key 7.
                         newRefs.Add(y + splitarray.Count - 1, Me.VBFile.OriginalLineNbr(y))
@@ -69,11 +71,11 @@ Public MustInherit Class LineSplitter
                     newLineColl.Add(splitPart)
                     If converted Then
                         If Me.VBFile.OriginalLineNbr.ContainsKey(newLineCount) Then
-                            ' Every part inherits the original line stored under the current
-                            ' physical line number.
-                            Me.VBFile.OriginalLineNbr(newLineCount) = Me.VBFile.OriginalLineNbr(symLineCount)
+                            ' Every part inherits the original line stored for the line being
+                            ' split before the entries were shifted.
+                            Me.VBFile.OriginalLineNbr(newLineCount) = origNbr
                         Else
-                            Me.VBFile.OriginalLineNbr.Add(newLineCount, Me.VBFile.OriginalLineNbr(symLineCount))
+                            Me.VBFile.OriginalLineNbr.Add(newLineCount, origNbr)
                         End If
                     Else
                         ' On a first pass, every part of a split line maps to the same physical
