@@ -149,6 +149,7 @@ Public Module ModDatabase
         Try
             If ModCSharp.TargetLanguage = ModMain.TargetLanguageType.JSharp Then Return rval
             r = ExecStoredProcedure("GetLineFixHistory", "compiler_error_id", compilerErrorId)
+            If r Is Nothing Then Return rval
             Dim compilerErrorIds As New ArrayList
             While r.Read
                 compilerErrorIds.Add(r.GetInt32(0))
@@ -640,6 +641,7 @@ Public Module ModDatabase
 
     Private m_CompilerErrorTypes As New Hashtable
     Function GetCompilerErrorTypeId(ByVal errorCode As String, ByVal isWarning As Boolean) As Integer
+        Dim inserted As Boolean = False
         Try
 TryAgain:
             ' An empty cache is the signal to load every type in one read. Later calls are served
@@ -649,27 +651,30 @@ TryAgain:
                 Dim id As Integer
                 Dim s As String
                 r = ModDatabase.ExecStoredProcedure("GetCompilerErrorTypes")
+                If r IsNot Nothing Then
                 While r.Read
                     id = r.GetValue(0)
                     ' Rows with id 0 are left out of the cache.
                     If id <> 0 Then
                         s = r.GetValue(1)
-                        m_CompilerErrorTypes.Add(s, id)
+                        m_CompilerErrorTypes(s.Trim.ToUpper) = id
                     End If
                 End While
                 r.Close()
+                End If
             End If
-            ' Cache keys are the codes exactly as the database returns them, but lookups use the
-            ' trimmed upper-case form. Stored codes must already be in that form to be found.
+            ' Cache keys are the codes in trimmed upper-case form, the same form the lookups use.
             If m_CompilerErrorTypes.ContainsKey(errorCode.Trim.ToUpper) Then
                 Return m_CompilerErrorTypes(errorCode.Trim.ToUpper)
             Else
                 ' An unknown code is inserted as a new type. The cache is then emptied and the
                 ' jump back reloads it, so the new id is picked up.
+                If inserted Then Return 0
                 ExecStoredProcedure("InsertCompilerErrorType", _
                                     "error_code", errorCode, _
                                     "is_warning", isWarning)
                 m_CompilerErrorTypes = New Hashtable
+                inserted = True
                 GoTo TryAgain
             End If
         Catch ex As Exception

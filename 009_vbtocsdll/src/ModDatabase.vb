@@ -159,10 +159,10 @@ Public Module ModDatabase
         Dim dr As OleDbDataReader = Nothing
         Try
             If TargetLanguage = TargetLanguageType.JSharp Then Return fixList
-            ' With no fix rows the procedure returns Nothing, so the Read below throws; that
-            ' reaches the handler and yields the empty list.
+            ' With no fix rows the procedure returns Nothing, which yields the empty list.
             dr = ExecStoredProcedure("GetLineFixHistory", _
                 "compiler_error_id", compilerErrorId)
+            If dr Is Nothing Then Return fixList
             'GET ALL FIXES
             Dim fixIds As New ArrayList
             ' Ids are collected and the reader closed before any CompilerErrorTable is built, so
