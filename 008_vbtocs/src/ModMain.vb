@@ -586,6 +586,8 @@ Public Module ModMain
                             ' end the string.
                             length += 2
                             i += 1
+                        Else
+                            length += 1
                         End If
                     Case DOUBLE_QUOTE
                         inQuotes = Not inQuotes
@@ -1801,9 +1803,9 @@ reParse:
 
             If IsNothing(t) Then Return Nothing
 
-            ' The cache is keyed by the type's simple name, upper-cased, so two types with the
-            ' same Name in different namespaces share one member table.
-            typeKey = t.Name.ToUpper()
+            ' The cache is keyed by the type's namespace-qualified name, upper-cased, so types with
+            ' the same Name in different namespaces get separate member tables.
+            typeKey = t.ToString().ToUpper()
 
             ' A table is built only on the first request for a type, with that call's
             ' includeProtected. Later calls for the same type get that table whatever they pass.
@@ -1973,7 +1975,7 @@ reParse:
             Next
 
             lhs = Trim(Mid(s, lhsPos, pos1 - lhsPos))
-            rhs = Trim(Mid(s, pos1 + 2, rhsPos - pos1))
+            rhs = Trim(Mid(s, pos1 + 2, rhsPos - pos1 - 1))
             prefix = ""
             If lhsPos > 1 Then
                 prefix = Left(s, lhsPos - 1)
@@ -2257,7 +2259,7 @@ reParse:
 
         ' The pattern needs at least two characters, so one-letter names are handled by the check
         ' above.
-        Dim pattern As String = "^[a-zA-Z_]{1}[a-zA-Z.0-9_]+"
+        Dim pattern As String = "^[a-zA-Z_]{1}[a-zA-Z.0-9_]+$"
         identifierRegex = New Regex(pattern)
         Dim m As Match
         m = identifierRegex.Match(s)

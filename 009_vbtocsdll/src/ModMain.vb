@@ -1964,8 +1964,7 @@ Public Module ModMain
                     ElseIf exp = "null" Then
                         Return """"""
                     ElseIf IsTargetIdentifier(exp) Then
-                        ' Any text that starts like an identifier gets .ToString(), including a
-                        ' call such as f(x).
+                        ' A plain identifier gets .ToString().
                         Return exp & ".ToString()"
                     Else
                         Return "System.Convert.ToString(" & exp & ")"
@@ -2183,8 +2182,8 @@ Public Module ModMain
 
     ''' <summary>
     ''' A single letter counts. Otherwise the text must start with a letter or underscore followed
-    ''' by at least one letter, digit, dot or underscore. The pattern is not anchored at the end, so
-    ''' only the start is checked: "ab(1)" matches, while "_" and "1a" do not.
+    ''' by at least one letter, digit, dot or underscore, up to its end: "a.b1" matches, while "_",
+    ''' "1a", "ab(1)" and "ab+c" do not.
     ''' </summary>
     Public Function IsTargetIdentifier(ByVal s As String) As Boolean
 
@@ -2192,7 +2191,7 @@ Public Module ModMain
             Return True
         End If
 
-        Dim myRegEx As New Regex("^[a-zA-Z_]{1}[a-zA-Z.0-9_]+")
+        Dim myRegEx As New Regex("^[a-zA-Z_]{1}[a-zA-Z.0-9_]+$")
         Dim m As Match = myRegEx.Match(s)
         Return m.Success
 
