@@ -13,7 +13,7 @@ Public NotInheritable Class NamespaceIndexedCollection
         Try
             ' An existing name keeps its collection. Only a new name gets an entry.
             If Not Me.Contains(nameSpaceName) Then
-                Me.Add(nameSpaceName, Nothing)
+                MyBase.Add(nameSpaceName.ToUpper(), New NamespaceLineCollection)
             End If
 
         Catch ex As Exception
