@@ -41,7 +41,7 @@ Public NotInheritable Class OctalToken
             End If
 
 
-            If leadingNumber = "&O" Then
+            If String.Equals(leadingNumber, "&O", StringComparison.OrdinalIgnoreCase) Then
                 Return True
             Else
                 Return False
@@ -53,9 +53,19 @@ Public NotInheritable Class OctalToken
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim s As String
 
-        ' Drops the first two characters and prepends "0". For example, "&O17" becomes "017".
-        s = Right(Value, Value.Length - 2)
-        Return ("0" & s)
+        ' Keeps any sign, drops the prefix and writes the octal digits as hex. For example, "&O17" becomes "0xF".
+        Dim sign As String = ""
+        If HasLeadingSign(Value) Then
+            sign = Left(Value, 1)
+            s = Mid(Value, 4)
+        Else
+            s = Mid(Value, 3)
+        End If
+        Dim digitCount As Integer = 0
+        While digitCount < s.Length AndAlso s(digitCount) >= "0"c AndAlso s(digitCount) <= "7"c
+            digitCount += 1
+        End While
+        Return sign & "0x" & Convert.ToUInt64(Left(s, digitCount), 8).ToString("X") & Mid(s, digitCount + 1)
     End Function
 
 End Class

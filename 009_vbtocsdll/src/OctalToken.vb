@@ -39,7 +39,7 @@ Public NotInheritable Class OctalToken
             Else
                 StartOfToken = Left(token, 2)
             End If
-            If StartOfToken = "&O" Then
+            If UCase(StartOfToken) = "&O" Then
                 Return True
             End If
             Return False

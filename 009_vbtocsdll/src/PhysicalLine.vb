@@ -328,7 +328,7 @@ Public NotInheritable Class PhysicalLine
 								If i < ubnd Then
 									' "&H" and "&O" begin a hex or octal literal, and "&=" is an
 									' operator, so "&" stays in the buffer.
-									If (ca.GetValue(i + 1) = "O" OrElse ca.GetValue(i + 1) = "H") Or ca.GetValue(i + 1) = "=" Then
+									If (ca.GetValue(i + 1) = "O" OrElse ca.GetValue(i + 1) = "o" OrElse ca.GetValue(i + 1) = "H") Or ca.GetValue(i + 1) = "=" Then
 										sBuffer = c
 										iBuiltExpStartPos = i
 									Else
