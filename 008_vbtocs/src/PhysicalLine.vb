@@ -203,7 +203,7 @@ Public NotInheritable Class PhysicalLine
                     Select Case c
                         Case "<"c
                             ' The '<' stays in dateString so the '=' case can join it into "<=".
-                            If CanNextTokenBeAttributeStart(logicalLine) Then
+                            If dateString.Length = 0 AndAlso CanNextTokenBeAttributeStart(logicalLine) Then
                                 inAttribute = True
                                 AddToken(dateString, lastTokenStartPos, logicalLine, inAttribute)
                                 AddAttributeStartToken(x, logicalLine, inAttribute)
@@ -383,10 +383,9 @@ Public NotInheritable Class PhysicalLine
                                 End If
                             End If
                         Case "&"c
-                            If x > 0 Then
                                 ' When '&' directly follows other text, it is kept as part of that
                                 ' token, for example as a type suffix.
-                                If (cs(x - 1) <> " "c) AndAlso (cs(x - 1) <> """"c) AndAlso (cs(x - 1) <> ")"c) Then
+                                If (x > 0) AndAlso (cs(x - 1) <> " "c) AndAlso (cs(x - 1) <> """"c) AndAlso (cs(x - 1) <> ")"c) Then
                                     dateString &= c
                                 Else
                                     AddToken(dateString, lastTokenStartPos, logicalLine, inAttribute)
@@ -407,7 +406,6 @@ Public NotInheritable Class PhysicalLine
                                         dateString = ""
                                     End If
                                 End If
-                            End If
                         Case "="c
                             ' If the pending text is a single operator character, '=' joins it
                             ' into a compound operator such as "<=" or "&=". Otherwise the pending
@@ -611,7 +609,7 @@ Public NotInheritable Class PhysicalLine
         End If
 
         If s.Length = 3 Then
-            If s = "REM" Then
+            If uCaseS = "REM" Then
                 Return True
             Else
                 Return False

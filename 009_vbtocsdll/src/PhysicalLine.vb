@@ -147,7 +147,7 @@ Public NotInheritable Class PhysicalLine
 			Else
 				Select Case c
 					Case "<"
-						If CanNextTokenBeAttributeStart(currentLine) Then
+						If sBuffer.Length = 0 AndAlso CanNextTokenBeAttributeStart(currentLine) Then
 							inAttribute = True
 							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
 							AddAttributeStartToken(i, currentLine, inAttribute)

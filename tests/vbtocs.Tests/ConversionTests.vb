@@ -355,4 +355,22 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A "<" written without spaces after "(" compares; it starts no attribute.
+	<Fact>
+	Public Sub ComparisonWithoutSpaces_StartsNoAttribute()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Order", _
+			"    Public Function Less(ByVal a As Integer, ByVal b As Integer) As Boolean", _
+			"        Return (a<b)", _
+			"    End Function", _
+			"    Public Function More(ByVal a As Integer, ByVal b As Integer) As Boolean", _
+			"        Return (a>b)", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("return (a<b);", cs)
+		Assert.Contains("return (a>b);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
