@@ -198,7 +198,7 @@ Public NotInheritable Class ProjectPctDoneComputer
 
     Private Sub RaisePctDoneEvent()
         If Project Is Nothing Then Return
-        Project.RaiseConversionEvent(ConversionEventType.PctDone, ComputePctDone(), Nothing,  CStr(ComputePctDone()) & " % Done")
+        Project.RaiseConversionEvent(ConversionEventType.PctDone, ComputePctDone(), Nothing,  CStr(ComputePctDone() * 100.0) & " % Done")
 
     End Sub
 

@@ -210,7 +210,7 @@ Public NotInheritable Class ProjectPctDoneComputer
 
     Private Sub RaisePctDoneEvent()
         If Me.Project Is Nothing Then Exit Sub
-        Me.Project.RaiseConversionEvent(ConversionEventType.PctDone, Me.ComputePctDone(), Nothing, Me.ComputePctDone() & " % Done")
+        Me.Project.RaiseConversionEvent(ConversionEventType.PctDone, Me.ComputePctDone(), Nothing, Me.ComputePctDone() * 100.0 & " % Done")
     End Sub
 
     Public Sub SetCurrentTaskPctDone(ByVal pctDone As Double)
