@@ -109,7 +109,9 @@ Public NotInheritable Class PropertyGetLine
                 ' returnValue is declared only when the property type is known; otherwise no
                 ' declaration line is emitted.
                 If Me.GenerateReturnVariable AndAlso Not pl.Type Is Nothing Then
-                    sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & " returnValue;")
+                    Dim jsArrayDefinition As String = ""
+                    If Not IsNothing(pl.ArrayDefinition) Then jsArrayDefinition = pl.ArrayDefinition.ToTargetLanguage()
+                    sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & jsArrayDefinition & " returnValue;")
                 End If
             End If
             ' This is a single pass: each pair of spaces becomes one, so a run of three spaces
@@ -164,7 +166,9 @@ Public NotInheritable Class PropertyGetLine
             sb.Append(vbCrLf)
             sb.Append("{")
             If Me.GenerateReturnVariable AndAlso Not pl.Type Is Nothing Then
-                sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & " returnValue;")
+                Dim methodArrayDefinition As String = ""
+                If Not IsNothing(pl.ArrayDefinition) Then methodArrayDefinition = pl.ArrayDefinition.ToTargetLanguage()
+                sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & methodArrayDefinition & " returnValue;")
             End If
             sb.Replace("  ", " ")
 
