@@ -114,13 +114,13 @@ Public NotInheritable Class PropertySetLine
 
 
         IsInferredType = False
-        If Not Tokens.Token(setPos + 4).IsAsToken Then
+        If Not Tokens.Token(tokenPos + 1).IsAsToken Then
             IsInferredType = True
             TypeName = Nothing
             typeIndex = tokenPos
         Else
-            TypeName = New TypeNameToken(Tokens.Token(setPos + 5))
-            typeIndex = setPos + 5
+            TypeName = New TypeNameToken(Tokens.Token(tokenPos + 2))
+            typeIndex = tokenPos + 2
         End If
 
         ' The definition spans from the name to the type token, or covers the name alone when no
