@@ -3,7 +3,7 @@ Option Explicit On
 
 
 ''' <summary>
-''' Converts RTrim(s) to s.TrimEnd(), but only when RTrim has exactly one argument.
+''' Converts RTrim(s) to s.TrimEnd(" ".ToCharArray()), but only when RTrim has exactly one argument.
 ''' </summary>
 Public Class RTrimFunction
 	Inherits BuiltInStatement
@@ -43,6 +43,6 @@ Public Class RTrimFunction
 	End Function
 	
 	Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-		Return Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd()"
+		Return Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
 	End Function
 End Class ' End RTrimFunction

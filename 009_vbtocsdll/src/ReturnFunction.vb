@@ -1157,8 +1157,8 @@ Public Class RTrimFunction
 
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        ' RTrim(x) becomes x.TrimEnd().
-        Dim argTL As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd()"
+        ' RTrim(x) becomes x.TrimEnd(" ".ToCharArray()): RTrim removes trailing spaces only.
+        Dim argTL As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
         Return argTL
     End Function
 
