@@ -73,7 +73,7 @@ Public NotInheritable Class ReturnLine
             Dim r As RoutineLineAbstract = Me.ContainingRoutineLine
             If r.IsFunctionLine Then
                 If CType(r, FunctionLine).GenerateReturnVariable Then
-                    retVar = "returnValue"
+                    retVar = " returnValue"
                 End If
             End If
         End If

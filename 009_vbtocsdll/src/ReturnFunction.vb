@@ -326,7 +326,7 @@ Public NotInheritable Class ReturnLine
             If (rla.IsFunctionLine) Then
                 Dim fl As vbtocsdll.FunctionLine = CType(rla, vbtocsdll.FunctionLine)
                 If (fl.GenerateReturnVariable) Then
-                    s = "returnValue"
+                    s = " returnValue"
                 End If
             End If
         End If
