@@ -63,6 +63,8 @@ Public Class SplitFunction
                     arg = "'" & s.Value & "'"
                     'Convert "\" to "\\"
                     arg = arg.Replace("\", "\\")
+                    'Convert "'" to "\'"
+                    If s.Value = "'" Then arg = "'\''"
                 End If
             ElseIf o.IsVbCrLfToken Then
                 arg = "'\n'"

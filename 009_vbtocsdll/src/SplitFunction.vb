@@ -40,11 +40,12 @@ Public Class SplitFunction
             If ca2.Token(0).IsStringToken Then
                 Dim st As StringToken
                 st = CType(ca2.Token(0), StringToken)
-                ' A one-character literal becomes a char literal, so "," gives ','. A backslash is
-                ' doubled so it stays a valid C# char.
+                ' A one-character literal becomes a char literal, so "," gives ','. A backslash or a
+                ' quote is escaped so it stays a valid C# char.
                 If st.Value.Length = 1 Then
                     ca2Spec = "'" & st.Value & "'"
                     ca2Spec = ca2Spec.Replace("\", "\\") 'C#-specific: replace backslashes with double-backslash.
+                    If st.Value = "'" Then ca2Spec = "'\''" 'A quote is escaped too.
                 End If
             ElseIf ca2.Token(0).IsVbCrLfToken Then
                 ' vbCrLf is emitted as '\n', so the text splits on the line feed alone.
