@@ -336,11 +336,18 @@ Public NotInheritable Class TargetLanguageCompiler
 					CType(targetFile, VBScriptFile).WriteTargetLinesToConvertedText()
 				Else
 					Try
+						textWriter = Nothing
 						textWriter = New IO.StreamWriter(targetFile.CompleteTargetFileName())
 						targetFile.WriteTargetLinesTo(textWriter)
 						textWriter.Close()
 					Catch ex As Exception
 						HandleException(ex)
+						If Not textWriter Is Nothing Then
+							Try
+								textWriter.Close()
+							Catch
+							End Try
+						End If
 					End Try
 				End If
 			Next

@@ -295,12 +295,19 @@ DoneWithErrors:
                     DirectCast(f, VBScriptFile).WriteTargetLinesToConvertedText()
                     Continue For
                 End If
+                Dim w As System.IO.StreamWriter = Nothing
                 Try
-                    Dim w As New System.IO.StreamWriter(f.CompleteTargetFileName)
+                    w = New System.IO.StreamWriter(f.CompleteTargetFileName)
                     f.WriteTargetLinesTo(w)
                     w.Close()
                 Catch ex As Exception
                     HandleException(ex)
+                    If Not w Is Nothing Then
+                        Try
+                            w.Close()
+                        Catch
+                        End Try
+                    End If
                 End Try
             Next
         End If
