@@ -30,6 +30,8 @@ Public NotInheritable Class TermCollection
 
         If TermArray.ContainsKey(identifier) Then
             array = DirectCast(TermArray(identifier), ArrayList)
+            Me.IsGlobal = Split(Trim(Replace(Replace(identifier, "[", ""), "]", "")), ".")(0).ToUpper = "GLOBAL" AndAlso _
+                token IsNot Nothing AndAlso token.Project.IsVS2005
         Else
             Dim tempIdentifier As String
             Dim terms() As String
@@ -39,7 +41,7 @@ Public NotInheritable Class TermCollection
 
             ' Mid from position 8 skips the six letters of "Global" and the dot, so
             ' "Global.System.IO" splits into "System" and "IO".
-            If terms(0).ToUpper = "GLOBAL" AndAlso token.Project.IsVS2005 Then
+            If terms(0).ToUpper = "GLOBAL" AndAlso token IsNot Nothing AndAlso token.Project.IsVS2005 Then
                 Me.IsGlobal = True
                 terms = Split(Mid(tempIdentifier, 8), ".")
             Else
@@ -218,7 +220,8 @@ Public NotInheritable Class TermCollection
             If currentTerm.ReferencesDefaultProperty = False Then
                 If namespaceName <> "" AndAlso _
                     definedNamespaces.Contains(namespaceName) = False AndAlso _
-                    CType(Me.Token, IdentifierToken).ModuleName <> namespaceName Then
+                    (Not Me.Token().IsIdentifierToken OrElse _
+                    CType(Me.Token, IdentifierToken).ModuleName <> namespaceName) Then
 
                     ' if the previous term is the same as this term's name then 
                     ' they are overloaded methods defined in the same

@@ -58,9 +58,9 @@ Public NotInheritable Class TermCollection
         Else
             termstr = Trim(Replace(Replace(identifier, "[", ""), "]", ""))
             terms = Split(termstr, ".")
-            ' The token is only dereferenced when the first term is GLOBAL, because AndAlso
-            ' stops early.
-            If terms(0).ToUpper = "GLOBAL" AndAlso token.Project.IsVS2005() Then
+            ' The token is only dereferenced when the first term is GLOBAL and a token is given,
+            ' because AndAlso stops early.
+            If terms(0).ToUpper = "GLOBAL" AndAlso Not IsNothing(token) AndAlso token.Project.IsVS2005() Then
                 m_IsGlobal = True
                 ' Mid from position 8 skips the 7 characters of "Global.", so
                 ' "Global.System.IO" becomes "System", "IO".
