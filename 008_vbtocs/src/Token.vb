@@ -687,7 +687,7 @@ Public MustInherit Class Token
         If IsIdentifierReferenceToken() Then
             Dim iReferenceToken As IdentifierReferenceToken = CType(Me, IdentifierReferenceToken)
 
-            If iReferenceToken.Definition.IsVariableNameToken Then
+            If Not IsNothing(iReferenceToken.Definition) AndAlso iReferenceToken.Definition.IsVariableNameToken Then
                 Dim variableToken As VariableConstantNameToken = CType(iReferenceToken.Definition, VariableNameToken)
 
                 Try

@@ -498,7 +498,7 @@ End Function
 
     Dim irt As IdentifierReferenceToken = DirectCast(Me, IdentifierReferenceToken)
     'BEWARE - Once you get past the routine & class name & module name the rest can be types w/o Definitions
-    If irt.Definition.IsVariableNameToken() Then
+    If Not IsNothing(irt.Definition) AndAlso irt.Definition.IsVariableNameToken() Then
       Dim vt As VariableConstantNameToken = DirectCast(irt.Definition, VariableNameToken)
       Try
         Dim s As String = DirectCast(vt.Definition.Type, TypeNameToken).Value
