@@ -606,7 +606,7 @@ Public Class VBProjectFile
             ' With no resolver, loading does not fetch external DTDs or entities.
             doc.XmlResolver = Nothing
             Try
-                doc.Load(FileName)
+                doc.Load(Me.FileName)
                 IsProjectFileValid = True
             Catch
                 IsProjectFileValid = False
@@ -1823,9 +1823,12 @@ Public Class VBProjectFile
                 ModMain.CreateDirectoryIfNeeded(fileName)
                 ' The writer replaces any existing target file.
                 sw = New System.IO.StreamWriter(fileName)
-                file.ConvertToTargetLanguage()
-                file.WriteTargetLinesTo(sw)
-                sw.Close()
+                Try
+                    file.ConvertToTargetLanguage()
+                    file.WriteTargetLinesTo(sw)
+                Finally
+                    sw.Close()
+                End Try
             Next
 
             PctDoneComputer.EndTask()
@@ -2769,10 +2772,10 @@ Public Class VBProjectFile
     End Function
 
     Public Overridable Function IsVS2005() As Boolean
-        ' ProductVersion is compared as a string, not as a number. "8.0.50727" sorts after "8" and
+        ' ProductVersion is compared as a string, and a major version of 10 or more also counts. "8.0.50727" sorts after "8" and
         ' counts as the MSBuild layout, while "7.10.3077" and exactly "8" do not. An unset version
         ' compares as empty and gives False.
-        If m_ProductVersion > "8" Then
+        If m_ProductVersion > "8" OrElse Val(m_ProductVersion) >= 10 Then
             Return True
         Else
             Return False

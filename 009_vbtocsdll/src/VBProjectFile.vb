@@ -1485,9 +1485,12 @@ Partial Public Class VBProjectFile
 				Dim targetPath As String = doc.CompleteTargetFileName
                 ModMain.CreateDirectoryIfNeeded(targetPath)
 				Dim outputStream As New StreamWriter(targetPath)
-				doc.ConvertToTargetLanguage()
-				doc.WriteTargetLinesTo(outputStream)
-				outputStream.Close()
+				Try
+					doc.ConvertToTargetLanguage()
+					doc.WriteTargetLinesTo(outputStream)
+				Finally
+					outputStream.Close()
+				End Try
 			Next doc
 			Me.PctDoneComputer.EndTask()
             Me.PctDoneComputer.StartNextTask()
@@ -2304,7 +2307,7 @@ Partial Public Class VBProjectFile
 
 	Public Overridable Function IsVS2005() As Boolean
 		'only VS2005 projects have a productVersion > 7.x.x
-		If Me.m_ProductVersion > "8" Then Return True
+		If Me.m_ProductVersion > "8" OrElse Val(Me.m_ProductVersion) >= 10 Then Return True
 		Return False
 	End Function
 
