@@ -131,6 +131,8 @@ Public MustInherit Class VariableConstantDeclarationLine
 
         Next
 
+        If Modifiers Is Nothing Then Return False
+
         ' A member of a structure outside a routine takes the structure's visibility. The
         ' structure is forced Public first if it has none.
         If Not Modifiers.IsVisibilitySpecified Then

@@ -105,6 +105,8 @@ Public MustInherit Class VariableConstantDeclarationLine : Inherits NonAggregate
 			End If
 		Next
 
+		If Modifiers Is Nothing Then Return False
+
 		' A structure field without visibility takes the structure's, and a structure with none is
 		' forced public first. Declarations inside a routine are not changed.
 		If Not Modifiers.IsVisibilitySpecified Then
