@@ -137,8 +137,8 @@ Public MustInherit Class VariableConstantDefinition
                 ' Inference needs at least "name = value", that is, two tokens after the name.
                 If afterModifiersLogicalLineIndex + 2 <= endIndex Then
                     ' Try to infer type
-                    IsInferredType = True
                     If CType(line.Tokens.Contents(afterModifiersLogicalLineIndex + 1), Token).IsEqualsToken() Then
+                        IsInferredType = True
                         ' "= New T" names the type directly, so the flag is reset and the type
                         ' is the token after New.
                         If CType(line.Tokens.Contents(afterModifiersLogicalLineIndex + 2), Token).IsNewToken() Then
@@ -307,14 +307,16 @@ Public MustInherit Class VariableConstantDefinition
 
         Me.Type = ExternalType.InstanceFor(pi.ParameterType)
 
-        If Not IsNothing(pi.DefaultValue) Then
+        If Not IsNothing(pi.DefaultValue) AndAlso Not IsDBNull(pi.DefaultValue) Then
             Me.Value = CreateValue()
 
             ' A number that round-trips through Integer becomes an IntegerToken. For example,
             ' 3.0 gives 3, while 2.5 converts to 2, which differs, so it stays a
             ' FloatingPointToken.
             If IsNumeric(pi.DefaultValue) Then
-                If CType(pi.DefaultValue, Integer) = CType(pi.DefaultValue, Double) Then
+                If CType(pi.DefaultValue, Double) >= Integer.MinValue AndAlso _
+                        CType(pi.DefaultValue, Double) <= Integer.MaxValue AndAlso _
+                        CType(pi.DefaultValue, Integer) = CType(pi.DefaultValue, Double) Then
                     Me.Value.Add(New IntegerToken(CType(pi.DefaultValue, Integer)))
                 Else
                     Me.Value.Add(New FloatingPointToken(CType(pi.DefaultValue, Double)))

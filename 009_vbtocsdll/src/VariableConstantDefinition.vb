@@ -137,9 +137,8 @@ Public MustInherit Class VariableConstantDefinition
 				' Without As, the type comes from "= New T" or from the kind of literal after "=";
 				' only New clears IsInferredType, so literal-based types still count as inferred.
 				If namePos + 2 <= endIndex Then
-					IsInferredType = True
-
 					If CType(line.Tokens.Contents(namePos + 1), Token).IsEqualsToken Then
+						IsInferredType = True
 						If CType(line.Tokens.Contents(namePos + 2), Token).IsNewToken Then
 							If namePos + 3 <= endIndex Then
 								Type = New TypeNameToken(CType(line.Tokens.Contents(namePos + 3), Token))
@@ -298,7 +297,8 @@ Public MustInherit Class VariableConstantDefinition
             ' Numeric defaults become an integer token when CInt equals CDbl, e.g. 3.0 gives 3;
             ' otherwise a floating token, e.g. 2.5.
             If IsNumeric(pi.DefaultValue) Then
-                If CInt(pi.DefaultValue) = CDbl(pi.DefaultValue) Then
+                If CDbl(pi.DefaultValue) >= Integer.MinValue AndAlso CDbl(pi.DefaultValue) <= Integer.MaxValue AndAlso _
+                        CInt(pi.DefaultValue) = CDbl(pi.DefaultValue) Then
                     Value.Add(New IntegerToken(CInt(pi.DefaultValue)))
                 Else
                     Value.Add(New FloatingPointToken(CDbl(pi.DefaultValue)))
