@@ -134,10 +134,9 @@ Public Class VariableDefinition
       s.Append(Attributes.ToTargetLanguage)
     End If
     If Not IsNothing(Type) Then
-      ' Square brackets that escape a VB name are stripped. The "]" removal acts on everything
-      ' appended so far.
-      s.Append(Replace(Me.Type.ToTargetLanguage(), "[", ""))
-      s.Replace("]", "")
+      ' Square brackets that escape a VB name are stripped. Both removals act only on the type
+      ' text.
+      s.Append(Replace(Replace(Me.Type.ToTargetLanguage(), "[", ""), "]", ""))
     End If
 
     If Not IsNothing(GenericTypeValues) Then
@@ -195,9 +194,13 @@ Public Class VariableDefinition
       Dim v As String = RemoveOutsideParenthesis(Value.ToTargetLanguage())
       If v.Length > 0 Then
         ' A value starting with "{" is an array literal. It is prefixed with "new", the type and
-        ' the array definition, so Type and ArrayDefinition must both be set here.
-        If Left(v, 1) = "{" Then
-          s.Append("new " & Type.ToTargetLanguage() & ArrayDefinition.ToTargetLanguage() & " ")
+        ' the array definition, each when it is set.
+        If Left(v, 1) = "{" AndAlso Not IsNothing(Type) Then
+          s.Append("new " & Type.ToTargetLanguage())
+          If Not IsNothing(ArrayDefinition) Then
+            s.Append(ArrayDefinition.ToTargetLanguage())
+          End If
+          s.Append(" ")
         End If
         s.Append(v)
       End If

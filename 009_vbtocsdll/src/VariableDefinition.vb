@@ -91,10 +91,8 @@ Public Class VariableDefinition
             sb.Append(Me.Attributes.ToTargetLanguage)
         End If
         If Not IsNothing(Me.Type) Then
-            sb.Append(Replace(CType(Me.Type, IVBConverterObject).ToTargetLanguage(), "[", ""))
-            ' This removal runs over the whole builder, so it also strips "]" from any attribute
-            ' text appended above.
-            sb.Replace("]", "")
+            ' Square brackets that escape a VB name are stripped from the type text only.
+            sb.Append(Replace(Replace(CType(Me.Type, IVBConverterObject).ToTargetLanguage(), "[", ""), "]", ""))
         End If
         If Not GenericTypeValues Is Nothing Then
             sb.Append(Replace(GenericTypeValues.ToTargetLanguage, "< ", "<"))
@@ -154,10 +152,11 @@ Public Class VariableDefinition
             If s.Length > 0 Then
                 'Check if we need to add the new operator.
                 'Const sa() as Integer = {1,2,3,4}
-                If Left(s, 1) = "{" Then
-                    ' Type and ArrayDefinition are dereferenced without a check here, so both must
-                    ' be set whenever the value text starts with "{".
-                    sb.Append("new " & CType(Type, IVBConverterObject).ToTargetLanguage & ArrayDefinition.ToTargetLanguage & " ")
+                If Left(s, 1) = "{" AndAlso Not IsNothing(Type) Then
+                    ' The type and the array definition are written each when it is set.
+                    sb.Append("new " & CType(Type, IVBConverterObject).ToTargetLanguage)
+                    If Not IsNothing(ArrayDefinition) Then sb.Append(ArrayDefinition.ToTargetLanguage)
+                    sb.Append(" ")
                 End If
                 sb.Append(s)
             End If
