@@ -44,6 +44,7 @@ Public NotInheritable Class HandlesClauseToken
     Public Function AddEventHandlerLine(ByVal a As AssignmentLine) As String
         Dim result As String = ""
         Dim e As String = ""
+        Dim accessorAdded As Boolean = False
         Try
             Dim ihct As TermCollection
             Try
@@ -93,6 +94,7 @@ Public NotInheritable Class HandlesClauseToken
                 ' "btn.add_Click".
                 part(UBound(part)) = "add_" & part(UBound(part))
                 e = Join(part, ".")
+                accessorAdded = True
             End If
 
             Dim s1 As String
@@ -123,8 +125,17 @@ Public NotInheritable Class HandlesClauseToken
             result = s1
         Catch ex As Exception
             HandleException(Project, ex)
-            ' On any failure the fallback always uses the "+=" form, whatever the target language.
-            result = e & " += " & EventHandlerClassCreation(EventName, "this." & DirectCast(DirectCast(LogicalLine, SubLine).Name, IdentifierToken).ToTargetLanguage()) & ";"
+            ' On any failure the fallback uses the subscription form of the target language.
+            If TargetLanguage = TargetLanguageType.CSharp Then
+                result = e & " += " & EventHandlerClassCreation(EventName, "this." & DirectCast(DirectCast(LogicalLine, SubLine).Name, IdentifierToken).ToTargetLanguage()) & ";"
+            Else
+                If Not accessorAdded Then
+                    Dim part() As String = e.Split(New Char() {"."c})
+                    part(UBound(part)) = "add_" & part(UBound(part))
+                    e = Join(part, ".")
+                End If
+                result = e & "(" & EventHandlerClassCreation(EventName, "this." & DirectCast(DirectCast(LogicalLine, SubLine).Name, IdentifierToken).ToTargetLanguage()) & ");"
+            End If
         End Try
         Return result
     End Function
