@@ -37,7 +37,7 @@ Public Class ArgumentDefinition
     Public Sub New(ByVal pi As Reflection.ParameterInfo)
         MyBase.new(pi)
         IsOptional = pi.IsOptional
-        IsByVal = pi.IsIn
+        IsByVal = Not pi.ParameterType.IsByRef
         Dim ca() As Object = pi.GetCustomAttributes(True)
         Dim o As Object
         For Each o In ca
