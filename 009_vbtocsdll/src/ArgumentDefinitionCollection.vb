@@ -75,13 +75,26 @@ Public NotInheritable Class ArgumentDefinitionCollection
     Public Function IsClsCompliant() As Boolean
 
         For Each arg As ArgumentDefinition In Contents
-            ' Any argument whose C# type text starts with "U" or "u" makes the list non-compliant.
-            If Not arg.Type Is Nothing AndAlso Microsoft.VisualBasic.Left(DirectCast(arg.Type, IVBConverterObject).ToTargetLanguage.ToUpper, 1) = "U" Then Return False
+            ' Any argument whose C# type is an unsigned integer type makes the list non-compliant.
+            If Not arg.Type Is Nothing AndAlso IsUnsignedIntegerTypeName(DirectCast(arg.Type, IVBConverterObject).ToTargetLanguage) Then Return False
         Next
 
         Return True
 
     End Function
+
+    Private Shared Function IsUnsignedIntegerTypeName(ByVal typeName As String) As Boolean
+        Dim t As String = typeName.Trim.ToUpperInvariant
+        If t.StartsWith("SYSTEM.") Then t = t.Substring(7)
+        Dim cut As Integer = t.IndexOfAny(New Char() {"["c, "?"c})
+        If cut >= 0 Then t = t.Substring(0, cut).TrimEnd
+        Select Case t
+            Case "USHORT", "UINT", "ULONG", "UINT16", "UINT32", "UINT64", "UINTPTR"
+                Return True
+        End Select
+        Return False
+    End Function
+
     Public Function HasParamArrayArgument() As Boolean
         If Me.ContentsCount = 0 Then Return False
         ' A ParamArray can only be the last parameter, so only the last one is checked. An empty
