@@ -34,6 +34,7 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim sb As New StringBuilder()
         Dim s As String
+        Dim group As Integer = 0
         For i As Integer = 0 To Me.ContentsCount - 1
             Dim t As Token = Me.Token(i)
             Dim t2 As Token = t.NextLogicalToken
@@ -44,17 +45,17 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                 i += 1 ' Token 't' was between an open parenth and the keyword "To".  So, skip the "To".
             Else
                 s = t.ToTargetLanguage()
+                ' Only the outer parentheses and their commas make the rank; a call or an index
+                ' inside a bound, as in "(f(a, b))" or "(m(1, 2))", adds nothing.
                 Select Case s
                     Case ", "
-                        sb.Append(s)
-                    Case "("
-                        sb.Append("[")
-                    Case ")"
-                        sb.Append("]")
-                    Case "["
-                        sb.Append(s)
-                    Case "]"
-                        sb.Append(s)
+                        If group = 1 Then sb.Append(s)
+                    Case "(", "["
+                        group += 1
+                        If group = 1 Then sb.Append("[")
+                    Case ")", "]"
+                        If group = 1 Then sb.Append("]")
+                        group -= 1
                     Case " "
                         sb.Append(" ")
                 End Select
@@ -117,8 +118,10 @@ Public NotInheritable Class ArrayDefinitionTokenCollection
                             str &= s
                         End If
                     Case "("
+                        group += 1
                         str &= "["
                     Case ")"
+                        group -= 1
                         str &= "]"
                     Case "["
                         group += 1

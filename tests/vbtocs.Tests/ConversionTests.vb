@@ -373,4 +373,22 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A call with two arguments as the bound of an array is one bound: the array has one
+	' dimension and its size is the call plus one.
+	<Fact>
+	Public Sub ArrayBoundByACall_IsOneDimension()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Sizes", _
+			"    Public Function Pick(ByVal a As Integer, ByVal b As Integer) As Integer", _
+			"        Return a + b", _
+			"    End Function", _
+			"    Public Function Make(ByVal n As Integer) As Integer", _
+			"        Dim a(Pick(n, 2)) As Integer", _
+			"        Return a.Length", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("int[] a = new int[Pick(n, 2) + 1];", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
