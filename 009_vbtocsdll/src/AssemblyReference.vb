@@ -500,7 +500,7 @@ Public NotInheritable Class AssemblyReference
                         bin = SearchSubDirectoriesForFile(dir, n)
                         If bin <> "" Then Exit Do
                         Dim parent As String
-                        parent = System.IO.Directory.GetParent(dir).FullName
+                        If System.IO.Directory.GetParent(dir) Is Nothing Then parent = dir Else parent = System.IO.Directory.GetParent(dir).FullName
                         If parent = dir Then
                             ProjectReferenceAssemblyName = ""
                             Exit Function
@@ -608,6 +608,9 @@ Public NotInheritable Class AssemblyReference
 
             If AssemblyName <> "" Then
                 sb.Append(" Include=""" + AssemblyName + """/>")
+            Else
+                ToTargetLanguage = ""
+                Exit Function
             End If
         Else
             'VS.Net creates zero length strings for some of these attributes which sometimes leads to errors
