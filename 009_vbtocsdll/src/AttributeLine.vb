@@ -58,6 +58,8 @@ Public NotInheritable Class AttributeLine
                 Else
                     s += t.ToTargetLanguage()
                 End If
+            Else
+                s += t.ToTargetLanguage()
             End If
         Next t
 

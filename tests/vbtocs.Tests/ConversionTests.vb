@@ -391,4 +391,22 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' Attribute lines of their own, as AssemblyInfo.vb holds them, are written as C# attributes.
+	<Fact>
+	Public Sub AssemblyAttributeLines_AreKept()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System.Reflection", _
+			"<Assembly: AssemblyTitle(""Demo"")>", _
+			"<Assembly: AssemblyDescription(""d"")>", _
+			"Public Class Info", _
+			"    Public Function Name() As String", _
+			"        Return ""Demo""", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("[assembly:AssemblyTitle(""Demo"")]", cs)
+		Assert.Contains("[assembly:AssemblyDescription(""d"")]", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
