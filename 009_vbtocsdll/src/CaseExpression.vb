@@ -28,7 +28,7 @@ Public NotInheritable Class CaseExpression
           If Left(result, 3).ToUpper() = "IS " Then
             result = Right(result, result.Length - 3)
           ElseIf Left(result, 2).ToUpper() = "= " Then
-            result = Right(result, result.Length - 3)
+            result = Right(result, result.Length - 2)
           Else
             Exit While
           End If
