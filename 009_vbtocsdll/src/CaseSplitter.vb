@@ -77,14 +77,14 @@ Public NotInheritable Class CaseSplitter
     End Function
     ''' <summary>
     ''' A line counts as a comment when it starts with an apostrophe or, in any letter case, with
-    ''' REM.
+    ''' REM followed by a space, a tab or the end of the line.
     ''' </summary>
     Private Function IsCommentLine(ByVal s As String) As Boolean
         Dim s1 As String = Trim(s)
         If Left(s1, 1) = "'" Then
             Return True
         End If
-        If s1.Length > 2 AndAlso Left(s1, 3).ToUpper = "REM" Then
+        If s1.Length > 2 AndAlso Left(s1, 3).ToUpper = "REM" AndAlso (s1.Length = 3 OrElse s1.Chars(3) = " "c OrElse s1.Chars(3) = vbTab.Chars(0)) Then
             Return True
         End If
         Return False

@@ -152,7 +152,8 @@ Public NotInheritable Class CompoundLineSplitter
             Return True
 
         ElseIf str.Length > 2 AndAlso _
-           (Left(str, 3).ToUpper = "REM") Then
+           (Left(str, 3).ToUpper = "REM") AndAlso _
+           (str.Length = 3 OrElse str.Chars(3) = " "c OrElse str.Chars(3) = vbTab(0)) Then
             Return True
         Else
             Return False
