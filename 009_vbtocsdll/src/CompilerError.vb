@@ -302,6 +302,7 @@ Public MustInherit Class CompilerError
                         usedLine = key
                         Exit For
                     Next
+                    Me.Fixed = True
                     GoTo out
                 Else
                     Return False
