@@ -1,5 +1,5 @@
 ''' <summary>
-''' Adds the missing assembly reference named by the error's last word.
+''' Adds the missing assembly reference named in the error text.
 ''' </summary>
 Public NotInheritable Class CompilerErrorCS0011
     Inherits CompilerError
@@ -38,14 +38,20 @@ Public NotInheritable Class CompilerErrorCS0011
     End Function
 
     ''' <summary>
-    ''' Takes the last space-separated word, removes quotes, then removes a trailing period:
+    ''' Takes the last quoted text up to its first comma, or else the last space-separated word,
+    ''' removes quotes, then removes a trailing period:
     ''' "'Foo'." gives "Foo".
     ''' </summary>
     Private Function AssemblyName() As String
         Dim words() As String
         Dim name As String
-        words = Me.ErrorText().Split(" ")
-        name = words(UBound(words))
+        words = Me.ErrorText().Split("'"c)
+        If words.Length >= 3 Then
+            name = words(UBound(words) - 1).Split(","c)(0).Trim()
+        Else
+            words = Me.ErrorText().Split(" ")
+            name = words(UBound(words))
+        End If
         name = Replace(name, "'", "")
         If name.Length > 0 AndAlso Microsoft.VisualBasic.Right(name, 1) = "." Then
             name = Microsoft.VisualBasic.Left(name, name.Length - 1)
