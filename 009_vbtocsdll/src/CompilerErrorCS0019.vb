@@ -156,7 +156,7 @@ Public NotInheritable Class CompilerErrorCS0019
                 InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
                 Return LineBeforeErrorChar
             ElseIf operatorText = "&" Then
-                LineBeforeErrorChar = LineBeforeErrorChar & "System.Convert.ToString(int) " & leftExpression & operatorText & " (int) " & rightExpression & restOfLine
+                LineBeforeErrorChar = LineBeforeErrorChar & ModMain.ConvertToType(leftExpression, "int", LeftType()) & operatorText & ModMain.ConvertToType(rightExpression, "int", RightType()) & restOfLine
                 Fixed = True
                 InsertConversionNote(ModConversionNoteType.ConversionNoteType.Type_converted_for_operator)
                 Return LineBeforeErrorChar
