@@ -35,19 +35,19 @@ Public NotInheritable Class CompilerErrorCS0029
         ' This only offers an alternative line; the main rewrite below runs regardless.
         FixGeneric()
 
-        ' A bool target with "=" after the column is treated as a comparison typed as an
-        ' assignment. Every "=" there becomes "==".
+        ' A bool target with a lone "=" after the column is treated as a comparison typed as an
+        ' assignment. Every lone "=" there becomes "==".
         If (ToType() = "bool") _
-        AndAlso (InStr(origExpression, "=") > 0) Then
+        AndAlso Regex.IsMatch(origExpression, "(?<![=!<>+\-*/%&|^])=(?!=)") Then
             newLine = lineBefore _
-             & Replace(origExpression, "=", "==")
+             & Regex.Replace(origExpression, "(?<![=!<>+\-*/%&|^])=(?!=)", "==")
             Fixed = True
             Return newLine
         End If
 
         If (lineBefore Like "*)") AndAlso
             Not (lineBefore Like "*if (") Then
-            origExpression = "(" & origExpression
+            origExpression = ")" & origExpression
             lineBefore = Left(lineBefore, lineBefore.Length - 1)
         End If
 
@@ -73,7 +73,11 @@ Public NotInheritable Class CompilerErrorCS0029
         ' Handle cases of function prototype line
         If origExpression = "0;" Then
             ' For "0;" a null initialiser is offered as an alternative line.
-            AddAvailableLine(lineBefore & " = null;")
+            If Trim(lineBefore) Like "*=" Then
+                AddAvailableLine(lineBefore & " null;")
+            Else
+                AddAvailableLine(lineBefore & " = null;")
+            End If
 
             Dim words() As String
 
@@ -81,7 +85,7 @@ Public NotInheritable Class CompilerErrorCS0029
             ' Rmembers for something like "DataSet ds = 0;"
             If (UBound(words) = 2) _
             AndAlso (words(2) = "=") Then
-                AddAvailableLine(lineBefore & " = new " & words(0) & "();")
+                AddAvailableLine(lineBefore & " new " & words(0) & "();")
             End If
         End If
 
