@@ -117,7 +117,7 @@ Public NotInheritable Class CompilerErrorCS0030
             ' Any other target type is replaced by object, e.g. "y = (Foo)x;" becomes "y =
             ' (object)x;".
             Case Else
-                lineBefore = originalLineBefore & "object)" & lineAfter
+                lineBefore = lineBefore & "(object)" & lineAfter
                 Fixed = True
                 InsertConversionNote(Forced_type_conversion)
                 Return lineBefore
