@@ -17,11 +17,11 @@ Public NotInheritable Class CompilerErrorCS0037
 
         defaultValue = DefaultValueForType(TypeName())
 
-        ' When the default is "null", "new T" is offered as an alternative line and "0" is used.
+        ' When the default is "null", "0" is offered as an alternative line and "new T()" is used.
         ' The 4 characters of "null" at the column are dropped.
         If defaultValue = "null" Then
-            AddAvailableLine(LineBeforeColumn() & "new " & TypeName() & Right(LineAfterColumn(), LineAfterColumn().Length - 4))
-            FixLine = LineBeforeColumn() & "0" & Right(LineAfterColumn(), LineAfterColumn().Length - 4)
+            AddAvailableLine(LineBeforeColumn() & "0" & Right(LineAfterColumn(), LineAfterColumn().Length - 4))
+            FixLine = LineBeforeColumn() & "new " & TypeName() & "()" & Right(LineAfterColumn(), LineAfterColumn().Length - 4)
             Fixed = True
             Exit Function
         End If

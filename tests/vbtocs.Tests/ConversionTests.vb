@@ -409,4 +409,21 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' CS0037: Nothing given to a Structure becomes "new T()"; "0" was written and never compiled.
+	<Fact>
+	Public Sub CompileAndFix_GivesAStructureItsDefaultForNothing()
+		Dim p As VBScriptProject = Convert( _
+			"Public Structure Pt", _
+			"    Public X As Integer", _
+			"End Structure", _
+			"Public Class Shapes", _
+			"    Public Function Origin() As Pt", _
+			"        Dim p As Pt = Nothing", _
+			"        Return p", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("Pt p = new Pt();", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
