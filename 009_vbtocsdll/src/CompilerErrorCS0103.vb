@@ -39,8 +39,8 @@ Public NotInheritable Class CompilerErrorCS0103
         If sColAfter Like "value()*" Then
             tline = TargetLine.LogicalLine
             If tline IsNot Nothing AndAlso tline.ContainingPropertySetLine IsNot Nothing Then
-                newLine = LineBeforeColumn() & "value" & Right(sColAfter, sColAfter.Length - 6)
-                Return False
+                newLine = LineBeforeColumn() & "value" & Right(sColAfter, sColAfter.Length - 7)
+                Return True
             End If
         End If
 
