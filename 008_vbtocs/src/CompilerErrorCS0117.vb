@@ -40,11 +40,11 @@ Public NotInheritable Class CompilerErrorCS0117
             ' line.
             If IdentifierName() = "returnValue" Then
                 Dim fl As RoutineLineAbstract = Me.LogicalLine.ContainingRoutineLine
-                sb.Append(LineBeforeColumn)
                 ' i is where ".returnValue" starts, so Left(..., i) keeps the dot and the routine
                 ' name goes right after it.
                 i = InStr(LineAfterColumn(), "." & IdentifierName())
                 If i <> 0 Then
+                    sb.Append(LineBeforeColumn)
                     sb.Append(Left(LineAfterColumn(), i))
                     sb.Append(DirectCast(fl.Name, IdentifierToken).ToTargetLanguage(""))
                     Try
@@ -279,11 +279,14 @@ Public NotInheritable Class CompilerErrorCS0117
 WeAreFinished:
 
         ' we have added the "_Renamed" or found the correct field, we can delete potential minimum length prefixes
-        varDeleteLength = IdentifierLengthBackwords(Left(s, i - 2))
-
-        ' i - 2 drops the dot and varDeleteLength drops the qualifier before it, so "Foo.MsgBox("
-        ' becomes "Interaction.MsgBox(".
-        sb.Append(Left(s, i - 2 - varDeleteLength) & correctName)
+        ' A recased member keeps its qualifier and dot. Otherwise i - 2 drops the dot and
+        ' varDeleteLength drops the qualifier before it, so "Foo.MsgBox(" becomes "Interaction.MsgBox(".
+        If FixMethod = ModFixMethod.FixMethod.CS0117_Bad_Case Then
+            sb.Append(Left(s, i - 1) & correctName)
+        Else
+            varDeleteLength = IdentifierLengthBackwords(Left(s, i - 2))
+            sb.Append(Left(s, i - 2 - varDeleteLength) & correctName)
+        End If
 
         sb.Append(Right(s1, s1.Length - errorIdentifier.Length))
 
@@ -312,7 +315,7 @@ WeAreFinished:
             Dim classLineItem As ClassLine
             For Each classLineItem In Me.Project.ClassLines.Contents
                 If String.Compare(DirectCast(classLineItem.Name, IdentifierToken).Value, defaultName, True) = 0 Then
-                    defaultName = classLineItem.Name.FullyQualifiedName & "."
+                    defaultName = classLineItem.Name.FullyQualifiedName
                     Exit For
                 End If
             Next
@@ -321,7 +324,7 @@ WeAreFinished:
 
         End Try
         Dim result As String = IIf(beforeText.Length > length, Left(beforeText, beforeText.Length - length), "")
-        result &= defaultName & Me.LineAfterColumn
+        result &= defaultName & "." & Me.LineAfterColumn
         Return result
     End Function
 
@@ -402,8 +405,13 @@ WeAreFinished:
         End Select
 WeAreFinished:
 
-        ' Keeps everything up to the name, including the dot, and replaces only the name.
-        sb.Append(Left(s, i - 1) & correctName)
+        ' A well-known name replaces the qualified name; otherwise everything up to the name,
+        ' including the dot, is kept and only the name is replaced.
+        If FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case Then
+            sb.Append(Left(s, i - 2 - IdentifierLengthBackwords(Left(s, i - 2))) & correctName)
+        Else
+            sb.Append(Left(s, i - 1) & correctName)
+        End If
         sb.Append(Right(s1, s1.Length - ifx.Length))
         Fixed = True
         Return sb.ToString

@@ -32,10 +32,9 @@ Public NotInheritable Class CompilerErrorCS0117
             If IdentifierName() = "returnValue" Then
                 Dim currentRoutineLine As RoutineLineAbstract = LogicalLine.ContainingRoutineLine
 
-                s.Append(LineBeforeColumn)
-
                 Dim pos As Integer = InStr(LineAfterColumn, "." & IdentifierName)
                 If pos Then
+                    s.Append(LineBeforeColumn)
                     ' Keeps the text up to and including the dot. Mid then resumes after the
                     ' identifier. Example: "x.returnValue;" gives pos 2, keeps "x.", and resumes
                     ' at 14, keeping ";".
@@ -288,10 +287,15 @@ Public NotInheritable Class CompilerErrorCS0117
         End If
 
 FoundIt:
-        ' Removes the qualifier to the left of the dot together with the dot, so newName replaces
-        ' the whole qualified name, not only the member.
-        identifierLength = ModMain.IdentifierLengthBackwords(Left(lt, i - 2))
-        s.Append(Left(lt, i - 2 - identifierLength) & newName)
+        ' A recased member or a ToString() call keeps its qualifier and dot. Otherwise the qualifier
+        ' to the left of the dot is removed together with the dot, so newName replaces the whole
+        ' qualified name, not only the member.
+        If FixMethod = ModFixMethod.FixMethod.CS0117_Bad_Case OrElse newName.StartsWith("ToString().") Then
+            s.Append(Left(lt, i - 1) & newName)
+        Else
+            identifierLength = ModMain.IdentifierLengthBackwords(Left(lt, i - 2))
+            s.Append(Left(lt, i - 2 - identifierLength) & newName)
+        End If
         s.Append(Right(remainder, remainder.Length - name.Length))
         Fixed = True
         Return s.ToString
@@ -319,7 +323,7 @@ FoundIt:
         Try
             For Each c As ClassLine In Project.ClassLines.Contents
                 If String.Compare(c.Name.Value, identName, True) = 0 Then
-                    identName = c.Name.FullyQualifiedName & "."
+                    identName = c.Name.FullyQualifiedName
                     Exit For
                 End If
             Next
@@ -327,7 +331,7 @@ FoundIt:
             HandleException(ex)
         End Try
         Dim result As String = IIf(l.Length > identLenBack, Left(l, l.Length - identLenBack), "")
-        result &= identName & LineAfterColumn()
+        result &= identName & "." & LineAfterColumn()
         Return result
 
     End Function
@@ -416,7 +420,11 @@ FoundIt:
         End Select
 
 FoundIt:
-        s.Append(Left(lt, i - 1) & newName)
+        If FixMethod = ModFixMethod.FixMethod.CS0117_Well_Known_Case Then
+            s.Append(Left(lt, i - 2 - ModMain.IdentifierLengthBackwords(Left(lt, i - 2))) & newName)
+        Else
+            s.Append(Left(lt, i - 1) & newName)
+        End If
         s.Append(Right(remainder, remainder.Length - name.Length))
         Fixed = True
         Return s.ToString
