@@ -16,11 +16,11 @@ Public NotInheritable Class CompilerErrorCS0133
         If Not IsNothing(fixedLine) Then
             Dim t As String
             ' Outside a routine, const becomes "readonly static"; inside a routine, the keyword is
-            ' removed. Every "const" in the text before the column is replaced.
+            ' removed. Every whole-word "const" in the text before the column is replaced.
             If IsNothing(fixedLine.ContainingRoutineLine) Then
-                t = Replace(pre, "const", "readonly static") + post
+                t = System.Text.RegularExpressions.Regex.Replace(pre, "\bconst\b", "readonly static") + post
             Else
-                t = Replace(pre, "const", "") + post
+                t = System.Text.RegularExpressions.Regex.Replace(pre, "\bconst\b", "") + post
             End If
             Fixed = True
             InsertConversionNote(ModConversionNoteType.ConversionNoteType.Const_keyword_removed)

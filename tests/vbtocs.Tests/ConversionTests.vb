@@ -426,4 +426,20 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' CS0133: only the keyword const is dropped, not the "const" inside the constant's name.
+	<Fact>
+	Public Sub CompileAndFix_DropsConstButKeepsTheName()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Sizes", _
+			"    Public Function Half() As Integer", _
+			"        Const constHalf As Integer = CInt(2.5)", _
+			"        Return constHalf", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("int constHalf = System.Convert.ToInt32(2.5);", cs)
+		Assert.Contains("return constHalf;", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
