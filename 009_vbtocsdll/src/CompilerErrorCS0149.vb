@@ -14,18 +14,19 @@ Public NotInheritable Class CompilerErrorCS0149
         post = LineAfterColumn()
 
         Dim rx As System.Text.RegularExpressions.Regex
-        ' Matches an identifier-like run that ends in "(" or ")". The last two matched characters
+        ' Matches an identifier-like run that ends in "()". The last two matched characters
         ' are stripped, so "item();" becomes "item;".
-        rx = New System.Text.RegularExpressions.Regex("^[a-zA-Z_]{1}[a-zA-Z0-9_\(\)\.]+[\(\)]{1}")
+        rx = New System.Text.RegularExpressions.Regex("^[a-zA-Z_]{1}[a-zA-Z0-9_\(\)\.]*\(\)")
         If rx.IsMatch(post) Then
             'that method, event, variable, etc. (which is assumed to be static) has
             'been removed so item() => item
             Dim m As System.Text.RegularExpressions.Match
             m = rx.Match(post)
             pre = pre & Left(post, m.Length - 2) & Right(post, post.Length - m.Length) 'Strip ()
-            ' pre is kept growing here. The code below appends to it again when it does not return
-            ' early.
+            ' pre now holds the whole fixed line, so it is returned here.
             AddAvailableLine(pre) 'Can use this to find the declaration line later (if a subsequate fix changes it).
+            Fixed = True
+            Return pre
         End If
         Dim index As Integer
 
