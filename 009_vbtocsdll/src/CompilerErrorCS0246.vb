@@ -101,8 +101,9 @@ Public NotInheritable Class CompilerErrorCS0246
         If Not IsNothing(VBFile()) Then
             Dim identifier As IdentifierReferenceToken = IdentifierReferenceToken()
             If Not IsNothing(identifier) Then
-                ' Each deleted import name is tried as a qualifier. identifier.Value keeps the
-                ' last attempt when none resolves.
+                ' Each deleted import name is tried as a qualifier. identifier.Value is put
+                ' back when none resolves.
+                Dim originalValue As String = identifier.Value
                 For Each deletedName As String In VBFile.DeletedImportNames
                     identifier.Value = deletedName & "." & TypeName()
                     identifier.ResolveIdentifier(False)
@@ -113,6 +114,7 @@ Public NotInheritable Class CompilerErrorCS0246
                         Return resolvedLine
                     End If
                 Next
+                identifier.Value = originalValue
 
             End If
 
