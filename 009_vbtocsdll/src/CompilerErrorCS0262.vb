@@ -27,16 +27,16 @@ Public Class CompilerErrorCS0262
             Case "internal"
                 replacementAccessor = ""
             Case "public"
-                replacementAccessor = "private"
+                replacementAccessor = ""
             Case "protected"
-                replacementAccessor = "public"
+                replacementAccessor = ""
             Case "private"
-                replacementAccessor = "protected"
+                replacementAccessor = ""
         End Select
 
         ' Example: "internal class Foo" gives "" & " " & " class Foo", and Trim leaves "class
-        ' Foo". For "public partial class Foo" the space after the old word is kept, so two spaces
-        ' follow "private".
+        ' Foo". For "public partial class Foo" the old word is dropped the same way, and Trim
+        ' leaves "partial class Foo".
         result = replacementAccessor & " " & Mid(strippedText, accessorToken.Length + 1)
 
         result = result.Trim()

@@ -442,4 +442,24 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' CS0262: a Friend class with a Partial part; the conflicting modifier is removed, not swapped.
+	<Fact>
+	Public Sub CompileAndFix_PartialPartsKeepOneAccessibility()
+		Dim p As VBScriptProject = Convert( _
+			"Friend Class C", _
+			"    Public Function F() As Integer", _
+			"        Return G()", _
+			"    End Function", _
+			"End Class", _
+			"Partial Class C", _
+			"    Public Function G() As Integer", _
+			"        Return 1", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("internal partial class C", cs)
+		Assert.DoesNotContain("private", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
