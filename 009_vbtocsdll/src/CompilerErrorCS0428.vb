@@ -31,21 +31,23 @@ Public Class CompilerErrorCS0428
                 End If
             End If
 
-            ' When the text starts with a parenthesised group, that group is not copied. Only the
+            ' When the text starts with a parenthesised group, that group is copied as is. The
             ' identifier after it gets "()", followed by the rest of the line.
             If Left(LineAfterColumn, 1) = "(" Then
                 Dim lineEnd As Integer
+                Dim parenGroup As String
                 Dim identEnd As Integer
                 Dim endOfFoundToken As Integer
                 Dim foundToken As String
 
                 lineEnd = FindMatchingRightParen(LineAfterColumn, 0)
+                parenGroup = Left(LineAfterColumn, lineEnd + 1)
                 LineAfterColumn = Mid(LineAfterColumn, lineEnd + 2).Trim()
 
                 identEnd = IdentifierLength(LineAfterColumn)
                 foundToken = Left(LineAfterColumn, identEnd)
                 endOfFoundToken = identEnd
-                result = LineBeforeColumn & foundToken & "()" & Mid(LineAfterColumn, endOfFoundToken + 1)
+                result = LineBeforeColumn & parenGroup & foundToken & "()" & Mid(LineAfterColumn, endOfFoundToken + 1)
                 Fixed = True
                 Return result
             End If
