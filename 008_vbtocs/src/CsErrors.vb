@@ -829,6 +829,7 @@ Public NotInheritable Class CompilerErrorCS0524
         Dim AttributeLine As TargetLine
 
         'First, find the interface that contains the line.
+        If IsNothing(Me.TargetLine) Then Return MyBase.FixLine()
         interfaceLine = Me.TargetLine.ContainingInterfaceLine
         If IsNothing(interfaceLine) Then Return MyBase.FixLine()
         AttributeLine = Me.TargetLine

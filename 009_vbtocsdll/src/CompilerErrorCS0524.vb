@@ -13,7 +13,7 @@ Public NotInheritable Class CompilerErrorCS0524
     ''' Moves the target line out of its interface to just before the interface line.
     ''' </summary>
     Public Overrides Function FixLine() As String
-        Dim il As TargetLine = TargetLine.ContainingInterfaceLine()
+        Dim il As TargetLine = If(IsNothing(TargetLine), Nothing, TargetLine.ContainingInterfaceLine())
         If IsNothing(il) Then Return MyBase.FixLine()
 
         Dim l As TargetLine = TargetLine
