@@ -21,10 +21,9 @@ Public Class CompilerErrorCS0628
             ' "public  int x;".
             ln = "public " & Mid(ln, 10)
             Fixed = True
+            InsertConversionNote(ModConversionNoteType.ConversionNoteType.New_protected_member_changed_to_public)
             Return ln
         End If
-
-        InsertConversionNote(ModConversionNoteType.ConversionNoteType.New_protected_member_changed_to_public)
 
         Return MyBase.FixLine()
     End Function
