@@ -25,7 +25,7 @@ Public NotInheritable Class CompilerErrorCS0654
 
         If Not "["c = Mid(lineAfter, i + s.Length, 1) Then
             sb.Append("()")
-            sb.Append(Right(lineAfter, lineAfter.Length - s.Length))
+            sb.Append(Right(lineAfter, lineAfter.Length - s.Length - i + 1))
         Else
             sb.Append("(")
             Dim depth As Integer = 0
