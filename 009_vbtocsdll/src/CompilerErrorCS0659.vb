@@ -34,7 +34,7 @@ Public NotInheritable Class CompilerErrorCS0659
         ' block.
         ta(3).NextTargetLine = p.NextTargetLine
 
-        Me.TargetLine.NextTargetLine.PreviousTargetLine = ta(3)
+        If p.NextTargetLine IsNot Nothing Then p.NextTargetLine.PreviousTargetLine = ta(3)
         p.NextTargetLine = ta(0)
         PackLines()
         Fixed = True
