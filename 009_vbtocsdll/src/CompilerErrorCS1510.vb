@@ -26,6 +26,7 @@ Public NotInheritable Class CompilerErrorCS1510
             TL.NextTargetLine = TargetLine
             TL.PreviousTargetLine = TargetLine.PreviousTargetLine
             TargetLine.PreviousTargetLine.NextTargetLine = TL
+            TargetLine.PreviousTargetLine = TL
             VBFile.TargetLines.PackLines()
             Dim s As String = lbc & VarName & Right(lac, lac.Length - Literal.Length)
             Fixed = True
