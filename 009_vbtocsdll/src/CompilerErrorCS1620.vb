@@ -65,8 +65,8 @@ Public Class CompilerErrorCS1620
             Return "bool"
         End If
 
-        ' A numeric argument is double if it contains a period. Any other character is skipped, so
-        ' "-3" and "+7" both give int.
+        ' A numeric argument is double if it contains a period or an exponent. Any other character
+        ' is skipped, so "-3" and "+7" both give int.
         If IsNumeric(arg) Then
             For i As Integer = 1 To arg.Length
                 Dim c As String
@@ -80,10 +80,15 @@ Public Class CompilerErrorCS1620
                 If c = "-" Then
                     Continue For
                 End If
-                If c = "." Then
+                If c = "." OrElse c = "e" OrElse c = "E" Then
                     Return "double"
                 End If
             Next
+            Return "int"
+        End If
+
+        ' A division of integer literals is integer arithmetic, even if it also parses as a date.
+        If System.Text.RegularExpressions.Regex.IsMatch(arg, "^\s*\d+(\s*/\s*\d+)+\s*$") Then
             Return "int"
         End If
 
