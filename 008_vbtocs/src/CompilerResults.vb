@@ -46,12 +46,12 @@ Public NotInheritable Class CompilerResults
         Me.CompilerErrors = New CompilerErrorCollection
 
         For Each errorString As String In errorStrings
-            Dim errorText As String
+            Dim errorText As String = ""
             Dim errorDetail As String
-            Dim ColPos As Integer
-            Dim LineNum As Integer
+            Dim ColPos As Integer = 0
+            Dim LineNum As Integer = 0
             Dim errorNums As String
-            Dim fileName As String
+            Dim fileName As String = ""
             Dim firstComma As Integer
             Dim lastParen As Integer
             Dim colonPosition As Integer
@@ -65,7 +65,7 @@ Public NotInheritable Class CompilerResults
             End If
             lastParen = InStr(errorString, "):")
             If firstComma > 0 AndAlso lastParen > 0 AndAlso lastParen > firstComma Then
-                errorNums = Mid(errorString, firstComma + 4 + 1, lastParen - firstComma - 4 - 1)
+                errorNums = Mid(errorString, firstComma + TargetLanguageFileExtension.Length + 2, lastParen - firstComma - TargetLanguageFileExtension.Length - 2)
                 errorNumTokens = errorNums.Split(","c)
                 ' Line and column are read only when both tokens are present. A non-numeric token
                 ' is not converted.
@@ -92,7 +92,7 @@ Public NotInheritable Class CompilerResults
             End If
 
             'Parse for Error Num
-            Dim errorNum As String
+            Dim errorNum As String = ""
 
             ' The error number is the second space-separated word with its colon removed, so "
             ' warning CS0169: text" gives "CS0169". The text is whatever follows the first colon.

@@ -101,9 +101,11 @@ Public NotInheritable Class CompilerResults
         Dim signPos2 As Integer
         Dim filename As String
 
-        ' filename, line, col, stype and err keep their values across iterations, so a string
-        ' lacking a part reuses the value from an earlier string.
+        ' filename, line, col, stype and err are reset for each string, so a string lacking a
+        ' part leaves that part empty or zero.
         For Each es As String In errorStrings
+
+            filename = "" : line = 0 : col = 0 : stype = "" : err = ""
 
             lineNumPos = InStr(es, "." & TargetLanguageFileExtension & "(")
             If lineNumPos > 0 Then
@@ -116,10 +118,10 @@ Public NotInheritable Class CompilerResults
 
             If lineNumPos > 0 AndAlso signPos > 0 AndAlso signPos > lineNumPos Then
                 '  Should now get the line number, which is between these positions
-                s = Mid(es, lineNumPos + 4 + 1, signPos - lineNumPos - 4 - 1)
+                s = Mid(es, lineNumPos + TargetLanguageFileExtension.Length + 2, signPos - lineNumPos - TargetLanguageFileExtension.Length - 2)
                 Dim s2() As String = s.Split(CChar(","))
                 ' Both line and column are set only when a comma is present; a non-numeric part
-                ' leaves the earlier value.
+                ' leaves the value at zero.
                 If UBound(s2) > 0 Then
                     If IsNumeric(s2(0)) Then
                         line = CInt(s2(0))
@@ -243,17 +245,18 @@ Public NotInheritable Class CompilerResults
 
     ''' <summary>
     ''' Keeps each character that IsNumeric accepts; "BC30451" gives 30451. If there are no digits,
-    ''' CInt("") throws.
+    ''' or s is Nothing, it gives 0.
     ''' </summary>
     Private Function ExtractNumber(ByVal s As String) As Integer
         Dim r As String = ""
 
-        For i As Integer = 1 To s.Length
+        For i As Integer = 1 To Len(s)
             If IsNumeric(Mid(s, i, 1)) Then
                 r &= Mid(s, i, 1)
             End If
         Next
 
+        If r = "" Then Return 0
         ExtractNumber = CInt(r)
 
     End Function
