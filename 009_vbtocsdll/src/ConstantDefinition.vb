@@ -69,15 +69,13 @@ Public Class ConstantDefinition
         End If
 
         If Not IsNothing(Me.Type) Then
-            ' Bracket escapes are stripped. sb.Replace removes "]" from everything appended so
-            ' far, attributes included.
-            sb.Append(Replace(DirectCast(Me.Type, IVBConverterObject).ToTargetLanguage, "[", ""))
-            sb.Replace("]", "")
+            ' Bracket escapes are stripped from the type text only.
+            sb.Append(Replace(Replace(DirectCast(Me.Type, IVBConverterObject).ToTargetLanguage, "[", ""), "]", ""))
 
 
         ElseIf Not IsNothing(Me.Value) Then
             ' Guesses the type from the converted value: a quote gives string, an apostrophe gives
-            ' char, a digit gives long. "-5" gets no type.
+            ' char, a digit gives double when a decimal point appears and long otherwise. "-5" gets no type.
             Dim s As String = Left(Me.Value.ToTargetLanguage, 1)
 
             If s = """" Then
@@ -85,7 +83,11 @@ Public Class ConstantDefinition
             ElseIf s = "'" Then
                 sb.Append("char")
             ElseIf IsNumeric(Left(Me.Value.ToTargetLanguage, 1)) Then
-                sb.Append("long")
+                If Me.Value.ToTargetLanguage.Contains(".") Then
+                    sb.Append("double")
+                Else
+                    sb.Append("long")
+                End If
             End If
         End If
 
