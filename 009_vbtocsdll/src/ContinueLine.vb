@@ -85,7 +85,7 @@ Public Class ContinueLine
         ' on are tried.
         While labels.ContainsKey(newName)
             labelIndex += 1
-            newName = labelName + labelIndex.ToString() + ":"
+            newName = Left(labelName, labelName.Length - 1) + labelIndex.ToString() + ":"
         End While
 
         Dim foundLine As AggregateLogicalLine = Nothing
