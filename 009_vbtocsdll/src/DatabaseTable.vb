@@ -18,7 +18,8 @@ Public MustInherit Class DatabaseTable
     Public Sub New(ByVal id As Integer)
         MyBase.New()
         m_isChanged = False
-        ' With id 0, ReadRow returns early and the row stays Nothing.
+        ' With id 0, ReadRow returns early and the row stays empty.
+        row = New System.Collections.Hashtable
         ReadRow(id)
     End Sub
 
