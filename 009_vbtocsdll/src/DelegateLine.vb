@@ -107,9 +107,9 @@ Public Class DelegateLine
         Arguments = Nothing
         Dim ocIndex As Integer = Me(GetType(LeftParenToken))
         Dim ccIndex As Integer = 0
-        ' The first left parenthesis opens the argument list; empty parentheses, with ccIndex
+        ' A left parenthesis right after the name opens the argument list; empty parentheses, with ccIndex
         ' one above ocIndex, leave Arguments empty.
-        If ocIndex <> -1 Then
+        If ocIndex <> -1 AndAlso ocIndex = delegateTokenIndex + 3 Then
             ccIndex = CType(tokens.Contents(ocIndex), LeftParenToken).MatchingRightParenToken.LogicalLineIndex
             If ccIndex = -1 Then Return False
             If ocIndex <> ccIndex - 1 Then
