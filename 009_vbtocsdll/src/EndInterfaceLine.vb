@@ -14,7 +14,7 @@ Public NotInheritable Class EndInterfaceLine
 
     Public Overrides ReadOnly Property ClosesLine() As System.Type
         Get
-            Return GetType(NamespaceLine)
+            Return GetType(InterfaceLine)
         End Get
     End Property
 
