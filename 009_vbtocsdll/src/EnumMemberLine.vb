@@ -78,11 +78,11 @@ Inherits NonAggregateLogicalLine
             If Not Expression Is Nothing Then
                 Dim num As String = Expression.ToTargetLanguage("")
                 ret &= num & ";"
-                ' Only numeric expression text moves the counter, and only upward. A symbolic
+                ' Only numeric expression text moves the counter. A symbolic
                 ' expression leaves it unchanged.
                 If IsNumeric(num) Then
                     Dim n As Integer = CInt(num)
-                    If n > Value Then Value = n
+                    Value = n
                 End If
                 Return ret
             Else
