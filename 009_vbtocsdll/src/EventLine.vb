@@ -210,9 +210,6 @@ GetImplements:
         Else
             ' With an As clause the named delegate type is used for the field, accessors and
             ' casts, and no delegate declaration is emitted.
-            If TargetLanguage = TargetLanguageType.JSharp Then
-                ret = "/** @delegate */" & vbCrLf
-            End If
             If MakeStatic Then
                 ret &= "private static "
             Else
