@@ -85,7 +85,7 @@ Inherits LogicalLine
         ' routine. A label already following that closure is reused instead of adding another.
         l = NextLogicalLine
         Do Until IsNothing(l)
-            If l.IsAggregateClosureLine AndAlso CType(l, AggregateClosureLine).StartingLine.ExitLineType Is Me.GetType Then
+            If l.IsAggregateClosureLine AndAlso CType(l, AggregateClosureLine).StartingLine.ExitLineType Is Me.GetType AndAlso IsContainingLine(CType(l, AggregateClosureLine).StartingLine) Then
                 If l.NextSigificantLine.IsLabelLine Then
                     suffix = CType(l.NextSigificantLine, LabelLine).Name.Value
                 Else
@@ -100,6 +100,14 @@ Inherits LogicalLine
         ' The goto target drops the trailing colon.
         GotoLabel = Left(suffix, suffix.Length - 1)
     End Sub
+
+    Private Function IsContainingLine(ByVal candidate As LogicalLine) As Boolean
+        Dim c As LogicalLine
+        For Each c In ContainingLines
+            If c Is candidate Then Return True
+        Next
+        Return False
+    End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         If GotoLabel = "" Then

@@ -462,4 +462,29 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' An Exit For inside a Do loop that also holds a later For jumps past the outer For, not past
+	' the inner one (which would land inside the Do and loop again).
+	<Fact>
+	Public Sub ExitForFromAnInnerLoop_JumpsPastTheOuterLoop()
+		Dim cs As String = Convert( _
+			"Public Class Walker", _
+			"    Public Function Walk(ByVal n As Integer) As Integer", _
+			"        Dim i As Integer", _
+			"        Dim j As Integer", _
+			"        Dim k As Integer", _
+			"        For i = 1 To 3", _
+			"            Do While j < n", _
+			"                If j = 2 Then Exit For", _
+			"                For k = 1 To 2", _
+			"                    j = j + k", _
+			"                Next", _
+			"            Loop", _
+			"        Next", _
+			"        Return j", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.Contains("goto endOfForLoop;", cs)
+		Assert.Matches("endOfForLoop:\s*return j;", cs)
+	End Sub
+
 End Class
