@@ -62,7 +62,7 @@ Public NotInheritable Class ExternalAssembly
         Get
             ' Case-insensitive prefix test. For example, with Name "System.Data" and the value
             ' "system.data.SqlClient", the result is 2, the number of segments in Name.
-            If Me.Name.ToUpper = Left$(t.Value.ToUpper, Me.Name.ToUpper.Length) Then
+            If Me.Name.Length > 0 AndAlso (Me.Name.ToUpper = t.Value.ToUpper OrElse Me.Name.ToUpper & "." = Left$(t.Value.ToUpper, Me.Name.ToUpper.Length + 1)) Then
                 Return Me.Name.Split(".").Length
             End If
             Return 0
@@ -274,7 +274,7 @@ Public NotInheritable Class ExternalAssembly
         Try
             If Namespaces.ContainsKey(namespaceString) Then Return True
             For Each s As String In Namespaces.Keys
-                If Left(s, namespaceString.Length) = namespaceString Then Return True
+                If Left(s, namespaceString.Length + 1) = namespaceString & "." Then Return True
             Next s
             Return False
         Catch ex As Exception 'occurs when assembly can't be resolved from the GAC.  We end up needing to resolve based on the VB and VB.net namespaces, so we die here.
