@@ -64,8 +64,9 @@ Public NotInheritable Class ExternalFunctionLine
         ' The last As is taken because parameters can carry their own As clauses before the return
         ' type.
         i = Me.IndexOfLastTokenType(GetType(AsToken))
-        ' A function with no As clause is still valid and leaves ReturnType as Nothing.
-        If i = -1 Then Return True
+        ' A function with no As clause after its parameters is still valid and leaves ReturnType
+        ' as Nothing.
+        If i = -1 OrElse i < IndexOfLastTokenType(GetType(RightParenToken)) Then Return True
         ' An As as the final token has no type name after it, so parsing fails.
         If i = Me.Tokens.ContentsCount - 1 Then Return False
         ReturnType = New TypeNameToken(Me.Tokens.Contents(i + 1))
@@ -73,6 +74,7 @@ Public NotInheritable Class ExternalFunctionLine
     End Function
 
     Protected Overrides Function TargetLanguageReturnType() As String
+        If ReturnType Is Nothing Then Return "object"
         Return ReturnType.ToTargetLanguage("")
     End Function
 
