@@ -436,6 +436,12 @@ Public NotInheritable Class ExternalMemberInfo
             If et.IsIndexable Then
                 _IsIndexable = True
             ElseIf _
+            m_MemberInfo.MemberType = MemberTypes.Field Then
+                Dim fi As FieldInfo = _
+                DirectCast(m_MemberInfo, FieldInfo)
+                et = ExternalType.InstanceFor(fi.FieldType)
+                _IsIndexable = et.IsIndexable
+            ElseIf _
             m_MemberInfo.MemberType = MemberTypes.Property Then
                 Dim pi As PropertyInfo = _
                 DirectCast(m_MemberInfo, PropertyInfo)
