@@ -178,7 +178,12 @@ Public MustInherit Class ExternalMethodLine
         x += ",EntryPoint=" & AliasName.ToTargetLanguage("") & ""
         ' ExactSpelling and SetLastError are always emitted. CharSet falls back to Ansi when no
         ' charset modifier is present.
-        x += ", ExactSpelling=true"
+        If Not IsNothing(CharsetModifier) AndAlso _
+        CharsetModifier.ToTargetLanguage("") = "Auto" Then
+            x += ", ExactSpelling=false"
+        Else
+            x += ", ExactSpelling=true"
+        End If
         If Not IsNothing(CharsetModifier) Then
             x += ", CharSet=CharSet." & CharsetModifier.ToTargetLanguage("")
         Else
