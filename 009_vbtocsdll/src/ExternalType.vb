@@ -236,7 +236,7 @@ DoneOK:
 			
 			' types selects the overload by indexer parameter types. An empty array selects a
 			' property without parameters.
-			Dim pi As System.Reflection.PropertyInfo = m_Type.GetProperty(name, bindingFlags, Nothing, GetType(Object), types, Nothing)
+			Dim pi As System.Reflection.PropertyInfo = m_Type.GetProperty(name, bindingFlags, Nothing, Nothing, types, Nothing)
 			
 			If pi Is Nothing Then Return Nothing
 			
