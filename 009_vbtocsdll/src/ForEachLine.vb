@@ -108,6 +108,7 @@ Public NotInheritable Class ForEachLine
 			s.Append(LoopControlVariable.Name(0, -1))
 		End If
 		s.Append(" = ")
+		If Not (LoopControlVariableDef Is Nothing) Then s.Append("(" & LoopControlVariableDef.Type.ToTargetLanguage() & ")")
 		s.Append(enumeratorName)
 		s.Append(".get_Current();")
 		Return s.ToString
