@@ -106,8 +106,11 @@ Public Class FunctionLine
         If GenerateReturnVariable Then
             If Not IsNothing(Type) Then
                 Dim suffix As String = ""
+                If (Not (ReturnGenericDefinition) Is Nothing) Then
+                    suffix = ReturnGenericDefinition.ToTargetLanguage()
+                End If
                 If (Not (ArrayDefinition) Is Nothing) Then
-                    suffix = ArrayDefinition.ToTargetLanguage()
+                    suffix += ArrayDefinition.ToTargetLanguage()
                 End If
                 ad.Append(vbCrLf + CType(Type, IVBConverterObject).ToTargetLanguage + suffix + " returnValue;")
             End If
