@@ -43,9 +43,13 @@ Public Class GenericTypeDefinition
                 Return
             End If
 
-            ' Constraint tokens run from startIndex + 2 to endIndex. Example: for "T As
-            ' IComparable", they start at IComparable.
-            _interfaceDefinition = New TokenCollection(CType(line.Tokens, TokenCollection), startIndex + 2, endIndex)
+            ' Constraint tokens run from startIndex + 2 (startIndex + 3 after "Of") to endIndex.
+            ' Example: for "T As IComparable", they start at IComparable.
+            Dim constraintStart As Integer = startIndex + 2
+            If t.IsOfToken() Then
+                constraintStart += 1
+            End If
+            _interfaceDefinition = New TokenCollection(CType(line.Tokens, TokenCollection), constraintStart, endIndex)
         End If
     End Sub
 
