@@ -45,6 +45,11 @@ Public NotInheritable Class HexToken
         s = Replace(s, "l", "")
         s = Replace(s, "s", "")
         s = Replace(s, "%", "")
-        Return "0x" + s
+        Dim sign As String = ""
+        If HasLeadingSign(s) Then
+            sign = Left(s, 1)
+            s = Mid(s, 2)
+        End If
+        Return sign + "0x" + s
     End Function
 End Class
