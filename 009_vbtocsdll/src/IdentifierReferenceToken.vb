@@ -541,11 +541,11 @@ bypass_resolution:
                 End If
             Next
             If tryQualifyingWithImports = True Then
-                ' The brute-force hit keeps the identifier's terms only after the manually added
-                ' namespace terms are removed and the rest are copied for cache. Any other
-                ' outcome, including a brute-force hit with no manually added namespace, raises
-                ' the event.
-                If ResolveTermBruteForce(term) = True AndAlso term.Token.Terms.HasManuallyAddedNamespace = True Then
+                ' A brute-force hit with manually added namespace terms keeps the identifier's
+                ' terms only after those terms are removed and the rest are copied for cache.
+                ' Only a brute-force miss raises the event.
+                If ResolveTermBruteForce(term) = True Then
+                If term.Token.Terms.HasManuallyAddedNamespace = True Then
 
                     '----- this block of code is an attempted
                     ' fix for those cases where a previously resolved
@@ -567,6 +567,7 @@ bypass_resolution:
                     ' before the collection is swapped in.
                     tempTermCollection.RenumberTerms()
                     term.Token.Terms = tempTermCollection
+                End If
 
                 Else
                     Project.RaiseConversionEvent( _
