@@ -45,6 +45,7 @@ Public MustInherit Class LineSplitter
         Dim CurrentKey As Integer
         Dim CurrentAdditionalLine As String
         Dim OriginalLineWasSplit As Boolean = False
+        Dim FirstPieceLineNbr As Integer
 
         ' A non-empty map means an earlier pass already split lines. Its entries are then shifted
         ' and reused rather than rebuilt from physical line numbers.
@@ -71,7 +72,7 @@ Public MustInherit Class LineSplitter
                         ' Entries after the current line move down by count - 1 to make room. For
                         ' example, splitting into 3 pieces moves entry 5 to 7. They are collected
                         ' first so no entry is overwritten before it is read.
-                        For i = LineNbr + 1 To VBFile.OriginalLineNbr.Count - 1
+                        For i = LineNbr + 1 To VBFile.OriginalLineNbr.Count
                             ReplacementsForLineNbr.Add(i + LinesFromSingleOriginalLine.Count - 1, VBFile.OriginalLineNbr.Item(i))
                         Next i
                         For Each CurrentKey In ReplacementsForLineNbr.Keys
@@ -82,16 +83,17 @@ Public MustInherit Class LineSplitter
                             End If
                         Next CurrentKey
                     End If
+                    FirstPieceLineNbr = LineNbr + 1
                     For Each CurrentAdditionalLine In LinesFromSingleOriginalLine
                         LineNbr += 1
                         NewLines.Add(CurrentAdditionalLine)
                         If OriginalLineWasSplit Then
                             If VBFile.OriginalLineNbr.ContainsKey(LineNbr) Then
                                 ' Every piece inherits the number already recorded for the
-                                ' physical line at OldLineNbr.
-                                VBFile.OriginalLineNbr.Item(LineNbr) = VBFile.OriginalLineNbr.Item(OldLineNbr)
+                                ' current line, found at the first piece's key.
+                                VBFile.OriginalLineNbr.Item(LineNbr) = VBFile.OriginalLineNbr.Item(FirstPieceLineNbr)
                             Else
-                                VBFile.OriginalLineNbr.Add(LineNbr, VBFile.OriginalLineNbr.Item(OldLineNbr))
+                                VBFile.OriginalLineNbr.Add(LineNbr, VBFile.OriginalLineNbr.Item(FirstPieceLineNbr))
                             End If
                         Else
                             VBFile.OriginalLineNbr.Add(LineNbr, OldLineNbr)
