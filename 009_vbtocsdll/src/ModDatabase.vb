@@ -357,6 +357,7 @@ Public Module ModDatabase
                 Return r
             End If
         Catch ex As Exception
+            HandleException(ex)
             Dim s As String
             For Each s In parms
                 nbrParms += 1
@@ -636,33 +637,35 @@ Public Module ModDatabase
             ' Looks up the id for a compiler error code and adds the code to the database when it
             ' is missing. The loop runs at most twice for a new code: load and miss, insert,
             ' reload and hit. Rows with id 0 are never cached, and any failure returns 0.
-            While True
+            For pass As Integer = 1 To 2
 
                 If m_CompilerErrorTypes.Count = 0 Then
                     Dim r As OleDbDataReader = ExecStoredProcedure("GetCompilerErrorTypes")
-                    While r.Read
+                    While r IsNot Nothing AndAlso r.Read
                         Dim id As Integer = CInt(r.GetValue(0))
                         If id <> 0 Then
                             Dim errCode As String = r.GetValue(1)
-                            m_CompilerErrorTypes.Add(errCode, id)
+                            m_CompilerErrorTypes(errCode.Trim.ToUpper) = id
                         End If
                     End While
-                    r.Close()
+                    If r IsNot Nothing Then r.Close()
                 End If
 
-                ' Hashtable keys compare case-sensitively, so the lookup key is trimmed and
-                ' upper-cased. Only codes the database holds in that form will match.
+                ' Hashtable keys compare case-sensitively, so cached keys and the lookup key are
+                ' both trimmed and upper-cased.
                 If m_CompilerErrorTypes.ContainsKey(errorCode.Trim.ToUpper) Then
                     Return m_CompilerErrorTypes(errorCode.Trim.ToUpper)
                 End If
 
+                If pass > 1 Then Exit For
                 ExecStoredProcedure("InsertCompilerErrorType", _
                     "error_code", errorCode, _
                     "is_warning", isWarning)
                 ' Dropping the cache forces a full reload on the next pass, which picks up the id
                 ' of the row just inserted.
                 m_CompilerErrorTypes = New Hashtable
-            End While
+            Next
+            Return 0
         Catch ex As Exception
             HandleException(ex)
             Return 0
