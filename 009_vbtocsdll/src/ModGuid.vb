@@ -12,10 +12,11 @@ Module ModGuid
       result.Add(r.GetValue(""))
 
       For Each s As String In r.GetSubKeyNames()
-        Dim x As RegistryKey = r.OpenSubKey(s)
-        For Each t As String In GetValues(x)
-          result.Add(t)
-        Next
+        Using x As RegistryKey = r.OpenSubKey(s)
+          For Each t As String In GetValues(x)
+            result.Add(t)
+          Next
+        End Using
       Next
       Return result
     Catch ex As Exception
@@ -33,14 +34,18 @@ Module ModGuid
       If IsNothing(r) Then
         Return ""
       End If
-      r = r.OpenSubKey(guid)
+      Using tl As RegistryKey = r
+        r = tl.OpenSubKey(guid)
+      End Using
       If Not IsNothing(r) Then
+        Using r
 
-        For Each s As String In GetValues(r)
-          If File.Exists(s) Then
-            Return s
-          End If
-        Next
+          For Each s As String In GetValues(r)
+            If File.Exists(s) Then
+              Return s
+            End If
+          Next
+        End Using
       End If
       Return ""
     Catch ex As Exception
