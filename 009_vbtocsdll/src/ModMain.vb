@@ -515,6 +515,8 @@ Public Module ModMain
                         If quotes Then
                             length = length + 2
                             i = i + 1
+                        Else
+                            length = length + 1
                         End If
                     Case """"
                         quotes = Not quotes
@@ -1004,9 +1006,9 @@ Public Module ModMain
                 Case "SYSTEM.DATETIME"
                     Return "Convert.ToDateTime(null)"
                 Case "TIMESPAN"
-                    Return "new TimeSpan(null)"
+                    Return "new TimeSpan(0)"
                 Case "SYSTEM.TIMESPAN"
-                    Return "new System.TimeSpan(null)"
+                    Return "new System.TimeSpan(0)"
                 Case "SYSTEM.DRAWING.POINT"
                     Return "new System.Drawing.Point()"
                 Case Else
@@ -1481,10 +1483,11 @@ Public Module ModMain
             Do
                 loc = SearchTargetLineFor(s, fromString)
 
-                ' A match at the same position as the previous replacement ends the loop. This
+                ' A match at the same position as the previous replacement ends the loop, unless
+                ' toString is empty. This
                 ' happens when toString begins with fromString: replacing "a" with "ab" in "a"
                 ' gives "ab" and then finds "a" again at 1, which would otherwise repeat forever.
-                If loc = oldLoc Then
+                If loc = oldLoc AndAlso toString <> "" Then
                     Return s
                 End If
 
@@ -1714,11 +1717,11 @@ Public Module ModMain
             End If
 
             Dim h As Hashtable
-            ' Members are cached per upper-cased short type name (t.Name, without namespace). The
+            ' Members are cached per upper-cased full type name (t.ToString(), with namespace). The
             ' set is built once and reused for later calls with that name, whatever
             ' includeProtected is. For overloads and for names that differ only in case, only the
             ' first member GetMembers returns is kept.
-            Dim fullTypeName As String = t.Name.ToUpper
+            Dim fullTypeName As String = t.ToString().ToUpper
             If Not members.ContainsKey(fullTypeName) Then
                 h = New Hashtable
 
@@ -1889,7 +1892,7 @@ Public Module ModMain
                 End If
             Next
             LeftExp = Trim(Mid(s, leftExpPos, carrotPos - leftExpPos))
-            RightExp = Trim(Mid(s, carrotPos + 2, rightExpEnd - carrotPos))
+            RightExp = Trim(Mid(s, carrotPos + 2, rightExpEnd - carrotPos - 1))
             LeftSideExp = ""
             If leftExpPos > 1 Then LeftSideExp = Left(s, leftExpPos - 1)
             RightSideExp = ""
@@ -2607,7 +2610,7 @@ Public Module ModMain
             last = FindMatchingRightParen(line, start - 1) + 1
 
             ' last = start + 1 means "()" with nothing between.
-            If last = start + 1 OrElse last = -1 Then
+            If last = start + 1 OrElse last = 0 Then
                 Return 0
             End If
 

@@ -487,4 +487,18 @@ Public Class ConversionTests
 		Assert.Matches("endOfForLoop:\s*return j;", cs)
 	End Sub
 
+	' The right operand of ^ ends before the next operator.
+	<Fact>
+	Public Sub PowerFollowedByAnOperator_KeepsTheOperatorOutsideMathPow()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System", _
+			"Public Class Squares", _
+			"    Public Function Next1(ByVal x As Double) As Double", _
+			"        Return x ^ 2 + 1", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("Math.Pow(x, 2)", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
