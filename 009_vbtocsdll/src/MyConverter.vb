@@ -50,7 +50,7 @@ Public Class MyConverter
                                 Case "WRITEALLBYTES" : Convert = "System.IO.File.WriteAllBytes"
                                 Case "WRITEALLTEXT" : Convert = "System.IO.File.WriteAllText"
                                 Case Else
-                                    Convert = "(new Microsoft.VisualBasic.Devices.Computer().FileSystem" & tc.ConcatenateTerms(3)
+                                    Convert = "(new Microsoft.VisualBasic.Devices.Computer().FileSystem)" & tc.ConcatenateTerms(3)
                             End Select
                         Case Else
                             Convert = "(new Microsoft.VisualBasic.Devices.Computer())" & tc.ConcatenateTerms(2)
