@@ -345,6 +345,10 @@ Public MustInherit Class NamedAggregrateLogicalLine
                         ' opens the Of list.
                         GoTo ClassNameAndDefinitionHaveBeenDetermined
 
+                    Else
+                        Arguments = Nothing
+                        classNameRightParenIndex = classNameRightParen.LogicalLineIndex
+                        GoTo ArgumentsHaveBeenDetermined
                     End If
 
                 End If
@@ -365,7 +369,9 @@ Public MustInherit Class NamedAggregrateLogicalLine
         ' return type clause.
         classNameRightParenIndex = 0
         If classNameTokenIndex = -1 Then GoTo ArgumentsHaveBeenDetermined
-        classNameRightParenIndex = DirectCast(Me.Tokens.Contents.Item(classNameTokenIndex), LeftParenToken).MatchingRightParenToken.LogicalLineIndex
+        classNameRightParen = DirectCast(Me.Tokens.Contents.Item(classNameTokenIndex), LeftParenToken).MatchingRightParenToken
+        If classNameRightParen Is Nothing Then Return False
+        classNameRightParenIndex = classNameRightParen.LogicalLineIndex
         ' A "(" with no matching ")" cannot be parsed.
         If classNameRightParenIndex = -1 Then Return False
         ' An empty list "()" has its parentheses side by side, so Arguments stays Nothing.

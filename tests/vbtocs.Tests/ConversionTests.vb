@@ -501,4 +501,17 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A generic method with no argument list: the "(Of T)" list is no argument list.
+	<Fact>
+	Public Sub GenericMethodWithoutArguments_GetsAnEmptyArgumentList()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Names", _
+			"    Public Function KindOf(Of T) As String", _
+			"        Return GetType(T).Name", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("public string KindOf<T>()", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
