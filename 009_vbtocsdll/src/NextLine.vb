@@ -46,12 +46,32 @@ Public Class NextLine
             ' A closed block stops the climb above, so later Next lines that reach this block end
             ' here.
             candidate.IsClosed = True
+            m_ForCount = 1
+            Do While m_ForCount < variableCount AndAlso Not IsNothing(candidate.Parent) AndAlso candidate.Parent.GetType().IsSubclassOf(ClosesLine)
+                candidate = candidate.Parent
+                candidate.IsClosed = True
+                m_ForCount += 1
+            Loop
             ' The closed block becomes the starting line, and the Next line is placed under that
             ' block's own parent.
             StartingLine = candidate
             Return candidate.Parent
         End Get
     End Property
+
+    ' Set by DetermineParent, which the base constructor calls: the number of For blocks closed.
+    Private m_ForCount As Integer
+
+    ''' <summary>
+    ''' One closing brace per For block closed, so "Next j, i" closes both loops.
+    ''' </summary>
+    Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
+        Dim s As String = "}"
+        For i As Integer = 2 To m_ForCount
+            s &= vbCrLf & "}"
+        Next
+        Return s
+    End Function
 
     '-------- NbrNextVariables -------------------------------------------------
     Public ReadOnly Property NbrNextVariables() As Integer

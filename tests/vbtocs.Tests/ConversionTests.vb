@@ -514,4 +514,24 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' "Next j, i" closes both loops: the lines after it are back in the function's body.
+	<Fact>
+	Public Sub NextWithTwoVariables_ClosesBothLoops()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Grid", _
+			"    Public Function Sum(ByVal n As Integer) As Integer", _
+			"        Dim i As Integer", _
+			"        Dim j As Integer", _
+			"        Dim total As Integer = 0", _
+			"        For i = 1 To n", _
+			"            For j = 1 To n", _
+			"                total = total + i * j", _
+			"        Next j, i", _
+			"        Return total", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains(vbLf & vbTab & vbTab & "return total;", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
