@@ -49,10 +49,13 @@ Public NotInheritable Class OctalToken
 
     '-------- ToTargetLanguage ----------------------------------------------------------
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        ' Drops the two-character "&O" prefix and puts a leading zero in its place, so "&O17"
-        ' becomes "017".
-        Dim RightDigits As String = Right(Value, Value.Length - 2)
-        Return "0" & RightDigits
+        ' Keeps any leading sign, drops the two-character "&O" prefix and writes the octal
+        ' digits as a decimal number, so "&O17" becomes "15" and "-&O17" becomes "-15".
+        Dim Sign As String = ""
+        If HasLeadingSign(Value) Then Sign = Left(Value, 1)
+        Dim RightDigits As String = Mid(Value, Sign.Length + 3)
+        Dim OctalDigits As String = Regex.Match(RightDigits, "^[0-7]*").Value
+        Return Sign & Convert.ToUInt64(OctalDigits, 8).ToString() & Mid(RightDigits, OctalDigits.Length + 1)
     End Function
 
 End Class

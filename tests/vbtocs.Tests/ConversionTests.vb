@@ -534,4 +534,17 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' C# has no octal literal: &O17 is written as its value, 15.
+	<Fact>
+	Public Sub OctalLiteral_KeepsItsValue()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Modes", _
+			"    Public Function Mode() As Integer", _
+			"        Dim m As Integer = &O17", _
+			"        Return m", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("int m = 15;", p.ConvertedText())
+	End Sub
+
 End Class
