@@ -235,7 +235,7 @@ Public NotInheritable Class PhysicalLine
 					Case "R"
 						' IsRemark accepts REM alone or followed by a space or tab. i + 5 skips
 						' "REM" and that separator.
-						If IsRemark(Mid(line, i + 1)) Then
+						If sBuffer.Length = 0 AndAlso IsRemark(Mid(line, i + 1)) Then
 							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
 							If ubnd > i + 3 Then
 								AddCommentToken(Mid(line, i + 5), i + 1, currentLine, inAttribute)
@@ -248,7 +248,7 @@ Public NotInheritable Class PhysicalLine
 							sBuffer &= c
 						End If
 					Case "r"
-						If IsRemark(Mid(line, i + 1)) Then
+						If sBuffer.Length = 0 AndAlso IsRemark(Mid(line, i + 1)) Then
 							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
 							If ubnd > i + 3 Then
 								AddCommentToken(Mid(line, i + 5), i + 1, currentLine, inAttribute)
@@ -283,14 +283,21 @@ Public NotInheritable Class PhysicalLine
 							End If
 						End If
 					Case "-"
-						AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
-						sBuffer = c
-						iBuiltExpStartPos = i
-						If i < ubnd Then
-							If Not ca.GetValue(i + 1) = "=" Then
-								AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
-								sBuffer = ""
-								iBuiltExpStartPos = i + 1
+						If sBuffer.Length > 1 AndAlso _
+								Microsoft.VisualBasic.Right(sBuffer, 1).ToUpper = "E" AndAlso _
+								IsNumeric(Microsoft.VisualBasic.Left(sBuffer, sBuffer.Length - 1)) AndAlso _
+								i < ubnd AndAlso IsNumeric(ca.GetValue(i + 1)) Then
+							sBuffer &= c
+						Else
+							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
+							sBuffer = c
+							iBuiltExpStartPos = i
+							If i < ubnd Then
+								If Not ca.GetValue(i + 1) = "=" Then
+									AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
+									sBuffer = ""
+									iBuiltExpStartPos = i + 1
+								End If
 							End If
 						End If
 					Case "*"
@@ -318,28 +325,27 @@ Public NotInheritable Class PhysicalLine
 					Case "&"
 						' After anything but a space, quote or ")", "&" belongs to the current
 						' word, as in the type suffix of "x&".
-						If i > 0 Then
-							If Not ca.GetValue(i - 1) = " " AndAlso _
-									Not ca.GetValue(i - 1) = """" AndAlso _
-									Not ca.GetValue(i - 1) = ")" Then
-								sBuffer &= c
-							Else
-								AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
-								If i < ubnd Then
-									' "&H" and "&O" begin a hex or octal literal, and "&=" is an
-									' operator, so "&" stays in the buffer.
-									If (ca.GetValue(i + 1) = "O" OrElse ca.GetValue(i + 1) = "o" OrElse ca.GetValue(i + 1) = "H") Or ca.GetValue(i + 1) = "=" Then
-										sBuffer = c
-										iBuiltExpStartPos = i
-									Else
-										AddConcatenationToken(i, currentLine, inAttribute)
-										sBuffer = ""
-										iBuiltExpStartPos = i + 1
-									End If
+						If i > 0 AndAlso _
+								Not ca.GetValue(i - 1) = " " AndAlso _
+								Not ca.GetValue(i - 1) = """" AndAlso _
+								Not ca.GetValue(i - 1) = ")" Then
+							sBuffer &= c
+						Else
+							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
+							If i < ubnd Then
+								' "&H" and "&O" begin a hex or octal literal, and "&=" is an
+								' operator, so "&" stays in the buffer.
+								If (ca.GetValue(i + 1) = "O" OrElse ca.GetValue(i + 1) = "o" OrElse ca.GetValue(i + 1) = "H") Or ca.GetValue(i + 1) = "=" Then
+									sBuffer = c
+									iBuiltExpStartPos = i
 								Else
 									AddConcatenationToken(i, currentLine, inAttribute)
 									sBuffer = ""
+									iBuiltExpStartPos = i + 1
 								End If
+							Else
+								AddConcatenationToken(i, currentLine, inAttribute)
+								sBuffer = ""
 							End If
 						End If
 					Case "="

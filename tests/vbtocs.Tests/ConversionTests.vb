@@ -547,4 +547,20 @@ Public Class ConversionTests
 		Assert.Contains("int m = 15;", p.ConvertedText())
 	End Sub
 
+	' A name holding "Rem" is no comment, and the minus of an exponent stays in its number.
+	<Fact>
+	Public Sub NameHoldingRem_AndNegativeExponent_StayWhole()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Rest", _
+			"    Public Function Show(ByVal theRem As Integer) As String", _
+			"        Dim d As Double = 1.5E-3", _
+			"        Return ""n"" & theRem & d", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("public string Show(int theRem)", cs)
+		Assert.Contains("double d = 1.5E-3;", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
