@@ -12,12 +12,12 @@ Public Class PostData
     Public Sub GetMethod(ByVal parString As String)
 
         Try
-            postCgi = postCgi + "?" + parString
+            Dim getCgi As String = postCgi + "?" + parString
             Dim dataStream As Stream
             Dim reader As StreamReader
             Dim request As WebRequest
             Dim response As HttpWebResponse
-            Dim address As New Uri(postCgi)
+            Dim address As New Uri(getCgi)
             request = WebRequest.Create(address)
             response = CType(request.GetResponse(), HttpWebResponse)
             status = response.StatusDescription
@@ -28,6 +28,7 @@ Public Class PostData
             dataStream.Close()
             response.Close()
         Catch ex As Exception
+            status = Nothing
             dataLine = ex.Message
         End Try
 
@@ -48,17 +49,24 @@ Public Class PostData
             byteArray = Encoding.ASCII.GetBytes(parString)
             request.ContentLength = byteArray.Length
             requestStream = request.GetRequestStream()
-            requestStream.Write(byteArray, 0, byteArray.Length)
-            requestStream.Close()
+            Try
+                requestStream.Write(byteArray, 0, byteArray.Length)
+            Finally
+                requestStream.Close()
+            End Try
             response = CType(request.GetResponse(), HttpWebResponse)
-            status = response.StatusDescription
-            responseStream = response.GetResponseStream()
-            reader = New StreamReader(responseStream)
-            dataLine = reader.ReadToEnd()
-            reader.Close()
-            responseStream.Close()
-            response.Close()
+            Try
+                status = response.StatusDescription
+                responseStream = response.GetResponseStream()
+                reader = New StreamReader(responseStream)
+                dataLine = reader.ReadToEnd()
+                reader.Close()
+                responseStream.Close()
+            Finally
+                response.Close()
+            End Try
         Catch ex As Exception
+            status = Nothing
             dataLine = ex.Message
         End Try
 
