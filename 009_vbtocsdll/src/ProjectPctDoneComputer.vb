@@ -201,9 +201,9 @@ Public NotInheritable Class ProjectPctDoneComputer
     End Sub
 
     Public Sub EndTask()
-        ' The measured duration is stored in ticks of 100 ns and becomes this task's weight when
+        ' The measured duration is stored in seconds and becomes this task's weight when
         ' SaveNewTaskWeights runs.
-        Me.NewTaskWeights(Me.CurrentTaskNbr) = Now.Ticks - Me.CurrentTaskStartTime.Ticks
+        Me.NewTaskWeights(Me.CurrentTaskNbr) = (Now() - Me.CurrentTaskStartTime).TotalSeconds
         Me.TaskPctDone(Me.CurrentTaskNbr) = 1.0
         Me.RaisePctDoneEvent()
     End Sub
