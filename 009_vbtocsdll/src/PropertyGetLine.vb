@@ -175,8 +175,11 @@ Public NotInheritable Class PropertyGetLine
                         If Not IsNothing(ln.Type) Then
                             Dim arraySpecifiers As String
                             arraySpecifiers = ""
+                            If Not ln.ReturnGenericDefinition Is Nothing Then
+                                arraySpecifiers = ln.ReturnGenericDefinition.ToTargetLanguage()
+                            End If
                             If Not ln.ArrayDefinition Is Nothing Then
-                                arraySpecifiers = ln.ArrayDefinition.ToTargetLanguage()
+                                arraySpecifiers &= ln.ArrayDefinition.ToTargetLanguage()
                             End If
                             sb.Append(vbNewLine + CType(ln.Type, IVBConverterObject).ToTargetLanguage() + arraySpecifiers + " returnValue;")
                         End If
@@ -201,7 +204,10 @@ Public NotInheritable Class PropertyGetLine
                 If GenerateReturnVariable Then
                     If GenerateReturnVariable Then
                         If Not IsNothing(ln.Type) Then
-                            sb.Append(vbNewLine + CType(ln.Type, IVBConverterObject).ToTargetLanguage() + " returnValue;")
+                            sb.Append(vbNewLine + CType(ln.Type, IVBConverterObject).ToTargetLanguage())
+                            If Not IsNothing(ln.ReturnGenericDefinition) Then sb.Append(ln.ReturnGenericDefinition.ToTargetLanguage())
+                            If Not IsNothing(ln.ArrayDefinition) Then sb.Append(ln.ArrayDefinition.ToTargetLanguage())
+                            sb.Append(" returnValue;")
                         End If
                     End If
                 End If

@@ -563,4 +563,23 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A parameterized property that returns an array becomes a method; its return variable is an
+	' array too.
+	<Fact>
+	Public Sub ArrayPropertyWithParameters_DeclaresAnArrayReturnVariable()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Table", _
+			"    Private m_Data(3) As Integer", _
+			"    Public ReadOnly Property Row(ByVal i As Integer) As Integer()", _
+			"        Get", _
+			"            Row = m_Data", _
+			"        End Get", _
+			"    End Property", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("public int[] Row(int i)", cs)
+		Assert.Contains("int[] returnValue;", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 End Class
