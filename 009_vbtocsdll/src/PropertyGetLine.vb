@@ -193,6 +193,7 @@ Public NotInheritable Class PropertyGetLine
                 sb.Append(ln.Modifiers.ToTargetLanguage())
                 sb.Append(" ")
                 sb.Append(CType(ln.Type, IVBConverterObject).ToTargetLanguage())
+                If Not IsNothing(ln.ReturnGenericDefinition) Then sb.Append(ln.ReturnGenericDefinition.ToTargetLanguage())
                 If Not IsNothing(ln.ArrayDefinition) Then sb.Append(ln.ArrayDefinition.ToTargetLanguage())
                 sb.Append(" ")
                 sb.Append(ln.Name.ToTargetLanguage())

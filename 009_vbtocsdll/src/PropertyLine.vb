@@ -174,6 +174,7 @@ Public Class PropertyLine
                     sb.Append(Modifiers.ToTargetLanguage())
                     sb.Append(" ")
                     If Not IsNothing(Type) Then sb.Append(CType(Type, IVBConverterObject).ToTargetLanguage())
+                    If Not IsNothing(Type) AndAlso Not (Me.ReturnGenericDefinition Is Nothing) Then sb.Append(Me.ReturnGenericDefinition.ToTargetLanguage())
                     If Not IsNothing(ArrayDefinition) Then sb.Append(ArrayDefinition.ToTargetLanguage())
                     sb.Append(" ")
                     sb.Append(NameToTargetLanguage)
