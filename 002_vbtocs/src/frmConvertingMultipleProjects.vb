@@ -27,18 +27,7 @@ Public Class frmConvertingMultipleProjects
     End Sub
 
     Public Sub New(ByVal projectGroupId As Integer)
-        Me.New()
-
-        modVbtocs.SetLanguageName(lblYourProjectsBeingConverted)
-        modVbtocs.SetLanguageName(lblTotalTargetLines)
-        modVbtocs.SetLanguageName(lblTargetLinesInError)
-        modVbtocs.SetLanguageName(lblCongratulations)
-        modVbtocs.SetLanguageName(lblConvertingMultiple)
-        modVbtocs.SetLanguageName(lblCongratulations2)
-        modVbtocs.SetLanguageName(lblManuallyFixCompilerErrors)
-
-        m_ProjectIds = ModDatabase.GetProjectIdsInProjectGroup(projectGroupId)
-        Initialize()
+        Me.New(ModDatabase.GetProjectIdsInProjectGroup(projectGroupId))
     End Sub
 
     Private Sub Initialize()

@@ -42,17 +42,7 @@ Public Class frmConvertingMultipleProjects
     End Sub
 
     Public Sub New(ByVal projectGroupId As Integer)
-        Me.New()
-        SetLanguageName(Me.lblYourProjectsBeingConverted)
-        SetLanguageName(Me.lblTotalTargetLines)
-        SetLanguageName(Me.lblTargetLinesInError)
-        SetLanguageName(Me.lblCongratulations)
-        SetLanguageName(Me.lblConvertingMultiple)
-        SetLanguageName(Me.lblCongratulations2)
-        SetLanguageName(Me.lblManuallyFixCompilerErrors)
-
-        m_ProjectIds = GetProjectIdsInProjectGroup(projectGroupId)
-        Initialize()
+        Me.New(GetProjectIdsInProjectGroup(projectGroupId))
     End Sub
 
     Private Sub Initialize()

@@ -260,9 +260,9 @@ Public NotInheritable Class PhysicalLine
 						Else
 							sBuffer &= c
 						End If
-					Case "+"
-						' Keeps the sign of an exponent inside a number. For "1E+5" the buffer is
-						' "1E", "1" is numeric and the next character "5" is numeric.
+					Case "+", "-"
+						' Keeps the sign of an exponent inside a number. For "1E+5" or "1E-5" the
+						' buffer is "1E", "1" is numeric and the next character "5" is numeric.
 						If sBuffer.Length > 1 AndAlso _
 								Microsoft.VisualBasic.Right(sBuffer, 1).ToUpper = "E" AndAlso _
 								IsNumeric(Microsoft.VisualBasic.Left(sBuffer, sBuffer.Length - 1)) AndAlso _
@@ -274,24 +274,6 @@ Public NotInheritable Class PhysicalLine
 							iBuiltExpStartPos = i
 							' When "=" follows, the operator stays in the buffer so the "=" case
 							' emits "+=" as one token. The same holds for "-", "*" and "/".
-							If i < ubnd Then
-								If Not ca.GetValue(i + 1) = "=" Then
-									AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
-									sBuffer = ""
-									iBuiltExpStartPos = i + 1
-								End If
-							End If
-						End If
-					Case "-"
-						If sBuffer.Length > 1 AndAlso _
-								Microsoft.VisualBasic.Right(sBuffer, 1).ToUpper = "E" AndAlso _
-								IsNumeric(Microsoft.VisualBasic.Left(sBuffer, sBuffer.Length - 1)) AndAlso _
-								i < ubnd AndAlso IsNumeric(ca.GetValue(i + 1)) Then
-							sBuffer &= c
-						Else
-							AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
-							sBuffer = c
-							iBuiltExpStartPos = i
 							If i < ubnd Then
 								If Not ca.GetValue(i + 1) = "=" Then
 									AddToken(sBuffer, iBuiltExpStartPos, currentLine, inAttribute)
