@@ -11,18 +11,17 @@ Public NotInheritable Class CompilerErrorCS0221
 
     Overrides Function FixLine() As String
 
-        ' Here "before" holds the text after the column, and "after" holds the text before it.
-        Dim before As String = LineAfterColumn()
-        Dim after As String = LineBeforeColumn()
+        Dim lineAfter As String = LineAfterColumn()
+        Dim lineBefore As String = LineBeforeColumn()
         ' This applies only when the column follows the cast's "(".
-        If after.Length > 0 AndAlso Right(after, 1) = "(" Then
+        If lineBefore.Length > 0 AndAlso Right(lineBefore, 1) = "(" Then
 
-            Dim p As Integer = InStr(before, ") ")
-            Dim s As String = Mid(before, p + 2)
+            Dim p As Integer = InStr(lineAfter, ") ")
+            Dim s As String = Mid(lineAfter, p + 2)
             Dim length As Integer = ExpressionLength(s)
-            ' e.g. after "x = (" and before "int) 4000000000;": p = 4 and the expression is 10
+            ' e.g. lineBefore "x = (" and lineAfter "int) 4000000000;": p = 4 and the expression is 10
             ' long, giving "x =  unchecked((int) 4000000000);".
-            Dim line As String = Left(after, after.Length - 1) + " unchecked((" + Left(before, p + 1 + length) + ")" + Right(before, before.Length - p - 1 - length)
+            Dim line As String = Left(lineBefore, lineBefore.Length - 1) + " unchecked((" + Left(lineAfter, p + 1 + length) + ")" + Right(lineAfter, lineAfter.Length - p - 1 - length)
             InsertConversionNote(ModConversionNoteType.ConversionNoteType.Unchecked_syntax_used)
             Fixed = True
             Return line
