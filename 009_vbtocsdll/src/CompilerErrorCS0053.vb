@@ -16,7 +16,7 @@ Public NotInheritable Class CompilerErrorCS0053
 
     Protected Overrides Function LogicalLineToChangeVisibilityOn() As LogicalLine
         Dim errorLine As LogicalLine
-        Dim deltagLine As VariableDeclarationLine
+        Dim delegVarLine As VariableDeclarationLine
         Dim delegVar As VariableDefinition
         Dim typeDefLine As LogicalLine
 
@@ -42,9 +42,9 @@ Public NotInheritable Class CompilerErrorCS0053
             Return Nothing
         End If
 
-        deltagLine = errorLine
+        delegVarLine = errorLine
         ' Only the first definition on the declaration line is examined.
-        delegVar = deltagLine.Definitions.Contents(0)
+        delegVar = delegVarLine.Definitions.Contents(0)
 
         If delegVar Is Nothing Then
             Return Nothing
