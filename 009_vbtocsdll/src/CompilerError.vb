@@ -189,7 +189,7 @@ Public MustInherit Class CompilerError
             ' For CS0654 reported on a closing bracket, the fix is aimed at the line before it.
             If tl.IsEndingBracket AndAlso _
              cError.ErrorNumber = "CS0654" Then
-                tl = CType(tl.PreviousTargetLine, TargetLine)
+                tl = tl.PreviousTargetLine
             End If
             Return tl
         Catch ex As Exception
