@@ -181,8 +181,7 @@ BestFitNamespace:
     End Sub
     Private Function MakeNewLineFromNewIdentifier(ByVal newIdent As String) As String
         Dim colAfter As String = LineAfterColumn()
-        Dim newLine As String = LineBeforeColumn() & newIdent & Mid(colAfter, ModMain.IdentifierLength(colAfter) + 1)
-        Return newLine
+        Return LineBeforeColumn() & newIdent & Mid(colAfter, ModMain.IdentifierLength(colAfter) + 1)
     End Function
 	
 	''' <summary>
