@@ -17,7 +17,7 @@ Public NotInheritable Class CompilerErrorCS0246
     Public Overrides Function FixLine() As String
         Dim lineBefore As String = LineBeforeColumn()
         Dim lineAfter As String = LineAfterColumn()
-        Dim typeName2 As String
+        Dim aliasedLine As String
         Dim curLine2 As String = LineBeforeColumn()
         ' A leading "@" is removed, e.g. "@Foo x" becomes "Foo x".
         If lineAfter.Length > 0 AndAlso Left(lineAfter, 1) = "@" Then
@@ -52,9 +52,9 @@ Public NotInheritable Class CompilerErrorCS0246
             ' Import aliases are compared ignoring case, and the alias is replaced by the type it
             ' names.
             If imp.AliasName IsNot Nothing AndAlso imp.AliasName.Value.ToUpper() = TypeName.ToUpper() Then
-                typeName2 = curLine2 & imp.TypeNameString & Mid(lineAfter, TypeName.Length + 1)
+                aliasedLine = curLine2 & imp.TypeNameString & Mid(lineAfter, TypeName.Length + 1)
                 Fixed = True
-                Return typeName2
+                Return aliasedLine
             End If
         Next
 
