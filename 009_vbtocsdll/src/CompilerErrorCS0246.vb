@@ -71,8 +71,7 @@ Public NotInheritable Class CompilerErrorCS0246
         Dim newValue As String = FixWellKnownCase(ident)
         If newValue <> "" Then
             Fixed = True
-            Dim newLine As String = curLine2 + newValue + Mid(lineAfter, ident.Length + 1)
-            Return newLine
+            Return curLine2 + newValue + Mid(lineAfter, ident.Length + 1)
         ElseIf Char.IsLower(Left(lineAfter, 1).ToCharArray()(0)) AndAlso Not lineAfter Like "with_*" Then
             Fixed = True
             Dim changedLine As String = lineBefore & ChangeCase(lineAfter)
