@@ -15,10 +15,10 @@ Public NotInheritable Class CompilerErrorCS0252
     ''' </summary>
     Public Overrides Function FixLine() As String
         Dim lineAfter As String = LineAfterColumn()
-        Dim typeName2 As String
+        Dim leftSide As String
         Dim i As Integer = ModMain.ExpressionLength(lineAfter)
-        typeName2 = Left(lineAfter, i)
-        Dim newLine As String = LineBeforeColumn() & "(" & TypeName() & ") " & typeName2 & Mid(lineAfter, i + 1)
+        leftSide = Left(lineAfter, i)
+        Dim newLine As String = LineBeforeColumn() & "(" & TypeName() & ") " & leftSide & Mid(lineAfter, i + 1)
         Fixed = True
         InsertConversionNote(ModConversionNoteType.ConversionNoteType.Left_side_casted)
         Return newLine
