@@ -48,33 +48,33 @@ Public NotInheritable Class CompilerErrorCS0165
         'Otherwise we didn't find the variable definition line if a LocalVariableDeclaration type.  
         'Look for a normal variable definition line to fix
 
-        Dim tempTargetLine As LogicalLine = errorLine
+        Dim searchLine As LogicalLine = errorLine
 
         ' With no earlier logical line there is nothing to search, so the error is reported and
         ' the line is left unchanged.
-        If IsNothing(tempTargetLine.PreviousLogicalLine) Then
+        If IsNothing(searchLine.PreviousLogicalLine) Then
             ErrorFixingCompilerError("Cannot find variable definition for " & VarName() & " in CompilerErrorCS0165. ")
             Return MyBase.FixLine
         End If
 
         'find the variable definition line
-        While (Not IsNothing(tempTargetLine)) AndAlso _
-            Not tempTargetLine.IsNamedAggregateLogicalLine()
+        While (Not IsNothing(searchLine)) AndAlso _
+            Not searchLine.IsNamedAggregateLogicalLine()
 
             'try to find a variable definition to default initialize
-            If tempTargetLine.IsVariableDeclarationLine() Then
-                Dim v As VariableDeclarationLine = CType(tempTargetLine, VariableDeclarationLine)
+            If searchLine.IsVariableDeclarationLine() Then
+                Dim v As VariableDeclarationLine = CType(searchLine, VariableDeclarationLine)
                 ' Second pass: walk upward, stopping at a named aggregate line, and give a default
                 ' value to the first definition whose name matches, ignoring case.
                 For Each defn As VariableDefinition In v.Definitions.contents
                     If defn.Name.Value.ToUpper = VarName().ToUpper Then
-                        Dim beforeText As String = tempTargetLine.TargetLineText().Trim
+                        Dim beforeText As String = searchLine.TargetLineText().Trim
                         defn.CreateDefaultValue()
-                        tempTargetLine.File.TargetLines.ReconvertLogicalLine(tempTargetLine)
+                        searchLine.File.TargetLines.ReconvertLogicalLine(searchLine)
                         Fixed = True
                         InsertConversionNote(ModConversionNoteType.ConversionNoteType.Local_variable_assigned_default_value, _
-                            tempTargetLine.File.Id, tempTargetLine.Project.Id, tempTargetLine.TargetLineNbr, _
-                            beforeText, tempTargetLine.TargetLineText().Trim, tempTargetLine.OriginalLineNumber, tempTargetLine.PhysicalLine.Text.Trim())
+                            searchLine.File.Id, searchLine.Project.Id, searchLine.TargetLineNbr, _
+                            beforeText, searchLine.TargetLineText().Trim, searchLine.OriginalLineNumber, searchLine.PhysicalLine.Text.Trim())
                         Return MyBase.FixLine()
                     End If
                 Next
@@ -83,26 +83,26 @@ Public NotInheritable Class CompilerErrorCS0165
             ' With no previous logical line, the walk crosses to the target line just before this
             ' line's first target line. If that target line is missing, the caught exception ends
             ' the walk.
-            If IsNothing(tempTargetLine.PreviousLogicalLine) Then
+            If IsNothing(searchLine.PreviousLogicalLine) Then
                 Try
-                    Dim startLine As TargetLine = CType(tempTargetLine.TargetLines.Index(0), TargetLine)
-                    tempTargetLine = startLine.PreviousTargetLine.LogicalLine
+                    Dim startLine As TargetLine = CType(searchLine.TargetLines.Index(0), TargetLine)
+                    searchLine = startLine.PreviousTargetLine.LogicalLine
                 Catch
-                    tempTargetLine = Nothing
+                    searchLine = Nothing
                 End Try
             Else
-                tempTargetLine = tempTargetLine.PreviousLogicalLine
+                searchLine = searchLine.PreviousLogicalLine
             End If
 
         End While
 
         'hack so that "returnValue" is fixed up if the code is generated
         'by the converter.
-        If VarName() = "returnValue" AndAlso Not IsNothing(tempTargetLine) AndAlso _
-            tempTargetLine.IsFunctionLine Then
+        If VarName() = "returnValue" AndAlso Not IsNothing(searchLine) AndAlso _
+            searchLine.IsFunctionLine Then
             ' This case applies only when the walk stopped on a function line and the variable is
             ' "returnValue".
-            Dim fnLine As FunctionLine = CType(tempTargetLine, FunctionLine)
+            Dim fnLine As FunctionLine = CType(searchLine, FunctionLine)
             Dim t As TargetLine = CType(fnLine.TargetLines.Last, TargetLine)
             ' The function's last target line must read as the function's target type followed by
             ' " returnValue;".
@@ -117,8 +117,8 @@ Public NotInheritable Class CompilerErrorCS0165
                     DefaultValueForType(CType(fnLine.Type, IVBConverterObject).ToTargetLanguage("")) + ";"
                 Fixed = True
                 InsertConversionNote(ModConversionNoteType.ConversionNoteType.Local_variable_assigned_default_value, _
-                    tempTargetLine.File.Id, tempTargetLine.Project.Id, tempTargetLine.TargetLineNbr, _
-                    beforeText, t.Text.Trim, tempTargetLine.OriginalLineNumber, tempTargetLine.PhysicalLine.Text.Trim())
+                    searchLine.File.Id, searchLine.Project.Id, searchLine.TargetLineNbr, _
+                    beforeText, t.Text.Trim, searchLine.OriginalLineNumber, searchLine.PhysicalLine.Text.Trim())
 
                 Return MyBase.FixLine()
             End If
