@@ -473,7 +473,7 @@ FoundIt:
     ''' </summary>
     Private Function IdentifierPos() As Integer
         Dim s As String
-        Dim Pos As Integer
+        Dim parenDepth As Integer
         Dim lt As String
 
         lt = LineText()
@@ -482,7 +482,7 @@ FoundIt:
 
         If IsNothing(remainder) Then Return 0
 
-        Pos = 0
+        parenDepth = 0
 
         ' goes from the column being pointed at
 
@@ -495,11 +495,11 @@ FoundIt:
             s = Mid(remainder, i, 1)
             Select Case s
                 Case "("
-                    Pos += 1
+                    parenDepth += 1
                 Case ")"
-                    Pos -= 1
+                    parenDepth -= 1
                 Case "."
-                    If Pos = 0 AndAlso Mid$(remainder, i + 1, identifier.Length) = identifier Then
+                    If parenDepth = 0 AndAlso Mid$(remainder, i + 1, identifier.Length) = identifier Then
                         ' Example: with Column 5 and a dot at i 3, this returns 8, the character
                         ' right after that dot.
                         Return i + Column()
