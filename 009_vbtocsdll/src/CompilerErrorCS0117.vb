@@ -454,10 +454,8 @@ FoundIt:
     End Function
 
     Private Function CompleteIdentifierName() As String
-        Dim identifier As String
         Dim line As String = LineAfterColumn()
-        identifier = Left(line, IdentifierLength(line))
-        Return identifier
+        Return Left(line, IdentifierLength(line))
     End Function
 
     Private Function TypeName() As String
