@@ -53,17 +53,17 @@ Public NotInheritable Class CompilerErrorCS0120
         'Make the variable static
         index = InStr(postText.ToUpper, MemberNameLastTerm.ToUpper)
         If index > 0 Then
-            Dim eventLine As LogicalLine
-            eventLine = LogicalLine()
+            Dim errorLine As LogicalLine
+            errorLine = LogicalLine()
 
-            If eventLine Is Nothing Then
+            If errorLine Is Nothing Then
                 Return MyBase.FixLine()
             End If
             ' A private event with that name becomes static. The event line is reconverted, and
             ' this line is left to the base fix.
-            If eventLine.IsEventLine AndAlso eventLine.ToTargetLanguage("") Like "private * " + MemberNameLastTerm + ";*" Then
-                CType(eventLine, EventLine).MakeStatic = True
-                eventLine.ReconvertLogicalLine()
+            If errorLine.IsEventLine AndAlso errorLine.ToTargetLanguage("") Like "private * " + MemberNameLastTerm + ";*" Then
+                CType(errorLine, EventLine).MakeStatic = True
+                errorLine.ReconvertLogicalLine()
                 FixMethod = ModFixMethod.FixMethod.CS0120_Add_Static_To_Event
                 Fixed = True
                 Return MyBase.FixLine()
@@ -73,7 +73,7 @@ Public NotInheritable Class CompilerErrorCS0120
             Dim t As IdentifierReferenceToken
             ' Only the first reference whose declaration is not shared is changed. One declaration
             ' is changed per error.
-            For Each t In eventLine.IdentifierReferenceTokens.Contents
+            For Each t In errorLine.IdentifierReferenceTokens.Contents
                 If t.Value.ToUpper = MemberNameLastTerm.ToUpper Then
                     Dim vdLine As LogicalLine
                     vdLine = t.Definition.LogicalLine
