@@ -187,8 +187,7 @@ Public NotInheritable Class CompilerErrorCS1503
                     End If
                 End If
                 Dim name As String = TargetLine.MakeTempVarName("temp_" & ToType)
-                Dim Line As String = A
-                Dim TL As New TargetLine(ToType & " " & name & " = " & Line & ";", TargetLine.LogicalLine)
+                Dim TL As New TargetLine(ToType & " " & name & " = " & A & ";", TargetLine.LogicalLine)
                 If TargetLine.PreviousTargetLine.Text = TL.Text Then
                 Else
                     TL.PreviousTargetLine = TargetLine.PreviousTargetLine
