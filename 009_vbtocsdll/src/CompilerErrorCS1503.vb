@@ -255,14 +255,14 @@ Public NotInheritable Class CompilerErrorCS1503
         ' Example: "cannot convert from 'int' to 'long'" gives FromStart 1 and ToStart 25, so
         ' TypeFrom is Mid(ect, 22, 3) = "int" and TypeTo is Mid(ect, 31, 4) = "long". The closing
         ' quote must be the last character.
-        Const x As Integer = 21 ' length of cannot convert from '
+        Const fromPhraseLength As Integer = 21 ' length of cannot convert from '
         Dim ect As String = ErrorText()
         Dim FromStart As Integer = InStr(ect, "cannot convert from")
         ' If either phrase is missing, the types and flags stay unchanged.
         If FromStart = 0 Then Exit Sub
         Dim ToStart As Integer = InStr(ect, "' to '")
         If ToStart = 0 Then Exit Sub
-        Dim TypeFrom As String = Mid(ect, FromStart + x, ToStart - FromStart - x)
+        Dim TypeFrom As String = Mid(ect, FromStart + fromPhraseLength, ToStart - FromStart - fromPhraseLength)
         Dim TypeTo As String = Mid(ect, ToStart + 6, ect.Length - ToStart - 6)
         ' A leading "ref " or "out " is removed and recorded in the flags, but only for types
         ' longer than 4 characters.
