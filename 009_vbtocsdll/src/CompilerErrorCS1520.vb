@@ -12,14 +12,14 @@ Public NotInheritable Class CompilerErrorCS1520
     Public Overrides Function FixLine() As String
         Dim lbc As String = LineBeforeColumn()
         Dim lac As String = LineAfterColumn()
-        Dim HasMethodFixer As Integer = SearchTargetLineFor(lac, "()")
-        If HasMethodFixer = 0 Then
+        Dim emptyParensPos As Integer = SearchTargetLineFor(lac, "()")
+        If emptyParensPos = 0 Then
             'does not contain ()
             Return MyBase.FixLine()
         End If
         ' Removes the first "()" after the column. The position is 1-based and 0 means none, so
         ' "Foo() {" becomes "Foo {".
-        Dim s As String = lbc & Left(lac, HasMethodFixer - 1) & Mid(lac, HasMethodFixer + 2)
+        Dim s As String = lbc & Left(lac, emptyParensPos - 1) & Mid(lac, emptyParensPos + 2)
         Fixed = True
         Return s
     End Function
