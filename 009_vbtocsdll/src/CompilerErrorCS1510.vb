@@ -16,9 +16,9 @@ Public NotInheritable Class CompilerErrorCS1510
         Dim lac As String = LineAfterColumn()
         Dim lbc As String = LineBeforeColumn()
         Dim Literal As String = IdentifierStartingAt(lac)
-        Dim CE As CompilerErrorFix = CType(TargetLine.Fixes.Last, CompilerErrorFix)
-        If CE.CompilerError.ErrorNumber = "CS1503" Then
-            Dim CE1503 As CompilerErrorCS1503 = CType(CE.CompilerError, CompilerErrorCS1503)
+        Dim lastFix As CompilerErrorFix = CType(TargetLine.Fixes.Last, CompilerErrorFix)
+        If lastFix.CompilerError.ErrorNumber = "CS1503" Then
+            Dim CE1503 As CompilerErrorCS1503 = CType(lastFix.CompilerError, CompilerErrorCS1503)
             Dim VarName As String = CE1503.FromType & "_literal_" & Literal
             ' The literal is copied into a variable of the CS1503 FromType. For example, int and 5
             ' give "int int_literal_5 = 5;", and that name replaces the literal.
