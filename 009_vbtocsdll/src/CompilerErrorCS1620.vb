@@ -11,7 +11,7 @@ Public Class CompilerErrorCS1620
 
     Public Overrides Function FixLine() As String
         Dim result As String, LineAfterColumn As String, LineBeforeColumn As String, arg As String, la As Integer
-        Dim ArgType As String, replacementTypeName As String, tempLine As TargetLine
+        Dim ArgType As String, tempVarName As String, tempLine As TargetLine
 
         LineAfterColumn = Me.LineAfterColumn()
         LineBeforeColumn = Me.LineBeforeColumn()
@@ -22,11 +22,11 @@ Public Class CompilerErrorCS1620
 
         result = LineBeforeColumn
         ' Word 7 of the error text is written in front of the argument, separated by a space.
-        Dim eltn = ErrorTextWord(7)
+        Dim passingKeyword = ErrorTextWord(7)
 
         ' An argument that already names a variable only needs the keyword in front of it.
         If IsArgumentVariableName(arg) Then
-            result &= eltn & " " & LineAfterColumn
+            result &= passingKeyword & " " & LineAfterColumn
             Fixed = True
             Return result
         End If
@@ -35,8 +35,8 @@ Public Class CompilerErrorCS1620
 
         ' Otherwise the argument is assigned to a new temporary variable declared just above the
         ' line, and the temporary is passed instead.
-        replacementTypeName = TargetLine.MakeTempVarName("temp_" & ArgType)
-        tempLine = New TargetLine(ArgType & " " & replacementTypeName & " = " & arg & ";", TargetLine.LogicalLine)
+        tempVarName = TargetLine.MakeTempVarName("temp_" & ArgType)
+        tempLine = New TargetLine(ArgType & " " & tempVarName & " = " & arg & ";", TargetLine.LogicalLine)
         ' If the previous line already holds the same declaration, it is not inserted again, so
         ' the same line is never declared twice in a row.
         If Not (TargetLine.PreviousTargetLine.Text = tempLine.Text) Then
@@ -49,7 +49,7 @@ Public Class CompilerErrorCS1620
 
         ' Example: for foo(5) with word 7 "ref", the line gets "ref", then the temporary name,
         ' then ")" and the rest of the call.
-        result = result & eltn & " " & replacementTypeName & Right(LineAfterColumn, LineAfterColumn.Length - la)
+        result = result & passingKeyword & " " & tempVarName & Right(LineAfterColumn, LineAfterColumn.Length - la)
         Fixed = True
         InsertConversionNote(ConversionNoteType.Temp_variable_created_for_ref_or_out_argument)
         Return result
