@@ -25,12 +25,12 @@ Public MustInherit Class CompilerErrorInconsistantAccessibility
 
 		' If there is no line or no modifier collection, the base FixLine result is returned and
 		' Fixed is left unchanged.
-		Dim targetLine As LogicalLine = LogicalLineToChangeVisibilityOn()
-		If IsNothing(targetLine) Then
+		Dim lineToChange As LogicalLine = LogicalLineToChangeVisibilityOn()
+		If IsNothing(lineToChange) Then
 			Return MyBase.FixLine()
 		End If
 
-		Dim modifiers As ModifierTokenCollection = targetLine.Modifiers
+		Dim modifiers As ModifierTokenCollection = lineToChange.Modifiers
 		If IsNothing(modifiers) Then
 			Return MyBase.FixLine()
 		End If
@@ -48,7 +48,7 @@ Public MustInherit Class CompilerErrorInconsistantAccessibility
 		End Select
 
 		' Must run after the Force call so that the reconversion sees the changed modifiers.
-		targetLine.ReconvertLogicalLine()
+		lineToChange.ReconvertLogicalLine()
 
 		Me.Fixed = True
 		Me.InsertConversionNote(Me.ConversionNoteType)
