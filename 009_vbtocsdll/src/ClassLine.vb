@@ -279,10 +279,10 @@ Public Class ClassLine
             allLst.Add(SuperclassToken)
         End If
 
-        Dim interfaceStrings As New Collections.ArrayList
+        Dim interfaceTokens As New Collections.ArrayList
         If Interfaces IsNot Nothing Then
             For Each i As InterfaceReferenceToken In Interfaces.Contents
-                interfaceStrings.Add(i)
+                interfaceTokens.Add(i)
                 allLst.Add(i)
             Next
         End If
@@ -311,7 +311,7 @@ Public Class ClassLine
                 End If
             Next
             first = True
-            For Each t As Token In interfaceStrings
+            For Each t As Token In interfaceTokens
                 If first Then
                     s.Append(" implements ")
                     s.Append(t.ToTargetLanguage)
