@@ -77,10 +77,10 @@ Public NotInheritable Class CaseLine
     ' Nested Select blocks are counted so that their Case and End Select lines stay in this block.
     Dim result As New LogicalLineCollection
     Dim nestedSelectCount As Integer = 0
-    Dim i As LogicalLine = NextLogicalLine
-    While i IsNot Nothing
-      If i.IsSelectLine Then nestedSelectCount += 1
-      If i.IsEndSelectLine Then
+    Dim l As LogicalLine = NextLogicalLine
+    While l IsNot Nothing
+      If l.IsSelectLine Then nestedSelectCount += 1
+      If l.IsEndSelectLine Then
         nestedSelectCount -= 1
         If nestedSelectCount < 0 Then
           'we have reached an "EndSelect" corresponding to the select line to which 'ME' belongs
@@ -88,11 +88,11 @@ Public NotInheritable Class CaseLine
         End If
       End If
       'if a case
-      If i.IsCaseLine AndAlso nestedSelectCount = 0 Then
+      If l.IsCaseLine AndAlso nestedSelectCount = 0 Then
         Return result
       End If
-      result.Add(i)
-      i = i.NextLogicalLine
+      result.Add(l)
+      l = l.NextLogicalLine
     End While
     'we have reached the last line in the file
     Return result
