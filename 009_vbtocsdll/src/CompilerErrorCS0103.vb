@@ -150,14 +150,14 @@ FoundIdentifier:
                 If newIdent <> Name() Then
                     ' The original spelling is also recorded as an alternative line before the
                     ' qualified name is used.
-                    AddVbIdnetifierAsAvailable()
+                    AddVbIdentifierAsAvailable()
                     GoTo BestFitNamespace
                 End If
             End If
         End If
 
         'Now handle the case where the object is declared in the global namespace
-        AddVbIdnetifierAsAvailable()
+        AddVbIdentifierAsAvailable()
         ' This path always reports Fixed.
         Newline = LineBeforeColumn() & ModMain.ChangeCaseFirstLetter(LineAfterColumn)
         Fixed = True
@@ -170,7 +170,7 @@ BestFitNamespace:
     ''' <summary>
     ''' Does nothing when no token matches the name.
     ''' </summary>
-    Private Sub AddVbIdnetifierAsAvailable()
+    Private Sub AddVbIdentifierAsAvailable()
         Dim idToken As IdentifierReferenceToken = IdentifierReferenceToken()
         Dim colAfter As String = LineAfterColumn()
         If idToken IsNot Nothing Then
