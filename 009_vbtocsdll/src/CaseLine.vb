@@ -110,8 +110,7 @@ Public NotInheritable Class CaseLine
     ' The collection joins its labels with CRLF, so this split gives one label per expression.
     Dim ss() As String = Split(Expressions.ToTargetLanguage, vbCrLf)
     For i As Integer = 0 To UBound(ss) - 1
-      Dim s As String = ss(i)
-      sb.Append(s)
+      sb.Append(ss(i))
       sb.Append(vbCrLf)
       sb.Append(bTargetLanguage)
       sb.Append(vbCrLf)
