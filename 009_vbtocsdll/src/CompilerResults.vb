@@ -157,9 +157,9 @@ Public NotInheritable Class CompilerResults
                 err = Mid(s, signPos2 + 1).Trim
             End If
 
-            Dim indexer As New System.CodeDom.Compiler.CompilerError(filename, line, col, stype, err)
+            Dim cerr As New System.CodeDom.Compiler.CompilerError(filename, line, col, stype, err)
 
-            ce = CompilerError.CreateCompilerErrorClass(indexer, project)
+            ce = CompilerError.CreateCompilerErrorClass(cerr, project)
             If Not ce.ShouldIgnore Then
                 Me.CompilerErrors.Add(ce)
             End If
