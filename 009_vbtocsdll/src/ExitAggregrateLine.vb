@@ -76,10 +76,10 @@ Inherits LogicalLine
             End If
         Next l
         Dim ctr As Integer = 0
-        Dim suffix As String = s
-        While dict.ContainsKey(suffix)
+        Dim labelName As String = s
+        While dict.ContainsKey(labelName)
             ctr += 1
-            suffix = Left(s, s.Length - 1) & ctr.ToString & ":"
+            labelName = Left(s, s.Length - 1) & ctr.ToString & ":"
         End While
         ' Scans forward to the closing line of the matching block type, stopping at the end of the
         ' routine. A label already following that closure is reused instead of adding another.
@@ -87,10 +87,10 @@ Inherits LogicalLine
         Do Until IsNothing(l)
             If l.IsAggregateClosureLine AndAlso CType(l, AggregateClosureLine).StartingLine.ExitLineType Is Me.GetType AndAlso IsContainingLine(CType(l, AggregateClosureLine).StartingLine) Then
                 If l.NextSigificantLine.IsLabelLine Then
-                    suffix = CType(l.NextSigificantLine, LabelLine).Name.Value
+                    labelName = CType(l.NextSigificantLine, LabelLine).Name.Value
                 Else
-                    l.AddSubsequentLabelLine(suffix)
-                    dict.Add(suffix, suffix)
+                    l.AddSubsequentLabelLine(labelName)
+                    dict.Add(labelName, labelName)
                 End If
                 Exit Do
             End If
@@ -98,7 +98,7 @@ Inherits LogicalLine
             If l.IsEndRoutineLine Then Exit Do
         Loop
         ' The goto target drops the trailing colon.
-        GotoLabel = Left(suffix, suffix.Length - 1)
+        GotoLabel = Left(labelName, labelName.Length - 1)
     End Sub
 
     Private Function IsContainingLine(ByVal candidate As LogicalLine) As Boolean
