@@ -251,28 +251,28 @@ Public NotInheritable Class ExternalMemberInfo
                     Case MemberTypes.Property
                         Dim propInfo As PropertyInfo = _
                         CType(m_MemberInfo, PropertyInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(propInfo.PropertyType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Method
                         Dim methInfo As MethodInfo = _
                         CType(m_MemberInfo, MethodInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(methInfo.ReturnType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Field
                         Dim fldInfo As FieldInfo = _
                         CType(m_MemberInfo, FieldInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(fldInfo.FieldType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Constructor
                         Dim ctorInfo As ConstructorInfo = _
                         CType(m_MemberInfo, ConstructorInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor( _
                         ctorInfo.DeclaringType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.NestedType
                         Dim et As ExternalType = _
                         ExternalType.InstanceFor(DirectCast( _
