@@ -96,16 +96,16 @@ Public NotInheritable Class ForLine
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim ad As New System.Text.StringBuilder
-        ad.Append("for (")
+        Dim sb As New System.Text.StringBuilder
+        sb.Append("for (")
         If Not IsNothing(LoopControlVariableDef) Then
             ' A declared variable with no As type falls back to TargetObjectClass.
             If IsNothing(LoopControlVariableDef.Type) Then
-                ad.Append(TargetObjectClass)
+                sb.Append(TargetObjectClass)
             Else
-                ad.Append(CType(LoopControlVariableDef.Type, IVBConverterObject).ToTargetLanguage)
+                sb.Append(CType(LoopControlVariableDef.Type, IVBConverterObject).ToTargetLanguage)
             End If
-            ad.Append(" ")
+            sb.Append(" ")
         End If
         Dim increment As String = "1"
         If Not IsNothing(StepExpression) Then
@@ -123,48 +123,48 @@ Public NotInheritable Class ForLine
         End If
         Dim CVName As String = ""
         If IsNothing(LoopControlVariable) Then CVName = LoopControlVariableDef.Name.ToTargetLanguage Else CVName = LoopControlVariable.ToTargetLanguage
-        ad.Append(CVName)
-        ad.Append(" = ")
-        ad.Append(StartExpression.ToTargetLanguage)
-        ad.Append("; ")
+        sb.Append(CVName)
+        sb.Append(" = ")
+        sb.Append(StartExpression.ToTargetLanguage)
+        sb.Append("; ")
         If negative Then
-            ad.Append(CVName)
-            ad.Append(" >= ")
-            ad.Append(EndExpression.ToTargetLanguage)
-            ad.Append("; ")
-            ad.Append(CVName)
+            sb.Append(CVName)
+            sb.Append(" >= ")
+            sb.Append(EndExpression.ToTargetLanguage)
+            sb.Append("; ")
+            sb.Append(CVName)
             ' Step -1 gives "i--". Step -2 gives "i -= 2". A non-numeric negative step such as
             ' "-n" gives "i += -n".
             If increment = "-1" Then
-                ad.Append("--)")
+                sb.Append("--)")
             Else
                 If Left(increment, 1) = "-" AndAlso IsNumeric(Mid(increment, 2)) Then
-                    ad.Append(" -= ")
-                    ad.Append(Mid(increment, 2))
-                    ad.Append(")")
+                    sb.Append(" -= ")
+                    sb.Append(Mid(increment, 2))
+                    sb.Append(")")
                 Else
-                    ad.Append(" += ")
-                    ad.Append(increment)
-                    ad.Append(")")
+                    sb.Append(" += ")
+                    sb.Append(increment)
+                    sb.Append(")")
                 End If
             End If
         Else
-            ad.Append(CVName)
-            ad.Append(" <= ")
-            ad.Append(EndExpression.ToTargetLanguage)
-            ad.Append("; ")
-            ad.Append(CVName)
+            sb.Append(CVName)
+            sb.Append(" <= ")
+            sb.Append(EndExpression.ToTargetLanguage)
+            sb.Append("; ")
+            sb.Append(CVName)
             ' "For i = 1 To 10" gives "for (i = 1; i <= 10; i++)". Any other step gives "i +=
             ' step".
             If increment = "1" Then
-                ad.Append("++)")
+                sb.Append("++)")
             Else
-                ad.Append(" += ")
-                ad.Append(increment)
-                ad.Append(")")
+                sb.Append(" += ")
+                sb.Append(increment)
+                sb.Append(")")
             End If
         End If
-        Return ad.ToString
+        Return sb.ToString
     End Function
 
     ''' <summary>

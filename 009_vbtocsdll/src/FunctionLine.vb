@@ -57,50 +57,50 @@ Public Class FunctionLine
         If IsExternalRoutine Then
             Modifiers.ForceShared()
         End If
-        Dim ad As New System.Text.StringBuilder
-        ad.Append(StaticVariablesToTargetLanguage)
+        Dim sb As New System.Text.StringBuilder
+        sb.Append(StaticVariablesToTargetLanguage)
         Dim ModifierText As String = Modifiers.ToTargetLanguage()
         Dim argText As String = ""
-        ad.Append(TypeAttributesToTargetLanguage)
+        sb.Append(TypeAttributesToTargetLanguage)
         If (ModifierText.Length > 0) Then
-            ad.Append(ModifierText + " ")
+            sb.Append(ModifierText + " ")
         End If
         ' The external keyword gets a leading space only when text has already been written.
-        If ad.Length > 0 Then
+        If sb.Length > 0 Then
             If IsExternalRoutine Then
-                ad.Append(" " + TargetExternalKeyword + " ")
+                sb.Append(" " + TargetExternalKeyword + " ")
             End If
         Else
             If IsExternalRoutine Then
-                ad.Append(TargetExternalKeyword + " ")
+                sb.Append(TargetExternalKeyword + " ")
             End If
         End If
         If Not IsNothing(Arguments) Then argText = Arguments.ToTargetLanguage()
         ' A function without As has its return type emitted as object.
         If Not IsNothing(Type) Then
-            ad.Append(CType(Type, IVBConverterObject).ToTargetLanguage)
+            sb.Append(CType(Type, IVBConverterObject).ToTargetLanguage)
             If (Not (ReturnGenericDefinition) Is Nothing) Then
-                ad.Append(ReturnGenericDefinition.ToTargetLanguage)
+                sb.Append(ReturnGenericDefinition.ToTargetLanguage)
             End If
             If (Not (ArrayDefinition) Is Nothing) Then
-                ad.Append(ArrayDefinition.ToTargetLanguage)
+                sb.Append(ArrayDefinition.ToTargetLanguage)
             End If
-            ad.Append(" ")
+            sb.Append(" ")
         Else
-            ad.Append("object ")
+            sb.Append("object ")
         End If
-        ad.Append(NameToTargetLanguage)
+        sb.Append(NameToTargetLanguage)
         If (Not (GenericArguments) Is Nothing) Then
-            ad.Append(GenericArguments.ToTargetLanguage)
+            sb.Append(GenericArguments.ToTargetLanguage)
         End If
-        ad.Append("(")
-        ad.Append(argText)
-        ad.Append(")")
+        sb.Append("(")
+        sb.Append(argText)
+        sb.Append(")")
         ' MustOverride, interface and external members end with a semicolon and have no body.
-        If Modifiers.IsMustOverride OrElse IsInterfaceMemberLine OrElse IsExternalRoutine Then ad.Append(";") : Return ad.ToString
+        If Modifiers.IsMustOverride OrElse IsInterfaceMemberLine OrElse IsExternalRoutine Then sb.Append(";") : Return sb.ToString
         ' The brace is opened here, so ShouldHaveBraceAfterLine returns False to avoid a second
         ' one.
-        ad.Append(vbCrLf + "{")
+        sb.Append(vbCrLf + "{")
         ' Declares the return holder, for example "int[] returnValue;", only when a return type is
         ' known.
         If GenerateReturnVariable Then
@@ -112,10 +112,10 @@ Public Class FunctionLine
                 If (Not (ArrayDefinition) Is Nothing) Then
                     suffix += ArrayDefinition.ToTargetLanguage()
                 End If
-                ad.Append(vbCrLf + CType(Type, IVBConverterObject).ToTargetLanguage + suffix + " returnValue;")
+                sb.Append(vbCrLf + CType(Type, IVBConverterObject).ToTargetLanguage + suffix + " returnValue;")
             End If
         End If
-        Return ad.ToString
+        Return sb.ToString
     End Function
     Public Overrides ReadOnly Property ShouldHaveBraceAfterLine() As Boolean
         Get
