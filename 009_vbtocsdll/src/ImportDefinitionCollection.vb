@@ -12,7 +12,7 @@ Public NotInheritable Class ImportDefinitionCollection
 
         Me.New()
 
-        Dim i, commaPos, endPos As Integer
+        Dim i, commaPos, definitionStart As Integer
         Dim t As Token
 
         ' Each definition runs from i to just before the next comma, or to endIndex. Setting i to
@@ -22,13 +22,13 @@ Public NotInheritable Class ImportDefinitionCollection
 
             t = CType(line.Tokens.Contents(i), Token)
 
-            endPos = i
+            definitionStart = i
 
-            commaPos = line.IndexOfFirstTokenType(GetType(CommaToken), endPos)
+            commaPos = line.IndexOfFirstTokenType(GetType(CommaToken), definitionStart)
 
             If commaPos = -1 Then commaPos = endIndex + 1
 
-            Me.Add(New ImportDefinition(line, endPos, commaPos - 1))
+            Me.Add(New ImportDefinition(line, definitionStart, commaPos - 1))
 
             i = commaPos
 
