@@ -40,7 +40,7 @@ Public NotInheritable Class HandlesClauseToken
             Catch e As Exception
                 tc = New TermCollection
             End Try
-            Dim dv As String = ""
+            Dim prefix As String = ""
             codeName = Value
             ' Mid(...,8) drops the seven characters of "MyBase.", and Mid(...,9) drops the eight
             ' characters of "MyClass.".
@@ -50,20 +50,20 @@ Public NotInheritable Class HandlesClauseToken
                 codeName = TargetMyClassKeyword + "." + Mid(codeName, 9)
             Else
                 Dim codeparts() As String = codeName.Split(".")
-                Dim caller As String
+                Dim namePart As String
                 Dim ix As Integer
                 ' Finds the first part of the handled name that matches a term of the assignment
-                ' target, case-insensitively. The terms before that term form the prefix dv. For a
-                ' target a.b.c and "c.Click", dv becomes "a.b" and the result is "a.b.c.Click".
-                For Each caller In codeparts
+                ' target, case-insensitively. The terms before that term form the prefix. For a
+                ' target a.b.c and "c.Click", prefix becomes "a.b" and the result is "a.b.c.Click".
+                For Each namePart In codeparts
                     For ix = 0 To tc.ContentsCount - 1
-                        If CType(tc(ix), Term).k.ToUpper() = caller.ToUpper() Then
+                        If CType(tc(ix), Term).k.ToUpper() = namePart.ToUpper() Then
                             Dim ik As Integer
                             For ik = 0 To ix - 1
-                                dv += "." + CType(tc(ik), Term)(IIf(ik = 0, True, False))
+                                prefix += "." + CType(tc(ik), Term)(IIf(ik = 0, True, False))
                             Next
-                            If dv Like ".*" Then
-                                dv = Mid(dv, 2)
+                            If prefix Like ".*" Then
+                                prefix = Mid(prefix, 2)
                             End If
                             ' Leaves both loops at the first match.
                             GoTo foundit
@@ -73,8 +73,8 @@ Public NotInheritable Class HandlesClauseToken
             End If
 foundit:
 
-            If dv <> "" Then
-                codeName = dv + "." + codeName
+            If prefix <> "" Then
+                codeName = prefix + "." + codeName
             End If
             If TargetLanguage = TargetLanguageType.JSharp Then
                 Dim codepart() As String = codeName.Split(".")
@@ -95,7 +95,7 @@ foundit:
             If Definition Is Nothing Then
                 swl += EventHandlerClassCreation(EventName, "this." + CType(CType(LogicalLine, SubLine).Name, IdentifierToken).ToTargetLanguage)
             Else
-                swl += Definition.TargetLanguageEventHandler(dx, dv)
+                swl += Definition.TargetLanguageEventHandler(dx, prefix)
             End If
             If TargetLanguage = TargetLanguageType.CSharp Then
                 swl += ";"
