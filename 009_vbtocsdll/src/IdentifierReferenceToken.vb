@@ -478,16 +478,16 @@ bypass_resolution:
         ' the idea is to pick up the most common .net framework library references
 
         Dim temp As String
-        Dim vbLen As Integer
+        Dim valueLength As Integer
 
         If IsNothing(Definition) = False AndAlso _
                             Definition.IsExternalObject() = False Then Return False
-        vbLen = Value.Length
-        If vbLen < 7 Then Return False
+        valueLength = Value.Length
+        If valueLength < 7 Then Return False
 
         temp = Left(Value, 7)
         If temp = "System." Then Return True
-        If vbLen < 10 Then Return False
+        If valueLength < 10 Then Return False
         temp = Left(Value, 10)
         If temp = "Microsoft." Then Return True
         Return False
