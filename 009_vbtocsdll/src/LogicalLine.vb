@@ -782,21 +782,21 @@ Public MustInherit Class LogicalLine
                 Return ""
             End If
 
-            Dim ModStr As String = Me.Attributes.ToTargetLanguage()
+            Dim attributesText As String = Me.Attributes.ToTargetLanguage()
 
-            If Left(ModStr, 2) = "[ " Then
+            If Left(attributesText, 2) = "[ " Then
                 ' The Mid statement overwrites characters in place without changing the length.
                 ' For example, "[ Serializable ]" becomes " [Serializable] ", and Trim below then
                 ' gives "[Serializable]".
-                Mid(ModStr, 1, 2) = " ["
+                Mid(attributesText, 1, 2) = " ["
             End If
-            If Right(ModStr, 2) = " ]" Then
+            If Right(attributesText, 2) = " ]" Then
                 ' The start position is 1-based, so Length - 1 overwrites the last two characters.
-                Mid(ModStr, ModStr.Length - 1, Integer.MaxValue) = "] "
+                Mid(attributesText, attributesText.Length - 1, Integer.MaxValue) = "] "
             End If
-            ModStr = ModStr.Trim()
+            attributesText = attributesText.Trim()
 
-            Return ModStr
+            Return attributesText
         Catch ex As Exception
             Call HandleException(ex)
             Return ""
