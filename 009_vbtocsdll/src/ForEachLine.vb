@@ -71,9 +71,9 @@ Public NotInheritable Class ForEachLine
 		Dim enumeratorName As String = forVarName & "_Enumerator"
 		
 		' make enumeratorName unique for this scope
-		Dim col As RoutineLineAbstract = Me.ContainingRoutineLine
-		If IsNothing(col) = False Then
-			Do While col.EnumeratorNames.ContainsKey(enumeratorName)
+		Dim routine As RoutineLineAbstract = Me.ContainingRoutineLine
+		If IsNothing(routine) = False Then
+			Do While routine.EnumeratorNames.ContainsKey(enumeratorName)
 				If Microsoft.VisualBasic.IsNumeric(Microsoft.VisualBasic.Right(enumeratorName, 1)) Then
 					enumeratorName = Microsoft.VisualBasic.Left(enumeratorName, enumeratorName.Length - 1) & CInt(Microsoft.VisualBasic.Right(enumeratorName, 1)) + 1
 				Else
@@ -82,7 +82,7 @@ Public NotInheritable Class ForEachLine
 			Loop 
 			' Registering the name makes later loops in the same routine pick another one. Outside
 			' a routine, no uniqueness check is made.
-			col.EnumeratorNames.Add(enumeratorName, "1")
+			routine.EnumeratorNames.Add(enumeratorName, "1")
 		End If
 		
 		' J# output uses an explicit IEnumerator with a while/MoveNext loop and get_Current. It
