@@ -92,9 +92,7 @@ Public NotInheritable Class ConditionalConstantLine
     Public Overloads Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 
         ' The value in Expression is dropped because C# #define takes no value.
-        Dim str As String = "#define " & Me.Name.ToTargetLanguage()
-
-        Return str
+        Return "#define " & Me.Name.ToTargetLanguage()
 
     End Function
 

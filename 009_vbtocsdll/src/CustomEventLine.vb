@@ -45,12 +45,8 @@ Public Class CustomEventLine
     End Property
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim result As String
-
         ' Output is the modifiers, the C# keyword event, the type and the name, each joined by a
         ' single space.
-        result = Modifiers.ToTargetLanguage() & " event " & Type.ToTargetLanguage() & " " & Name.ToTargetLanguage()
-
-        Return result
+        Return Modifiers.ToTargetLanguage() & " event " & Type.ToTargetLanguage() & " " & Name.ToTargetLanguage()
     End Function
 End Class

@@ -44,12 +44,9 @@ Public NotInheritable Class DecimalToken
 
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim s As String
-
         ' Drops the D suffix and appends TargetDecimalModifier, so "12.5D" becomes "12.5" followed
         ' by that modifier.
-        s = Left$(Value, Value.Length - 1) & ModCSharp.TargetDecimalModifier
-        Return s
+        Return Left$(Value, Value.Length - 1) & ModCSharp.TargetDecimalModifier
 
     End Function
 

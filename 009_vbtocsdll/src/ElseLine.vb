@@ -28,9 +28,7 @@ Public NotInheritable Class ElseLine
     ''' Emits only the keyword; the base class asks for braces before and after the line.
     ''' </summary>
     Public Overloads Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim sb As String
-        sb = "else"
-        Return sb
+        Return "else"
     End Function
 
 

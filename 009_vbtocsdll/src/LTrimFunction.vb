@@ -27,8 +27,7 @@ Public Class LTrimFunction
     End Function
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         ' LTrim(x) becomes x.TrimStart().
-        Dim s As String = CallingArgument(0).ToTargetLanguage & ".TrimStart()"
-        Return s
+        Return CallingArgument(0).ToTargetLanguage & ".TrimStart()"
     End Function
 
 End Class
