@@ -81,8 +81,7 @@ Inherits NonAggregateLogicalLine
                 ' Only numeric expression text moves the counter. A symbolic
                 ' expression leaves it unchanged.
                 If IsNumeric(num) Then
-                    Dim n As Integer = CInt(num)
-                    Value = n
+                    Value = CInt(num)
                 End If
                 Return ret
             Else

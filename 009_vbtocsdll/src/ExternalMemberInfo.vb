@@ -320,8 +320,7 @@ Public NotInheritable Class ExternalMemberInfo
 
     Public Function EventInfo() As EventInfo
         If Not IsEvent() Then Return Nothing
-        Dim mi As EventInfo = DirectCast(MemberInfo, EventInfo)
-        Return mi
+        Return DirectCast(MemberInfo, EventInfo)
     End Function
 
     Public Function EventHandlerType() As System.Type
@@ -340,11 +339,10 @@ Public NotInheritable Class ExternalMemberInfo
             Dim delegateName As String = delegateTokens.ToTargetLanguage("")
             Dim handlerType As System.Type = EventHandlerType()
             If IsNothing(handlerType) Then Return ""
-            Dim x As String = _
+            Return _
             "new " & _
             Replace(handlerType.FullName, "+", ".") & _
             "(" & delegateName & ")"
-            Return x
         Catch ex As Exception
             Return "new System.EventHandler()"
         End Try

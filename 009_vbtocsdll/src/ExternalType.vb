@@ -153,8 +153,7 @@ Public Class ExternalType
 			If miArray.Length > 0 Then
 				' With several overloads one is picked by score. If none scores above zero,
 				' Nothing is returned without trying the interface path.
-				Dim m As IIdentifierDefinition = BestMemberMatchForArguments(miArray, callingArguments)
-				mi = m
+				mi = BestMemberMatchForArguments(miArray, callingArguments)
 				GoTo DoneOK
 			End If
 			
@@ -264,8 +263,7 @@ DoneOK:
 			' Only public instance constructors are considered. With none, the result is Nothing.
 			Dim a() As System.Reflection.ConstructorInfo = m_Type.GetConstructors
 			If a Is Nothing OrElse a.Length = 0 Then Return Nothing
-			Dim c As IIdentifierDefinition = BestMemberMatchForArguments(a, callingArguments)
-			Return c
+			Return BestMemberMatchForArguments(a, callingArguments)
 		Catch ex As System.Exception
 			Return Nothing
 		End Try
@@ -406,8 +404,7 @@ DoneOK:
 			' Assumes the first default member is a property. A default field or method makes the
 			' cast throw, and Nothing is returned.
 			Dim p As System.Reflection.PropertyInfo = CType(m(0), System.Reflection.PropertyInfo)
-			Dim t As ExternalType = ExternalType.InstanceFor(p.PropertyType)
-			Return t
+			Return ExternalType.InstanceFor(p.PropertyType)
 		Catch ex As System.Exception
 			Return Nothing
 		End Try
