@@ -258,7 +258,6 @@ Public Class IdentifierReferenceToken
     End Property
 
     Private Sub RemoveFirstTermIfRootNamespace()
-        Dim temp As String
         Dim k As Integer
         Try
             If IsNothing(Project) = True OrElse IsNothing(FirstTerm()) = True Then Return
@@ -268,8 +267,7 @@ Public Class IdentifierReferenceToken
             If FirstTerm.k.ToUpper = Project.RootNamespace.ToUpper Then
                 k = InStr(Value, ".")
                 If k = 0 Then Return
-                temp = Mid(Value, k + 1)
-                Value = temp
+                Value = Mid(Value, k + 1)
             End If
         Catch ex As Exception
             HandleException(Project, ex)
@@ -854,7 +852,6 @@ first_term_not_resolved:
     ''' </summary>
     Private Function ResolveFirstTermQualifyWithImports(ByVal term As Term) As Boolean
 
-        Dim qualifiedString As String
         Try
             Dim origString As String = Value
             Dim origTerms As TermCollection = Terms
@@ -862,8 +859,7 @@ first_term_not_resolved:
 
             ' look at imports
             For Each s In File.AllImportDefinitions
-                qualifiedString = s & "." & origString
-                Value = qualifiedString
+                Value = s & "." & origString
                 ' False stops the nested resolution from qualifying with imports again.
                 ResolveIdentifier(False)
                 If IsNothing(Definition) = False Then Return True
