@@ -55,13 +55,9 @@ Public NotInheritable Class ImportDefinitionCollection
 
                 If Not importAlias Is Nothing AndAlso importAlias.Value.ToUpper = firstTerm.k.ToUpper Then
 
-                    Dim fullTypeName As String
-
                     ' The alias is replaced by its type and the rest of the text is kept. Alias
                     ' "F" for "System.IO" turns "F.File" into "System.IO.File".
-                    fullTypeName = definition.TypeName.Value & Mid(firstTerm.Token.Value, importAlias.Value.Length + 1)
-
-                    firstTerm.Token.Value = fullTypeName
+                    firstTerm.Token.Value = definition.TypeName.Value & Mid(firstTerm.Token.Value, importAlias.Value.Length + 1)
 
                     CType(firstTerm.Token, IdentifierReferenceToken).ResolveIdentifier()
 
