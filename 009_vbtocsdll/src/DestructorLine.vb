@@ -20,8 +20,8 @@ Public NotInheritable Class DestructorLine
 	Public Overloads Shared ReadOnly Property Match(ByVal u As UndefinedLine) As Boolean
 		Get
 			If SubLine.Match(u) Then
-				Dim functionNameToken As Token = u.Tokens.Token(u(GetType(SubToken)) + 1)
-                If functionNameToken.Value.ToUpper = "FINALIZE" AndAlso u.Tokens.AnyTokenIs(GetType(ProtectedToken)) AndAlso u.Tokens.AnyTokenIs(GetType(OverridesToken)) Then
+				Dim subNameToken As Token = u.Tokens.Token(u(GetType(SubToken)) + 1)
+                If subNameToken.Value.ToUpper = "FINALIZE" AndAlso u.Tokens.AnyTokenIs(GetType(ProtectedToken)) AndAlso u.Tokens.AnyTokenIs(GetType(OverridesToken)) Then
                     Return True
                 End If
             End If
