@@ -251,28 +251,28 @@ Public NotInheritable Class ExternalMemberInfo
                     Case MemberTypes.Property
                         Dim propInfo As PropertyInfo = _
                         CType(m_MemberInfo, PropertyInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(propInfo.PropertyType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Method
                         Dim methInfo As MethodInfo = _
                         CType(m_MemberInfo, MethodInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(methInfo.ReturnType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Field
                         Dim fldInfo As FieldInfo = _
                         CType(m_MemberInfo, FieldInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor(fldInfo.FieldType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.Constructor
                         Dim ctorInfo As ConstructorInfo = _
                         CType(m_MemberInfo, ConstructorInfo)
-                        Dim emi As ExternalType = _
+                        Dim et As ExternalType = _
                         ExternalType.InstanceFor( _
                         ctorInfo.DeclaringType)
-                        Return emi.ResolveTerm(term, identifier)
+                        Return et.ResolveTerm(term, identifier)
                     Case MemberTypes.NestedType
                         Dim et As ExternalType = _
                         ExternalType.InstanceFor(DirectCast( _
@@ -320,8 +320,7 @@ Public NotInheritable Class ExternalMemberInfo
 
     Public Function EventInfo() As EventInfo
         If Not IsEvent() Then Return Nothing
-        Dim mi As EventInfo = DirectCast(MemberInfo, EventInfo)
-        Return mi
+        Return DirectCast(MemberInfo, EventInfo)
     End Function
 
     Public Function EventHandlerType() As System.Type
@@ -340,11 +339,10 @@ Public NotInheritable Class ExternalMemberInfo
             Dim delegateName As String = delegateTokens.ToTargetLanguage("")
             Dim handlerType As System.Type = EventHandlerType()
             If IsNothing(handlerType) Then Return ""
-            Dim x As String = _
+            Return _
             "new " & _
             Replace(handlerType.FullName, "+", ".") & _
             "(" & delegateName & ")"
-            Return x
         Catch ex As Exception
             Return "new System.EventHandler()"
         End Try

@@ -258,7 +258,6 @@ Public Class IdentifierReferenceToken
     End Property
 
     Private Sub RemoveFirstTermIfRootNamespace()
-        Dim temp As String
         Dim k As Integer
         Try
             If IsNothing(Project) = True OrElse IsNothing(FirstTerm()) = True Then Return
@@ -268,8 +267,7 @@ Public Class IdentifierReferenceToken
             If FirstTerm.k.ToUpper = Project.RootNamespace.ToUpper Then
                 k = InStr(Value, ".")
                 If k = 0 Then Return
-                temp = Mid(Value, k + 1)
-                Value = temp
+                Value = Mid(Value, k + 1)
             End If
         Catch ex As Exception
             HandleException(Project, ex)
@@ -478,16 +476,16 @@ bypass_resolution:
         ' the idea is to pick up the most common .net framework library references
 
         Dim temp As String
-        Dim vbLen As Integer
+        Dim valueLength As Integer
 
         If IsNothing(Definition) = False AndAlso _
                             Definition.IsExternalObject() = False Then Return False
-        vbLen = Value.Length
-        If vbLen < 7 Then Return False
+        valueLength = Value.Length
+        If valueLength < 7 Then Return False
 
         temp = Left(Value, 7)
         If temp = "System." Then Return True
-        If vbLen < 10 Then Return False
+        If valueLength < 10 Then Return False
         temp = Left(Value, 10)
         If temp = "Microsoft." Then Return True
         Return False
@@ -854,7 +852,6 @@ first_term_not_resolved:
     ''' </summary>
     Private Function ResolveFirstTermQualifyWithImports(ByVal term As Term) As Boolean
 
-        Dim qualifiedString As String
         Try
             Dim origString As String = Value
             Dim origTerms As TermCollection = Terms
@@ -862,8 +859,7 @@ first_term_not_resolved:
 
             ' look at imports
             For Each s In File.AllImportDefinitions
-                qualifiedString = s & "." & origString
-                Value = qualifiedString
+                Value = s & "." & origString
                 ' False stops the nested resolution from qualifying with imports again.
                 ResolveIdentifier(False)
                 If IsNothing(Definition) = False Then Return True

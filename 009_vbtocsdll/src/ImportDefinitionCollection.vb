@@ -12,7 +12,7 @@ Public NotInheritable Class ImportDefinitionCollection
 
         Me.New()
 
-        Dim i, commaPos, endPos As Integer
+        Dim i, commaPos, definitionStart As Integer
         Dim t As Token
 
         ' Each definition runs from i to just before the next comma, or to endIndex. Setting i to
@@ -22,13 +22,13 @@ Public NotInheritable Class ImportDefinitionCollection
 
             t = CType(line.Tokens.Contents(i), Token)
 
-            endPos = i
+            definitionStart = i
 
-            commaPos = line.IndexOfFirstTokenType(GetType(CommaToken), endPos)
+            commaPos = line.IndexOfFirstTokenType(GetType(CommaToken), definitionStart)
 
             If commaPos = -1 Then commaPos = endIndex + 1
 
-            Me.Add(New ImportDefinition(line, endPos, commaPos - 1))
+            Me.Add(New ImportDefinition(line, definitionStart, commaPos - 1))
 
             i = commaPos
 
@@ -55,13 +55,9 @@ Public NotInheritable Class ImportDefinitionCollection
 
                 If Not importAlias Is Nothing AndAlso importAlias.Value.ToUpper = firstTerm.k.ToUpper Then
 
-                    Dim fullTypeName As String
-
                     ' The alias is replaced by its type and the rest of the text is kept. Alias
                     ' "F" for "System.IO" turns "F.File" into "System.IO.File".
-                    fullTypeName = definition.TypeName.Value & Mid(firstTerm.Token.Value, importAlias.Value.Length + 1)
-
-                    firstTerm.Token.Value = fullTypeName
+                    firstTerm.Token.Value = definition.TypeName.Value & Mid(firstTerm.Token.Value, importAlias.Value.Length + 1)
 
                     CType(firstTerm.Token, IdentifierReferenceToken).ResolveIdentifier()
 
