@@ -1162,10 +1162,10 @@ Partial Public Class VBProjectFile
 		For Each f As VBFile In Me.VbFiles.Values
 			For Each l As LogicalLine In f.AllLogicalLines.Contents
 				Try
-					Dim firstWord As LogicalLine = l.NextSigificantLine
-					If Not IsNothing(firstWord) Then
-						If firstWord.IsCaseLine Then
-							Dim c As CaseLine = CType(firstWord, CaseLine)
+					Dim nextSignificantLine As LogicalLine = l.NextSigificantLine
+					If Not IsNothing(nextSignificantLine) Then
+						If nextSignificantLine.IsCaseLine Then
+							Dim c As CaseLine = CType(nextSignificantLine, CaseLine)
 							Dim selectStatement As SelectLine = c.SelectLine
 							' A case block that does not already end in a valid termination line
 							' gets an Exit Select after its last line, the one whose next
@@ -1177,8 +1177,8 @@ Partial Public Class VBProjectFile
 								End If
 								c.HasValidTermination = True
 							End If
-						ElseIf firstWord.IsEndSelectLine Then
-							Dim endSelect As EndSelectLine = CType(firstWord, EndSelectLine)
+						ElseIf nextSignificantLine.IsEndSelectLine Then
+							Dim endSelect As EndSelectLine = CType(nextSignificantLine, EndSelectLine)
 							Dim selectStatement As SelectLine = CType(endSelect.StartingLine, SelectLine)
 							If Not endSelect.HasValidTermination AndAlso Not selectStatement.ShouldChangeToIfStatements Then
 								' The last line before End Select sits inside a Case, so its
@@ -1431,16 +1431,16 @@ Partial Public Class VBProjectFile
 			Else
 				For Each t As Term In targetDefinition.References.Contents
 					If t.Token.LogicalLine.IsAssignmentLine AndAlso t.IsLastTerm Then
-						Dim logicalLine2 As AssignmentLine = DirectCast(t.Token.LogicalLine, AssignmentLine)
+						Dim assignment As AssignmentLine = DirectCast(t.Token.LogicalLine, AssignmentLine)
 						Dim containingClass As ClassLine = handlerLine.ContainingClassLine
-						If Not IsNothing(containingClass) AndAlso Not containingClass.IsSubClassOf(logicalLine2.ContainingClassLine) Then
+						If Not IsNothing(containingClass) AndAlso Not containingClass.IsSubClassOf(assignment.ContainingClassLine) Then
 							' Attaches the handler to the assignment whose whole left side is the
 							' handled variable. Nothing is attached when the handler's class is a
 							' subclass of the class that does the assignment.
-							If logicalLine2.LeftSideTokens.ContentsCount = 1 AndAlso logicalLine2.LeftSideTokens.Contents(0) Is t.Token Then
+							If assignment.LeftSideTokens.ContentsCount = 1 AndAlso assignment.LeftSideTokens.Contents(0) Is t.Token Then
 								Dim objectReference As String = "this." & DirectCast(h.LogicalLine, SubLine).Name.ToTargetLanguage()
 
-								logicalLine2.EventHandlerLines.Add(h.AddEventHandlerLine(logicalLine2))
+								assignment.EventHandlerLines.Add(h.AddEventHandlerLine(assignment))
 							End If
 						End If
 					End If
@@ -1770,7 +1770,7 @@ Partial Public Class VBProjectFile
 
 	Private Sub WriteTargetProjectFile(ByVal sw As System.IO.StreamWriter)
 		Dim configValue As String = ""
-		Dim confiValueSave As String = ""
+		Dim configName As String = ""
 		Dim nextLine As String = ""
 		Dim i As Integer
 		Try
@@ -1873,10 +1873,10 @@ Partial Public Class VBProjectFile
 					' element. A later OutputPath in that configuration gets the name appended, so
 					' "bin\" becomes "bin\Debug\".
 					If ProjectFileLineName(l) = "Name" AndAlso ProjectFileLineName(CStr(Lines(i - 1))) = "<Config" Then
-						confiValueSave = ProjectFileLineValue(l)
+						configName = ProjectFileLineValue(l)
 					End If
 					If ProjectFileLineName(l) = "OutputPath" Then
-						l = "                   OutputPath = """ & ProjectFileLineValue(l) & confiValueSave & "\"""
+						l = "                   OutputPath = """ & ProjectFileLineValue(l) & configName & "\"""
 					End If
 					If ProjectFileLineName(l) = "BaseAddress" Then
 						sw.WriteLine("                  AllowUnsafeBlocks = ""false""")
