@@ -918,7 +918,7 @@ Partial Public Class VBProjectFile
 				If files.Contains(f.Id) Then
 					files.Remove(f.Id)
 				Else
-					ModDatabase.InsertProjectFile(Me.Id, CInt(f.Id))
+					ModDatabase.InsertProjectFile(Me.Id, f.Id)
 				End If
 			Next f
 			Dim fileId As Integer
