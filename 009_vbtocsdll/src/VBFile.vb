@@ -511,9 +511,7 @@ Public Class VBFile
         ' rc ends with the file name plus a trailing backslash, so cutting four characters removes
         ' ".vb\". For example, "forms\Main.vb\" becomes "forms\Main" and then "forms\Main.cs".
         ' This assumes a three-letter ".vb" style extension.
-        Dim retval As String = Left(rc, rc.Length - 4) & "." & TargetLanguageFileExtension
-
-        Return retval
+        Return Left(rc, rc.Length - 4) & "." & TargetLanguageFileExtension
 
     End Function
 
@@ -1025,9 +1023,7 @@ Public Class VBFile
             xref = rdr.GetString(0)
             rdr.Close()
 
-            Dim sa() As String = Split(xref, ",")
-
-            Return sa
+            Return Split(xref, ",")
 
 
         Catch ex As Exception
