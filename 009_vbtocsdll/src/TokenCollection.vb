@@ -841,19 +841,19 @@ outerLoop:
 
         If t.IsGetTypeToken() = False Then Return False
 
-        Dim vnt As Token = t.NextLogicalToken
-        If vnt Is Nothing Then Return False
-        If vnt.IsLeftParenToken = False Then Return False
+        Dim paren As Token = t.NextLogicalToken
+        If paren Is Nothing Then Return False
+        If paren.IsLeftParenToken = False Then Return False
 
-        Dim vtr As Token = vnt.NextLogicalToken
-        If vtr Is Nothing Then Return False
-        If vtr.IsIdentifierReferenceToken = False Then Return False
+        Dim typeReference As Token = paren.NextLogicalToken
+        If typeReference Is Nothing Then Return False
+        If typeReference.IsIdentifierReferenceToken = False Then Return False
 
-        vnt = vtr.NextLogicalToken
-        If vnt Is Nothing Then Return False
-        If vnt.IsRightParenToken = False Then Return False
+        paren = typeReference.NextLogicalToken
+        If paren Is Nothing Then Return False
+        If paren.IsRightParenToken = False Then Return False
 
-        s.Append("Class.ToType(" + vtr.ToTargetLanguage + ".class)")
+        s.Append("Class.ToType(" + typeReference.ToTargetLanguage + ".class)")
         Return True
 
     End Function
