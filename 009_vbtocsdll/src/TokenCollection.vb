@@ -591,7 +591,7 @@ Public Class TokenCollection
         Dim statements As ArrayList = Me.BuiltInStatements
 
         Dim k As Int32, j As Int32
-        Dim t As Token, m As String
+        Dim t As Token
 
         Dim tos As New TypeOfStatement
         Dim prefix As String()
@@ -826,8 +826,7 @@ outerLoop:
         End If
         ' Exponent conversion runs on the whole joined text before the string fixes, with trailing
         ' whitespace removed first.
-        m = ConvertExponent(myStringBuilder.ToString.TrimEnd)
-        Return Me.CheapFixesToTargetLanguage(m)
+        Return Me.CheapFixesToTargetLanguage(ConvertExponent(myStringBuilder.ToString.TrimEnd))
 
     End Function
 
