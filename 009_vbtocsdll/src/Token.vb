@@ -711,13 +711,11 @@ Public NotInheritable Class TokenClassifier
     If Not IsNothing(tut.PrevLogicalToken) AndAlso tut.PrevLogicalToken.IsOfToken Then
       ' Only the single name right after Of becomes a type name. Keyword type names such as
       ' Integer were already returned by the keyword check.
-      Dim tnt As TypeNameToken = New TypeNameToken(tut.LogicalLineTokenCollection, tut.LogicalLineIndex, tut.Value, tut.IsInAttribute)
-      Return tnt
+      Return New TypeNameToken(tut.LogicalLineTokenCollection, tut.LogicalLineIndex, tut.Value, tut.IsInAttribute)
     End If
 
     '--- Begin check for IdentifierReferenceToken ---
-      Dim irt As New IdentifierReferenceToken(tut.LogicalLineTokenCollection, tut.LogicalLineIndex, tut.Value, tut.IsInAttribute)
-      Return irt
+      Return New IdentifierReferenceToken(tut.LogicalLineTokenCollection, tut.LogicalLineIndex, tut.Value, tut.IsInAttribute)
     '--- End check for IdentifierReferenceToken ---
   End Get
   End Property
