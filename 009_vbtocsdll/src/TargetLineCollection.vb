@@ -37,7 +37,7 @@ Public NotInheritable Class TargetLineCollection
     ''' <remarks></remarks>
     Public Function ReconvertLogicalLine(ByVal l As LogicalLine) As Boolean
         Try
-            Dim itgtNew As New TargetLineCollection
+            Dim rebuiltLines As New TargetLineCollection
             Dim bFound As Boolean = False
             Dim t As TargetLine
             For Each t In Contents
@@ -47,25 +47,25 @@ Public NotInheritable Class TargetLineCollection
                         'the target line belongs to the logical line in question
                         If Not bFound Then
                             'we haven't yet found the one to keep, so keep this one and delete any further ones
-                            itgtNew.Add(l.ToTargetLanguage(""), l)
+                            rebuiltLines.Add(l.ToTargetLanguage(""), l)
                             bFound = True
                         Else
                             'this is the second time we've seen this line from this logicalline, so set its logical line to nothing
-                            itgtNew.Add(t.Text)
+                            rebuiltLines.Add(t.Text)
                         End If
                     Else
                         'the target line belongs to another logical line
-                        itgtNew.Add(t)
+                        rebuiltLines.Add(t)
                     End If
                 Else
                     'the target line is nothing, so keep it
-                    itgtNew.Add(t)
+                    rebuiltLines.Add(t)
                 End If
             Next
             ' Relinks and renumbers the rebuilt list before it replaces Contents, so the logical
             ' lines get numbers from the new order.
-            itgtNew.SetPrevNext()
-            Contents = itgtNew.Contents
+            rebuiltLines.SetPrevNext()
+            Contents = rebuiltLines.Contents
             Return bFound
         Catch ex As Exception
             ' Contents is only swapped at the end. An exception before that leaves the old list in
