@@ -169,9 +169,9 @@ Public NotInheritable Class Term
                 TermRenamed = lastTerm.TermRenamed
             End If
             'Use the same capitalization for the term as the matching term of the definition
-            For Each lastTerm In value.Terms.Contents
-                If lastTerm.k.ToUpper = k.ToUpper AndAlso lastTerm.k <> k Then
-                    k = lastTerm.k
+            For Each definitionTerm As Term In value.Terms.Contents
+                If definitionTerm.k.ToUpper = k.ToUpper AndAlso definitionTerm.k <> k Then
+                    k = definitionTerm.k
                     Exit For
                 End If
             Next
