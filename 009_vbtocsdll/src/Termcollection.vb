@@ -175,7 +175,7 @@ Public NotInheritable Class TermCollection
         Dim a As Integer
         Dim first As Term
         Dim termstr As String
-        Dim dclrM As String
+        Dim declaringModule As String
         Dim pastTerms As New StringSet(False)
 
         ' Is it an empty term ? If so, exit.
@@ -256,13 +256,13 @@ LaterTerms:
             Dim t As Term = CType(Contents(a), Term)
 
             If Not IsNothing(t.Definition) Then
-                dclrM = t.Definition.ModuleName
+                declaringModule = t.Definition.ModuleName
             Else
-                dclrM = ""
+                declaringModule = ""
             End If
             ' Members of ErrObject never get a module prefix.
-            If dclrM = "ErrObject" Then
-                dclrM = ""
+            If declaringModule = "ErrObject" Then
+                declaringModule = ""
             End If
             termstr = t.ToTargetLanguage(False)
 
@@ -271,7 +271,7 @@ LaterTerms:
                 ' If it does, does it not have a namespace?
                 ' And is it not the first term on the in which you're making the declaration?
 
-                If dclrM <> "" AndAlso Not pastTerms.Contains(dclrM) AndAlso CType(Token, IdentifierToken).ModuleName <> dclrM Then
+                If declaringModule <> "" AndAlso Not pastTerms.Contains(declaringModule) AndAlso CType(Token, IdentifierToken).ModuleName <> declaringModule Then
                     'Is the current term directly contained by the term before?
                     'This test is run for things like dropdownlistPackageDetail
                     'and dropdownlistPackageDetail.DataBinder.Eval
@@ -280,10 +280,10 @@ LaterTerms:
                     If Not IsDirectlyContainedByPreviousTerm(t, CType(Contents(a - 1), Term)) Then
                         'System.Drawing.Color.Black would NOT directly contain the double color.
 
-                        retval &= implicitDelimiter & dclrM & "." & termstr
+                        retval &= implicitDelimiter & declaringModule & "." & termstr
 
 
-                        pastTerms.Add(dclrM)
+                        pastTerms.Add(declaringModule)
                         pastTerms.Add(termstr)
                     Else
                         retval &= implicitDelimiter & termstr
@@ -416,29 +416,29 @@ LaterTerms:
     ''' default namespace.
     ''' </remarks>
     Public Function ConcatenateTerms(Optional ByVal startingIndex As Integer = 0) As String
-        Dim concatMethod As String = ""
+        Dim concatenated As String = ""
         For j As Integer = startingIndex To ContentsCount - 1
-            Dim commaSeparatedName As Boolean
+            Dim asFirstTerm As Boolean
             If j > 0 Then
-                concatMethod += "."
+                concatenated += "."
             End If
-            commaSeparatedName = False
+            asFirstTerm = False
             If j = 0 Then
-                commaSeparatedName = True
+                asFirstTerm = True
             End If
             ' In My.Forms.X the third term is written like a first term. Starting at 2 also
             ' drops the dot added just before it, so the result begins with X.
             If j = 2 AndAlso Term(0).k.ToUpper = "MY" AndAlso Term(1).k.ToUpper = "FORMS" Then
                 'We want Form1.Default since that's easier to read.
-                commaSeparatedName = True
+                asFirstTerm = True
                 If startingIndex = 2 Then
                     'Effectively ignore My.Forms.
-                    concatMethod = ""
+                    concatenated = ""
                 End If
             End If
-            concatMethod += Term(j).ToTargetLanguage(commaSeparatedName)
+            concatenated += Term(j).ToTargetLanguage(asFirstTerm)
         Next
-        Return concatMethod
+        Return concatenated
     End Function
 
     ''' <summary>
