@@ -266,25 +266,25 @@ ProcessIt:
 
         ForceRecompile = False
 
-        For Each error1 As CompilerError In CompilerResults.CompilerErrors.Contents
-            error1.Insert()
+        For Each compileError As CompilerError In CompilerResults.CompilerErrors.Contents
+            compileError.Insert()
             ' Once an error on a line was fixed or reported available lines, later consecutive
             ' errors with that line number are skipped; the fix may have changed the line.
-            If error1.cError.Line <> linenumber Then
-                Dim fixedError As Boolean = error1.Fix()
+            If compileError.cError.Line <> linenumber Then
+                Dim fixedError As Boolean = compileError.Fix()
                 If fixedError Then
                     ErrorsFixed = True
                     ' A fix can request an immediate recompile; remaining errors are left
                     ' unhandled, but fixed files are still written.
                     If ForceRecompile Then GoTo DoneWithErrors
                 End If
-                If fixedError OrElse error1.AvailableLineCount > 0 Then
-                    linenumber = error1.cError.Line
+                If fixedError OrElse compileError.AvailableLineCount > 0 Then
+                    linenumber = compileError.cError.Line
                 End If
-                AvailableLines += error1.AvailableLineCount()
+                AvailableLines += compileError.AvailableLineCount()
             End If
             Project.RaiseConversionEvent( _
-                ConversionEventType.CompilerError, error1, Nothing, error1.cError.ErrorText)
+                ConversionEventType.CompilerError, compileError, Nothing, compileError.cError.ErrorText)
         Next
 DoneWithErrors:
         If ErrorsFixed Then

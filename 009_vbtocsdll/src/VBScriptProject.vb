@@ -103,7 +103,7 @@ Public NotInheritable Class VBScriptProject
         Dim compileNbr As Integer
         Dim maxCompileNbr As Integer
 
-        Dim error1 As CompilerError
+        Dim compileError As CompilerError
         Try
             ' The first task does no work, but it is still started and ended so the progress
             ' computer moves past it.
@@ -158,10 +158,10 @@ Public NotInheritable Class VBScriptProject
                 file.CompilerErrors = Nothing
             Next
             If Not IsNothing(Me.CompilerErrors) Then
-                For Each error1 In Me.CompilerErrors.Contents
-                    If Not IsNothing(error1.VBFile()) Then
-                        If Not IsNothing(error1.VBFile().CompilerErrors) Then
-                            error1.VBFile().CompilerErrors.Add(error1)
+                For Each compileError In Me.CompilerErrors.Contents
+                    If Not IsNothing(compileError.VBFile()) Then
+                        If Not IsNothing(compileError.VBFile().CompilerErrors) Then
+                            compileError.VBFile().CompilerErrors.Add(compileError)
                         End If
                     End If
                 Next
