@@ -121,10 +121,10 @@ Public MustInherit Class VariableConstantDefinition
 
 		' A trailing type character on the name fixes the type; the As clause is not examined.
 		If IsTypeCharacter(Strings.Right(Name.Value, 1)) Then
-			Dim ateType As String
+			Dim typeNameFromCharacter As String
 			Dim typeToken As TypeNameToken
-			ateType = GetTypeFromCharacter(Strings.Right(Name.Value, 1))
-			typeToken = New TypeNameToken(Name.LogicalLineTokenCollection, Name.LogicalLineIndex, ateType, Name.IsInAttribute)
+			typeNameFromCharacter = GetTypeFromCharacter(Strings.Right(Name.Value, 1))
+			typeToken = New TypeNameToken(Name.LogicalLineTokenCollection, Name.LogicalLineIndex, typeNameFromCharacter, Name.IsInAttribute)
 			Type = typeToken
 		Else
 
