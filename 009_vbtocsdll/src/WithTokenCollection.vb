@@ -63,7 +63,7 @@ Public NotInheritable Class WithTokenCollection
     ''' </summary>
     Private Function VBTypeFromIdentifierReferenceToken(ByVal irt As IdentifierReferenceToken) As String
         Try
-            Dim iCode As IIdentifierDefinition
+            Dim definitionType As IIdentifierDefinition
 
             If IsNothing(irt.Definition) Then
                 Try
@@ -76,10 +76,10 @@ Public NotInheritable Class WithTokenCollection
                 Return GuessType(irt)
             End If
 
-            iCode = irt.Definition.Type
+            definitionType = irt.Definition.Type
 
-            If Not IsNothing(iCode) Then
-                If iCode.IsTypeWithDefaultProperty Then
+            If Not IsNothing(definitionType) Then
+                If definitionType.IsTypeWithDefaultProperty Then
                     If irt.Definition.IsMethod AndAlso Not irt.Definition.IsVariableNameToken Then
                         ' won't worry about getting the default property of the return value of a method with default property
                     Else
@@ -89,12 +89,12 @@ Public NotInheritable Class WithTokenCollection
                         ' type.
                         If Not CType(irt, IdentifierToken).Value.ToUpper Like "*.ITEM" Then
                             If Not IsNothing(irt.CallingArguments) AndAlso irt.CallingArguments.ContentsCount > 0 Then
-                                Return ConvertTargetLanguageTypeToVB(CType(iCode, IIdentifierDefinition).DefaultPropertyType().ToTargetLanguage())
+                                Return ConvertTargetLanguageTypeToVB(CType(definitionType, IIdentifierDefinition).DefaultPropertyType().ToTargetLanguage())
                             End If
                         End If
                     End If
                 End If
-                Return ConvertTargetLanguageTypeToVB(CType(iCode, IIdentifierDefinition).ToTargetLanguage())
+                Return ConvertTargetLanguageTypeToVB(CType(definitionType, IIdentifierDefinition).ToTargetLanguage())
             End If
             ' When the definition has no type, it is tried as a VariableConstantNameToken. A
             ' failed cast goes to GuessType.
