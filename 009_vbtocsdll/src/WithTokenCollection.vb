@@ -89,18 +89,18 @@ Public NotInheritable Class WithTokenCollection
                         ' type.
                         If Not CType(irt, IdentifierToken).Value.ToUpper Like "*.ITEM" Then
                             If Not IsNothing(irt.CallingArguments) AndAlso irt.CallingArguments.ContentsCount > 0 Then
-                                Return ConvertTargetLanguageTypeToVB(CType(definitionType, IIdentifierDefinition).DefaultPropertyType().ToTargetLanguage())
+                                Return ConvertTargetLanguageTypeToVB(definitionType.DefaultPropertyType().ToTargetLanguage())
                             End If
                         End If
                     End If
                 End If
-                Return ConvertTargetLanguageTypeToVB(CType(definitionType, IIdentifierDefinition).ToTargetLanguage())
+                Return ConvertTargetLanguageTypeToVB(definitionType.ToTargetLanguage())
             End If
             ' When the definition has no type, it is tried as a VariableConstantNameToken. A
             ' failed cast goes to GuessType.
             Try
                 Dim icn As VariableConstantNameToken = CType(irt.Definition, VariableConstantNameToken)
-                Return ConvertTargetLanguageTypeToVB(CType(icn.Definition.Type, IIdentifierDefinition).ToTargetLanguage)
+                Return ConvertTargetLanguageTypeToVB(icn.Definition.Type.ToTargetLanguage)
             Catch
                 Return GuessType(irt)
             End Try
