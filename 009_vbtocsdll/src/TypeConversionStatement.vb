@@ -17,7 +17,7 @@ Public NotInheritable Class TypeConversionStatement
             If m_TypeNameTokens Is Nothing Then
                 m_TypeNameTokens = New StatementTokenCollection
             End If
-            Return CType(m_TypeNameTokens, StatementTokenCollection)
+            Return m_TypeNameTokens
         End Get
         Set(ByVal Value As StatementTokenCollection)
             m_TypeNameTokens = Value
