@@ -98,12 +98,9 @@ Public NotInheritable Class TypeConversionStatement
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim expr As String
-
         ' TryCast maps to C# "as", which yields null instead of throwing on a failed cast.
         If FirstToken.IsTryCastToken Then
-            expr = Expression.ToTargetLanguage & " as " & TargetType
-            Return expr
+            Return Expression.ToTargetLanguage & " as " & TargetType
         End If
         ' DirectCast becomes a plain cast without Convert functions.
         If FirstToken.IsDirectCastToken Then
