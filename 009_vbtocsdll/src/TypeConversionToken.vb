@@ -13,8 +13,8 @@ Public MustInherit Class TypeConversionToken
     Public Property Statement() As TypeConversionStatement
         Get
             If m_Statement Is Nothing Then
-                Dim avt As New TypeConversionStatement
-                avt.Match(LogicalLine.Tokens, LogicalLineIndex)
+                Dim conversionStatement As New TypeConversionStatement
+                conversionStatement.Match(LogicalLine.Tokens, LogicalLineIndex)
             End If
             Return m_Statement
         End Get
