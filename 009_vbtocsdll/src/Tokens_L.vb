@@ -191,11 +191,8 @@ Public Class LBoundFunction
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim ret As String
-
         ' C# arrays are zero-based, so the lower bound is always 0.
-        ret = "0"
-        Return ret
+        Return "0"
 
     End Function
 
@@ -225,9 +222,7 @@ Public Class LCaseFunction
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim ret As String
-        ret = Expression.ToTargetLanguage & ".ToLower()"
-        Return ret
+        Return Expression.ToTargetLanguage & ".ToLower()"
 
     End Function
 
@@ -262,9 +257,7 @@ Public Class LeftFunction
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim ret As String
-        ret = CallingArgument(0).ToTargetLanguage & ".Substring(0, Math.Min(" & CallingArgument(1).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length))"
-        Return ret
+        Return CallingArgument(0).ToTargetLanguage & ".Substring(0, Math.Min(" & CallingArgument(1).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length))"
 
     End Function
 
@@ -387,10 +380,8 @@ Public Class LenFunction
     End Function
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim ret As String
         ' Len(s) gives s.Length.
-        ret = Expression.ToTargetLanguage & ".Length"
-        Return ret
+        Return Expression.ToTargetLanguage & ".Length"
 
     End Function
 
