@@ -71,10 +71,10 @@ Public NotInheritable Class VBProjectFileInfo
 
     Public Function NbrLines() As Integer
         Dim li As Integer = 0
-        Dim vibf As VBFileInfo
+        Dim fileInfo As VBFileInfo
 
-        For Each vibf In VBFileInfo
-            li += vibf.NbrLines
+        For Each fileInfo In VBFileInfo
+            li += fileInfo.NbrLines
         Next
 
         Return li
@@ -82,8 +82,8 @@ Public NotInheritable Class VBProjectFileInfo
 
     Public Function NbrTargetLines() As Integer
         Dim li As Integer = 0
-        For Each vibf As VBFileInfo In VBFileInfo
-            li += vibf.NbrTargetLines
+        For Each fileInfo As VBFileInfo In VBFileInfo
+            li += fileInfo.NbrTargetLines
         Next
 
         Return li
@@ -91,8 +91,8 @@ Public NotInheritable Class VBProjectFileInfo
 
     Public Function NbrTargetLinesInError() As Integer
         Dim li As Integer = 0
-        For Each vibf As VBFileInfo In VBFileInfo
-            li += vibf.NbrTargetLinesInError
+        For Each fileInfo As VBFileInfo In VBFileInfo
+            li += fileInfo.NbrTargetLinesInError
         Next
 
         Return li
