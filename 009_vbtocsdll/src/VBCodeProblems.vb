@@ -45,7 +45,7 @@ Public NotInheritable Class VBCodeProblems
         Dim yPos As Single = 10
         Dim right_column As Single = 200
         Dim I As Integer
-        Dim IProblem As IConversionProblem
+        Dim problem As IConversionProblem
         Dim pen As Pen = New Pen(System.Drawing.Color.Black)
 
         m_PageNumber += 1
@@ -72,7 +72,7 @@ Public NotInheritable Class VBCodeProblems
         Dim fn As String = ""
 
         For I = m_CurrentIndex To Me.ContentsCount - 1
-            IProblem = CType(Contents.Item(I), IConversionProblem)
+            problem = CType(Contents.Item(I), IConversionProblem)
             ' A problem with a file heading has its drawn text finished within 7 line heights, and
             ' the footer rule sits 3 line heights above the bottom. The figure 11 keeps a whole
             ' entry above the footer.
@@ -84,32 +84,32 @@ Public NotInheritable Class VBCodeProblems
                 Exit Sub
             End If
             ' fn is local, so the first problem on every page repeats its file heading.
-            If IProblem.FileName <> fn Then
-                fn = IProblem.FileName
+            If problem.FileName <> fn Then
+                fn = problem.FileName
                 yPos += linespacing
                 g.DrawImageUnscaled(New Bitmap(ApplicationStartupPath() & "disk06.ico"), New Point(10, CInt(yPos)))
-                g.DrawString("File: " & IProblem.FileName, myFont, myBrush, left_margin, yPos)
+                g.DrawString("File: " & problem.FileName, myFont, myBrush, left_margin, yPos)
                 yPos += linespacing
                 g.DrawLine(pen, left_margin, yPos, e.PageBounds.Width - 10, yPos)
                 yPos += linespacing
             End If
             ' The line number and line text rows are left out when absent, meaning 0 or an empty
             ' string.
-            If IProblem.LineNbr > 0 Then
+            If problem.LineNbr > 0 Then
                 g.DrawString("Line Nbr:", myFont, myBrush, left_margin, yPos)
-                g.DrawString(IProblem.LineNbr.ToString, myFont, myBrush, right_column, yPos)
+                g.DrawString(problem.LineNbr.ToString, myFont, myBrush, right_column, yPos)
                 yPos += linespacing
             End If
-            If IProblem.LineText() <> "" Then
+            If problem.LineText() <> "" Then
                 g.DrawString("Line:", myFont, myBrush, left_margin, yPos)
-                g.DrawString(IProblem.LineText, myFont, myBrush, right_column, yPos)
+                g.DrawString(problem.LineText, myFont, myBrush, right_column, yPos)
                 yPos += linespacing
             End If
             g.DrawString("Problem:", myFont, myBrush, left_margin, yPos)
-            g.DrawString(IProblem.ErrorText, myFont, myBrush, right_column, yPos)
+            g.DrawString(problem.ErrorText, myFont, myBrush, right_column, yPos)
             yPos += linespacing
             g.DrawString("Suggested Action:", myFont, myBrush, left_margin, yPos)
-            g.DrawString(IProblem.SuggestedAction, myFont, myBrush, right_column, yPos)
+            g.DrawString(problem.SuggestedAction, myFont, myBrush, right_column, yPos)
             yPos += linespacing
             yPos += linespacing
         Next
