@@ -102,7 +102,7 @@ Public MustInherit Class VariableConstantNameToken : Inherits DefiningIdentifier
 	''' </summary>
 	Public Overrides Function IsShared() As Boolean
 		Try
-			Dim t As LogicalLine = CType(LogicalLine, LogicalLine)
+			Dim t As LogicalLine = LogicalLine
 			If t.IsVariableConstantDeclarationLine Then
 				Return DirectCast(t, VariableConstantDeclarationLine).Modifiers.IsShared
 			Else
