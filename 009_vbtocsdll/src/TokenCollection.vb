@@ -591,7 +591,7 @@ Public Class TokenCollection
         Dim statements As ArrayList = Me.BuiltInStatements
 
         Dim k As Int32, j As Int32
-        Dim t As Token, m As String
+        Dim t As Token
 
         Dim tos As New TypeOfStatement
         Dim prefix As String()
@@ -826,8 +826,7 @@ outerLoop:
         End If
         ' Exponent conversion runs on the whole joined text before the string fixes, with trailing
         ' whitespace removed first.
-        m = ConvertExponent(myStringBuilder.ToString.TrimEnd)
-        Return Me.CheapFixesToTargetLanguage(m)
+        Return Me.CheapFixesToTargetLanguage(ConvertExponent(myStringBuilder.ToString.TrimEnd))
 
     End Function
 
@@ -841,19 +840,19 @@ outerLoop:
 
         If t.IsGetTypeToken() = False Then Return False
 
-        Dim vnt As Token = t.NextLogicalToken
-        If vnt Is Nothing Then Return False
-        If vnt.IsLeftParenToken = False Then Return False
+        Dim paren As Token = t.NextLogicalToken
+        If paren Is Nothing Then Return False
+        If paren.IsLeftParenToken = False Then Return False
 
-        Dim vtr As Token = vnt.NextLogicalToken
-        If vtr Is Nothing Then Return False
-        If vtr.IsIdentifierReferenceToken = False Then Return False
+        Dim typeReference As Token = paren.NextLogicalToken
+        If typeReference Is Nothing Then Return False
+        If typeReference.IsIdentifierReferenceToken = False Then Return False
 
-        vnt = vtr.NextLogicalToken
-        If vnt Is Nothing Then Return False
-        If vnt.IsRightParenToken = False Then Return False
+        paren = typeReference.NextLogicalToken
+        If paren Is Nothing Then Return False
+        If paren.IsRightParenToken = False Then Return False
 
-        s.Append("Class.ToType(" + vtr.ToTargetLanguage + ".class)")
+        s.Append("Class.ToType(" + typeReference.ToTargetLanguage + ".class)")
         Return True
 
     End Function
