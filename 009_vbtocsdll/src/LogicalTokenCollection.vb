@@ -13,11 +13,10 @@ Public Class LogicalTokenCollection
         ' Only J# gets special handling. If the string comparison rewrite reports no conversion,
         ' strCompare is ignored and the base conversion is returned.
         If TargetLanguage = TargetLanguageType.JSharp Then
-            Dim strConvert As Boolean
+            Dim isStringComparison As Boolean
             Dim strCompare As String
-            ' strConvert is read after this call to decide whether strCompare is the result.
-            strCompare = ConvertJSharpStringComparison(strConvert)
-            If strConvert Then
+            strCompare = ConvertJSharpStringComparison(isStringComparison)
+            If isStringComparison Then
                 Return strCompare
             Else
                 Return MyBase.ToTargetLanguage()
