@@ -29,11 +29,11 @@ Public Class MidFunction
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim s As String = CallingArgument(0).ToTargetLanguage & ".Substring("
-        Dim strLen As CallingArgumentTokenCollection = CallingArgument(1)
-        If strLen.IsIntegerLiteral() Then
-            s = s & strLen.IntegerValue - 1
+        Dim startArg As CallingArgumentTokenCollection = CallingArgument(1)
+        If startArg.IsIntegerLiteral() Then
+            s = s & startArg.IntegerValue - 1
         Else
-            s = s & strLen.ToTargetLanguage & " - 1"
+            s = s & startArg.ToTargetLanguage & " - 1"
         End If
         ' The optional third argument becomes Substring's length argument unchanged.
         If NbrCallingArguments = 3 Then
