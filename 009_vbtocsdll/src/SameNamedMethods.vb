@@ -29,7 +29,7 @@ Public NotInheritable Class SameNamedMethods
     ''' and Nothing comes back if no score exceeds zero.
     ''' </summary>
     Public Function BestMatchForArguments(ByVal a As ArgumentCollection) As IIdentifierDefinition
-        Dim biMethods As IIdentifierDefinition = Nothing
+        Dim bestMatch As IIdentifierDefinition = Nothing
         Dim iHighScore As Integer = 0
         Dim iCurrentScore As Integer = -1
         Dim p As IIdentifierDefinition
@@ -39,9 +39,9 @@ Public NotInheritable Class SameNamedMethods
             ' match.
             If iCurrentScore > iHighScore Then
                 iHighScore = iCurrentScore
-                biMethods = p 'new best match
+                bestMatch = p 'new best match
             End If
         Next
-        Return biMethods
+        Return bestMatch
     End Function
 End Class
