@@ -87,19 +87,19 @@ Public Class ProblemSeverityTable
     ''' 4 low. Changing those ids in the database changes what these functions report.
     ''' </summary>
     Public Function IsCritical() As Boolean
-        IsCritical = Id = 1
+        IsCritical = Id = ModProblemSeverity.ProblemSeverity.Critical
     End Function
 
     Public Function IsHigh() As Boolean
-        IsHigh = Id = 2
+        IsHigh = Id = ModProblemSeverity.ProblemSeverity.High
     End Function
 
     Public Function IsMedium() As Boolean
-        IsMedium = Id = 3
+        IsMedium = Id = ModProblemSeverity.ProblemSeverity.Medium
     End Function
 
     Public Function IsLow() As Boolean
-        IsLow = Id = 4
+        IsLow = Id = ModProblemSeverity.ProblemSeverity.Low
     End Function
 
 End Class

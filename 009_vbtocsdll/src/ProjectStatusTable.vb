@@ -52,6 +52,6 @@ Public Class ProjectStatusTable
     Public Function IsConverted() As Boolean
         ' Status ids 3 and 4 both count as converted. Every other id, including any added later,
         ' counts as not converted.
-        IsConverted = (Id = 3 Or Id = 4)
+        IsConverted = (Id = ModProjectStatus.ProjectStatus.Converted_Successfully Or Id = ModProjectStatus.ProjectStatus.Converted_With_Errors)
     End Function
 End Class
