@@ -254,7 +254,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
             DirectCast(Me, RoutineLineAbstract).CheckForExternalRoutine()
         End If
 
-        Dim forIndex As Integer
+        Dim keywordIndex As Integer
         Dim typeIndex As Integer
         Dim handlesIndex As Integer
         Dim implementsIndex As Integer
@@ -270,9 +270,8 @@ Public MustInherit Class NamedAggregrateLogicalLine
         '   If no syntax tokens exist, then we're looking at something like just
         '   the modifiers, which is not a class, module, etc.
         '---------------------------------------------------------------------------
-        forIndex = IndexOfFirstTokenType(IdentifyingTokenType)
-        ' forIndex is the position of the declaration keyword, or -1 when the keyword is absent.
-        If forIndex = -1 Then Return False
+        keywordIndex = IndexOfFirstTokenType(IdentifyingTokenType)
+        If keywordIndex = -1 Then Return False
 
         '---------------------------------------------------------------------------
         '   If there are no logical tokens, like as for erronous lines
@@ -284,7 +283,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
         ' Modifiers are the tokens from the first logical token up to just before the keyword. For
         ' example, in "Public Shared Function F" the keyword is at index 2, so the modifiers are
         ' at indexes 0 to 1.
-        Modifiers = CreateModifierCollection(Me.Tokens, nameToken.LogicalLineIndex, forIndex - 1)
+        Modifiers = CreateModifierCollection(Me.Tokens, nameToken.LogicalLineIndex, keywordIndex - 1)
         ' A Default modifier makes this line the default property of its containing type, so
         ' ContainingTypeLine must exist whenever Default is present.
         If Modifiers.IsDefault Then
@@ -292,7 +291,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
         End If
         ' The name is taken as the token right after the keyword, which assumes one follows it.
         ' nameToken first held the first logical token and is reused here.
-        nameToken = Me.Tokens.Contents.Item(forIndex + 1)
+        nameToken = Me.Tokens.Contents.Item(keywordIndex + 1)
 
 
         Name = CreateNameToken(DirectCast(nameToken, Token))
