@@ -258,6 +258,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
         Dim typeIndex As Integer
         Dim handlesIndex As Integer
         Dim implementsIndex As Integer
+        Dim leadingToken As Token
         Dim nameToken As Token
         Dim ofToken As Token
         Dim classNameLeftParen As LeftParenToken
@@ -277,20 +278,19 @@ Public MustInherit Class NamedAggregrateLogicalLine
         '   If there are no logical tokens, like as for erronous lines
         '   with compressed text, then quit.
         '---------------------------------------------------------------------------
-        nameToken = FirstLogicalToken
-        If IsNothing(nameToken) Then Return False
+        leadingToken = FirstLogicalToken
+        If IsNothing(leadingToken) Then Return False
 
         ' Modifiers are the tokens from the first logical token up to just before the keyword. For
         ' example, in "Public Shared Function F" the keyword is at index 2, so the modifiers are
         ' at indexes 0 to 1.
-        Modifiers = CreateModifierCollection(Me.Tokens, nameToken.LogicalLineIndex, keywordIndex - 1)
+        Modifiers = CreateModifierCollection(Me.Tokens, leadingToken.LogicalLineIndex, keywordIndex - 1)
         ' A Default modifier makes this line the default property of its containing type, so
         ' ContainingTypeLine must exist whenever Default is present.
         If Modifiers.IsDefault Then
             Me.ContainingTypeLine.DefaultProperty = Me
         End If
         ' The name is taken as the token right after the keyword, which assumes one follows it.
-        ' nameToken first held the first logical token and is reused here.
         nameToken = Me.Tokens.Contents.Item(keywordIndex + 1)
 
 
