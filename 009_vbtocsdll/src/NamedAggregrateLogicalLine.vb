@@ -260,11 +260,11 @@ Public MustInherit Class NamedAggregrateLogicalLine
         Dim implementsIndex As Integer
         Dim leadingToken As Token
         Dim nameToken As Token
-        Dim ofToken As Token
-        Dim classNameLeftParen As LeftParenToken
-        Dim classNameRightParen As RightParenToken
-        Dim classNameTokenIndex As Integer
-        Dim classNameRightParenIndex As Integer
+        Dim nextToken As Token
+        Dim genericLeftParen As LeftParenToken
+        Dim matchingRightParen As RightParenToken
+        Dim argumentsLeftParenIndex As Integer
+        Dim closingParenIndex As Integer
         Dim typeNameIndex As Integer
 
         '---------------------------------------------------------------------------
@@ -310,35 +310,35 @@ Public MustInherit Class NamedAggregrateLogicalLine
         '   are no Arguments.
         '---------------------------------------------------------------------------
 
-        ofToken = nameToken.NextLogicalToken
+        nextToken = nameToken.NextLogicalToken
         ' This is the generic form, a name followed by "(Of ...)". If a second "(" follows that
         ' list, it bounds the arguments, e.g. "Sub F(Of T)(x As T)".
-        If Not ofToken Is Nothing _
-            AndAlso ofToken.IsLeftParenToken() Then
+        If Not nextToken Is Nothing _
+            AndAlso nextToken.IsLeftParenToken() Then
 
-            classNameLeftParen = ofToken
+            genericLeftParen = nextToken
 
-            ofToken = ofToken.NextLogicalToken
-            If Not ofToken Is Nothing AndAlso ofToken.IsOfToken Then
+            nextToken = nextToken.NextLogicalToken
+            If Not nextToken Is Nothing AndAlso nextToken.IsOfToken Then
 
                 '---------------------------------------------
                 '   Now we've got the keyword "Of". From here,
                 '   we must have the rest.
                 '---------------------------------------------
-                classNameRightParen = classNameLeftParen.MatchingRightParenToken
-                If Not classNameRightParen Is Nothing Then
+                matchingRightParen = genericLeftParen.MatchingRightParenToken
+                If Not matchingRightParen Is Nothing Then
 
 
                     ' GenericArguments includes both parentheses and the Of keyword.
-                    GenericArguments = New TokenCollection(Me.Tokens, classNameLeftParen.LogicalLineIndex, classNameRightParen.LogicalLineIndex)
+                    GenericArguments = New TokenCollection(Me.Tokens, genericLeftParen.LogicalLineIndex, matchingRightParen.LogicalLineIndex)
 
-                    ofToken = classNameRightParen.NextLogicalToken
-                    If Not ofToken Is Nothing AndAlso ofToken.IsLeftParenToken Then
+                    nextToken = matchingRightParen.NextLogicalToken
+                    If Not nextToken Is Nothing AndAlso nextToken.IsLeftParenToken Then
 
-                        classNameTokenIndex = ofToken.LogicalLineIndex
+                        argumentsLeftParenIndex = nextToken.LogicalLineIndex
                         ' The argument list is bounded by the second pair of parentheses, and its
                         ' matching ")" is assumed to exist.
-                        classNameRightParenIndex = CType(ofToken, LeftParenToken).MatchingRightParenToken.LogicalLineIndex
+                        closingParenIndex = CType(nextToken, LeftParenToken).MatchingRightParenToken.LogicalLineIndex
 
                         ' The search below is skipped because it would find the first "(", which
                         ' opens the Of list.
@@ -346,7 +346,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
 
                     Else
                         Arguments = Nothing
-                        classNameRightParenIndex = classNameRightParen.LogicalLineIndex
+                        closingParenIndex = matchingRightParen.LogicalLineIndex
                         GoTo ArgumentsHaveBeenDetermined
                     End If
 
@@ -363,23 +363,23 @@ Public MustInherit Class NamedAggregrateLogicalLine
 
         ' Otherwise the first "(" on the line opens the argument list. The value -1 means there is
         ' no list.
-        classNameTokenIndex = IndexOfFirstTokenType(GetType(LeftParenToken))
+        argumentsLeftParenIndex = IndexOfFirstTokenType(GetType(LeftParenToken))
         ' The value is left at 0 when there is no list, so any As token found later counts as the
         ' return type clause.
-        classNameRightParenIndex = 0
-        If classNameTokenIndex = -1 Then GoTo ArgumentsHaveBeenDetermined
-        classNameRightParen = DirectCast(Me.Tokens.Contents.Item(classNameTokenIndex), LeftParenToken).MatchingRightParenToken
-        If classNameRightParen Is Nothing Then Return False
-        classNameRightParenIndex = classNameRightParen.LogicalLineIndex
+        closingParenIndex = 0
+        If argumentsLeftParenIndex = -1 Then GoTo ArgumentsHaveBeenDetermined
+        matchingRightParen = DirectCast(Me.Tokens.Contents.Item(argumentsLeftParenIndex), LeftParenToken).MatchingRightParenToken
+        If matchingRightParen Is Nothing Then Return False
+        closingParenIndex = matchingRightParen.LogicalLineIndex
         ' A "(" with no matching ")" cannot be parsed.
-        If classNameRightParenIndex = -1 Then Return False
+        If closingParenIndex = -1 Then Return False
         ' An empty list "()" has its parentheses side by side, so Arguments stays Nothing.
-        If classNameTokenIndex = classNameRightParenIndex - 1 Then GoTo ArgumentsHaveBeenDetermined
+        If argumentsLeftParenIndex = closingParenIndex - 1 Then GoTo ArgumentsHaveBeenDetermined
 
 ClassNameAndDefinitionHaveBeenDetermined:
         ' The arguments are the tokens strictly between the parentheses. For example, "(a, b)" at
         ' indexes 3 to 7 gives 4 to 6.
-        Arguments = New ArgumentDefinitionCollection(Me, classNameTokenIndex + 1, classNameRightParenIndex - 1)
+        Arguments = New ArgumentDefinitionCollection(Me, argumentsLeftParenIndex + 1, closingParenIndex - 1)
 
 ArgumentsHaveBeenDetermined:
         '---------------------------------------------------------------------------
@@ -398,7 +398,7 @@ ArgumentsHaveBeenDetermined:
         '   to set later during initialization. Only functions and properties
         '   must go through this call.
         '----------------------------------------------------------------------------
-        If typeIndex = -1 OrElse typeIndex < classNameRightParenIndex Then
+        If typeIndex = -1 OrElse typeIndex < closingParenIndex Then
             If ReturnTypeRequired() Then
                 ' No source token names this type, so it is positioned at the last logical token.
                 Type = New TypeNameToken(Me.Tokens, LastLogicalTokenIndex, "Object", LastLogicalToken.IsInAttribute)
