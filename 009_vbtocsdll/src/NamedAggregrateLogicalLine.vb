@@ -294,7 +294,7 @@ Public MustInherit Class NamedAggregrateLogicalLine
         nameToken = Me.Tokens.Contents.Item(keywordIndex + 1)
 
 
-        Name = CreateNameToken(DirectCast(nameToken, Token))
+        Name = CreateNameToken(nameToken)
 
         '---------------------------------------------------------------------------
         '   Break out if we have a type statement.
@@ -433,7 +433,7 @@ ArgumentsHaveBeenDetermined:
             '-------------------------------------------------------------------------
             '   Make the type
             '-------------------------------------------------------------------------
-            Type = New TypeNameToken(DirectCast(Me.Tokens.Token(typeNameIndex), Token))
+            Type = New TypeNameToken(Me.Tokens.Token(typeNameIndex))
 
             '-------------------------------------------------------------------------
             '   Check for array definitions

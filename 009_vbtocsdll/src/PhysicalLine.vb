@@ -507,7 +507,7 @@ Public NotInheritable Class PhysicalLine
 		Dim ll = CType(l, UndefinedLine).ClassifyLine(raiseErrorEvents)
 		l.Tokens.Line = ll
 		If IsNothing(ll.Parent) Then
-			CType(ll.File.LogicalLines, LogicalLineCollection).Add(ll)
+			ll.File.LogicalLines.Add(ll)
 		Else
 			ll.Parent.LogicalLines.Add(ll)
 		End If
