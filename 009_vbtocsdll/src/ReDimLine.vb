@@ -89,9 +89,9 @@ Public NotInheritable Class ReDimLine
         ' Assume the LogicalLine is well-formed, parse out the
         '   various components, return True if successful.
         '###############################################################################
-        Dim offset As Token
+        Dim tokenBeforeVariables As Token
 
-        offset = Nothing
+        tokenBeforeVariables = Nothing
 
         If TokenCount > 1 Then
 
@@ -101,17 +101,16 @@ Public NotInheritable Class ReDimLine
                 ' Preserve output calls Microsoft.VisualBasic.CompilerServices.Utils.CopyArray, so
                 ' the file is marked as needing it.
                 File.NeedsCompilerServices = True
-                ' offset is the token just before the first variable name.
-                offset = SecondLogicalToken
+                tokenBeforeVariables = SecondLogicalToken
             Else
                 PreserveSpecified = False
-                offset = FirstLogicalToken
+                tokenBeforeVariables = FirstLogicalToken
             End If
 
         End If
 
         ' Parse variables
-        Variables = New ReDimVariableCollection(Me, offset.NextLogicalToken.LogicalLineIndex, LastLogicalTokenIndex)
+        Variables = New ReDimVariableCollection(Me, tokenBeforeVariables.NextLogicalToken.LogicalLineIndex, LastLogicalTokenIndex)
 
         Return True
 
