@@ -30,18 +30,18 @@ Public Class NextLine
             If IsNothing(candidate) Then
                 Return Nothing
             End If
-            Dim closedCount As Integer
+            Dim stepsClimbed As Integer
             Dim variableCount As Integer = NbrNextVariables
-            closedCount = 0
+            stepsClimbed = 0
             ' Climb one parent at a time until a For subclass or an already closed block is
             ' reached, taking at most one step per Next variable. Example: "Next j, i" allows two
             ' steps and a bare "Next" allows none.
-            Do While Not (candidate.GetType().IsSubclassOf(ClosesLine) OrElse candidate.IsClosed) And closedCount < variableCount
+            Do While Not (candidate.GetType().IsSubclassOf(ClosesLine) OrElse candidate.IsClosed) And stepsClimbed < variableCount
                 candidate = candidate.Parent
                 If IsNothing(candidate) Then
                     Return Nothing
                 End If
-                closedCount += 1
+                stepsClimbed += 1
             Loop
             ' A closed block stops the climb above, so later Next lines that reach this block end
             ' here.
