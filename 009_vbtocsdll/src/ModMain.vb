@@ -2427,7 +2427,7 @@ Public Module ModMain
             Return 1
         End If
 
-        Dim arrayCount As Integer = 1
+        Dim score As Integer = 1
         Dim TotalCount As Integer = defArgsCount
         If argsCount > TotalCount Then
             ' Reached only with a ParamArray, so the loop covers every passed argument. Arguments
@@ -2453,12 +2453,12 @@ Public Module ModMain
                 If Not IsNothing(callingArg) Then
                     argType = callingArg.TypeToTargetType
                 End If
-                arrayCount = arrayCount + ScoreTypes(defArgType, argType)
+                score = score + ScoreTypes(defArgType, argType)
             End If
         Next
 
-        ' arrayCount starts at 1, so a fitting call always scores above 0.
-        Return arrayCount
+        ' The score starts at 1, so a fitting call always scores above 0.
+        Return score
 
     End Function
 
