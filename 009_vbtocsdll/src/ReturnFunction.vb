@@ -503,12 +503,12 @@ Public NotInheritable Class RightParenToken
         ' For CType and DirectCast the definition comes from the token just before this ")", the
         ' last token inside the parentheses, not from the keyword before "(".
         If (prevToken.IsCTypeToken OrElse prevToken.IsDirectCastToken) Then
-            Dim preCType As vbtocsdll.Token = Me.PrevLogicalToken
-            If (IsNothing(preCType)) Then
+            Dim lastInnerToken As vbtocsdll.Token = Me.PrevLogicalToken
+            If (IsNothing(lastInnerToken)) Then
                 Return Nothing
             End If
-            If (preCType.IsIdentifierReferenceToken) Then
-                Dim tokenAsIdRef As vbtocsdll.IdentifierReferenceToken = CType(preCType, vbtocsdll.IdentifierReferenceToken)
+            If (lastInnerToken.IsIdentifierReferenceToken) Then
+                Dim tokenAsIdRef As vbtocsdll.IdentifierReferenceToken = CType(lastInnerToken, vbtocsdll.IdentifierReferenceToken)
                 tokenAsIdRef.ResolveIdentifier(True)
                 Return tokenAsIdRef.Definition
             End If
