@@ -56,11 +56,9 @@ Public Class MsgBoxFunction
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 
-        Dim targetString As String
         ' Match accepted exactly one argument, so index 0 is the only one, e.g. MsgBox("Hi")
         ' becomes MessageBox.Show("Hi").
-        targetString = "MessageBox.Show(" + Me.CallingArgument(0).ToTargetLanguage + ")"
-        Return targetString
+        Return "MessageBox.Show(" + Me.CallingArgument(0).ToTargetLanguage + ")"
     End Function
 
 #End Region

@@ -406,14 +406,12 @@ Public Class RightFunction
 
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim s0 As String
         Dim cArg0 As vbtocsdll.CallingArgumentTokenCollection = CallingArgument(0)
         Dim cArg1 As vbtocsdll.CallingArgumentTokenCollection = CallingArgument(1)
         ' Right(s, n) becomes s.Substring(s.Length - n, n). For Right("abcdef", 2) that is
         ' Substring(4, 2), giving "ef". Each argument's text is written out twice, so each
         ' expression appears twice in the output.
-        s0 = cArg0.ToTargetLanguage & ".Substring(" & cArg0.ToTargetLanguage & ".Length - " & cArg1.ToTargetLanguage & ", " & cArg1.ToTargetLanguage & ")"
-        Return s0
+        Return cArg0.ToTargetLanguage & ".Substring(" & cArg0.ToTargetLanguage & ".Length - " & cArg1.ToTargetLanguage & ", " & cArg1.ToTargetLanguage & ")"
     End Function
 
 
@@ -1158,8 +1156,7 @@ Public Class RTrimFunction
 
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         ' RTrim(x) becomes x.TrimEnd(" ".ToCharArray()): RTrim removes trailing spaces only.
-        Dim argTL As String = Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
-        Return argTL
+        Return Me.CallingArgument(0).ToTargetLanguage & ".TrimEnd("" "".ToCharArray())"
     End Function
 
 

@@ -29,8 +29,6 @@ Public Class SplitFunction
     'Split ToTargetLanguage
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
 
-        Dim s As String
-
         Dim ca2 As CallingArgumentTokenCollection
         Dim ca2Spec As String
         ca2 = CallingArgument(1)
@@ -58,8 +56,6 @@ Public Class SplitFunction
             ca2Spec = ca2.ToTargetLanguage & ".ToCharArray()[0]"
         End If
 
-        s = CallingArgument(0).ToTargetLanguage & ".Split(" & ca2Spec & ")"
-
-        Return s
+        Return CallingArgument(0).ToTargetLanguage & ".Split(" & ca2Spec & ")"
     End Function
 End Class
