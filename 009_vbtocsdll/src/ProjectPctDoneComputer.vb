@@ -154,9 +154,8 @@ Public NotInheritable Class ProjectPctDoneComputer
         Dim lines() As String = Split(allTxt, Environment.NewLine)
         Dim s As String
         For Each s In lines
-            allTxt = s
-            If IsNumeric(allTxt) Then
-                Me.TaskWeights.Add(CDbl(allTxt))
+            If IsNumeric(s) Then
+                Me.TaskWeights.Add(CDbl(s))
                 Me.TaskPctDone.Add(0.0)
                 Me.NewTaskWeights.Add(0)
             End If
