@@ -367,22 +367,22 @@ namespace vbtocscmd
 					case ModConversionEventTypes.ConversionEventType.PctDone:
 						// obj1 is read as a fraction from 0 to 1, so multiplying by 100 gives a
 						// percentage; 0.456 becomes 46.
-						int checkingPct = (int) Math.Round(Conversions.ToDouble(obj1) * 100.0);
-						int convertingPct;
-						// During the check pass the raw value is moved into convertingPct and
-						// checkingPct is zeroed. After the check, convertingPct is held at 100 and
-						// checkingPct carries the live value.
+						int convertingPct = (int) Math.Round(Conversions.ToDouble(obj1) * 100.0);
+						int checkingPct;
+						// During the check pass the raw value is moved into checkingPct and
+						// convertingPct is zeroed. After the check, checkingPct is held at 100 and
+						// convertingPct carries the live value.
 						if (ModCommandLine.m_IsChecking)
 						{
-							convertingPct = checkingPct;
-							checkingPct = 0;
+							checkingPct = convertingPct;
+							convertingPct = 0;
 						}
 						else
-							convertingPct = 100;
+							checkingPct = 100;
 						// The two passes are weighted 10% and 90%. Midway through the check, 50
 						// gives 0*0.9 + 50*0.1 = 5. Midway through the conversion, 50*0.9 +
 						// 100*0.1 = 55.
-						int totalPct = (int) Math.Round((double) checkingPct * 0.9 + (double) convertingPct * 0.1);
+						int totalPct = (int) Math.Round((double) convertingPct * 0.9 + (double) checkingPct * 0.1);
 						// The total is capped at 99 so that only ConversionDone prints 100%.
 						if (totalPct > 99)
 							totalPct = 99;
