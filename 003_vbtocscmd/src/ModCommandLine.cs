@@ -41,14 +41,12 @@ namespace vbtocscmd
                     // The handler is removed with a new delegate to the same static method.
                     // Delegates compare equal by target and method, so this removes the one added
                     // earlier.
-                    VBProjectFile.ConversionEventEventHandler conversionEvent = new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
-                    _m_Project.ConversionEvent -= conversionEvent;
+                    _m_Project.ConversionEvent -= new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
                 }
                 _m_Project = value;
                 if (_m_Project != null)
                 {
-                    VBProjectFile.ConversionEventEventHandler conversionEvent = new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
-                    _m_Project.ConversionEvent += conversionEvent;
+                    _m_Project.ConversionEvent += new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
                 }
             }
         }
@@ -85,9 +83,8 @@ namespace vbtocscmd
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception exex = ex;
 						Console.WriteLine();
-						Console.WriteLine("Error Opening Database: " + exex);
+						Console.WriteLine("Error Opening Database: " + ex);
 						ProjectData.ClearProjectError();
 						// Without the database nothing can be converted, so the run ends before
 						// any arguments are processed.
@@ -132,10 +129,9 @@ namespace vbtocscmd
 					Console.WriteLine("Elapsed time was: {0}", elapsedTime);
 				}
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex2);
-				Exception ex = ex2;
+				ProjectData.SetProjectError(ex);
 				Console.WriteLine();
 				Console.WriteLine("Error - " + ex);
 				ProjectData.ClearProjectError();
@@ -205,8 +201,7 @@ namespace vbtocscmd
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception exception = ex;
-				ModMain.HandleException(exception);
+				ModMain.HandleException(ex);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -338,11 +333,10 @@ namespace vbtocscmd
 		private static void DisplayPctDone(int pct)
 		{
 			string pctStr = pct.ToString() + "%";
-			int loopTo = pctStr.Length;
 			// Each progress update first backspaces over as many characters as the new text has,
 			// then writes the new text over them. A change from "9%" to "10%" erases only two
 			// characters.
-			for (int i = 1; i <= loopTo; ++i)
+			for (int i = 1; i <= pctStr.Length; ++i)
 				Console.Write("\b");
 			Console.Write(pctStr);
 		}
@@ -393,7 +387,6 @@ namespace vbtocscmd
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception exception = ex;
 				ProjectData.ClearProjectError();
 			}
 		}
