@@ -210,7 +210,7 @@ namespace vbtocscmd
 		{
 			// The file is opened in append mode, so each call adds a fresh header row followed by
 			// that project's errors.
-			StreamWriter re = new StreamWriter(@"c:\v\errors.csv", true);
+			StreamWriter re = new StreamWriter(ERROR_FILE, true);
 			re.WriteLine("Error Nbr,File Name,Line,Error Text,Column,Before Text,After Text,Nbr Used,Nbr Available,Fix Method");
 			CompilerError c;
 			var cin = ModCommandLine.m_Project.CompilerErrors.Contents.GetEnumerator();
