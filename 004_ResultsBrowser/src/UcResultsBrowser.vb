@@ -717,7 +717,7 @@ Partial Public Class UcResultsBrowser
 
                 Dim datatype As String
                 Dim align As HorizontalAlignment
-                Dim stringFormat As SizeF
+                Dim textSize As SizeF
 
                 For index = 2 To dr.FieldCount - 1
                     datatype = dr.GetDataTypeName(index).ToUpper
@@ -727,8 +727,8 @@ Partial Public Class UcResultsBrowser
                         align = HorizontalAlignment.Right
                     End If
                     Dim g As Graphics = Graphics.FromHwnd(lvDetails.Handle)
-                    stringFormat = g.MeasureString(dr.GetName(index).Trim(), lvDetails.Font)
-                    lvDetails.Columns.Add(dr.GetName(index).Trim, CType(stringFormat.Width + 8, Integer), align)
+                    textSize = g.MeasureString(dr.GetName(index).Trim(), lvDetails.Font)
+                    lvDetails.Columns.Add(dr.GetName(index).Trim, CType(textSize.Width + 8, Integer), align)
                 Next
             End If
 
@@ -799,11 +799,11 @@ Partial Public Class UcResultsBrowser
     ''' </summary>
     Public Function ComputeColumnWidth(ByVal lv As ListView, ByVal columnNbr As Integer, ByVal text As String) As Integer
         Dim g As Graphics
-        Dim stringFormat As SizeF
+        Dim textSize As SizeF
         Dim width As Integer
         g = Graphics.FromHwnd(lv.Handle)
-        stringFormat = g.MeasureString(text, lv.Font)
-        width = stringFormat.Width
+        textSize = g.MeasureString(text, lv.Font)
+        width = textSize.Width
 
         'id icon is included?
         If columnNbr = 0 And Not lv.SmallImageList Is Nothing Then
@@ -820,11 +820,11 @@ Partial Public Class UcResultsBrowser
     Public Sub AdjustColumnWidth(ByVal lv As ListView, ByVal columnNbr As Integer, ByVal text As String)
 
         Dim g As Graphics
-        Dim stringFormat As SizeF
+        Dim textSize As SizeF
         Dim width As Integer
         g = Graphics.FromHwnd(lv.Handle)
-        stringFormat = g.MeasureString(text, lv.Font)
-        width = stringFormat.Width + 5
+        textSize = g.MeasureString(text, lv.Font)
+        width = textSize.Width + 5
 
         'id icon is included?
         If columnNbr = 0 And Not lv.SmallImageList Is Nothing Then
