@@ -41,14 +41,12 @@ namespace vbtocscmd
                     // The handler is removed with a new delegate to the same static method.
                     // Delegates compare equal by target and method, so this removes the one added
                     // earlier.
-                    VBProjectFile.ConversionEventEventHandler conversionEvent = new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
-                    _m_Project.ConversionEvent -= conversionEvent;
+                    _m_Project.ConversionEvent -= new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
                 }
                 _m_Project = value;
                 if (_m_Project != null)
                 {
-                    VBProjectFile.ConversionEventEventHandler conversionEvent = new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
-                    _m_Project.ConversionEvent += conversionEvent;
+                    _m_Project.ConversionEvent += new VBProjectFile.ConversionEventEventHandler(ModCommandLine.ConversionEventHandler);
                 }
             }
         }
@@ -85,9 +83,8 @@ namespace vbtocscmd
 					catch (Exception ex)
 					{
 						ProjectData.SetProjectError(ex);
-						Exception exex = ex;
 						Console.WriteLine();
-						Console.WriteLine("Error Opening Database: " + exex);
+						Console.WriteLine("Error Opening Database: " + ex);
 						ProjectData.ClearProjectError();
 						// Without the database nothing can be converted, so the run ends before
 						// any arguments are processed.
@@ -132,10 +129,9 @@ namespace vbtocscmd
 					Console.WriteLine("Elapsed time was: {0}", elapsedTime);
 				}
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex2);
-				Exception ex = ex2;
+				ProjectData.SetProjectError(ex);
 				Console.WriteLine();
 				Console.WriteLine("Error - " + ex);
 				ProjectData.ClearProjectError();
@@ -205,8 +201,7 @@ namespace vbtocscmd
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception exception = ex;
-				ModMain.HandleException(exception);
+				ModMain.HandleException(ex);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -215,7 +210,7 @@ namespace vbtocscmd
 		{
 			// The file is opened in append mode, so each call adds a fresh header row followed by
 			// that project's errors.
-			StreamWriter re = new StreamWriter(@"c:\v\errors.csv", true);
+			StreamWriter re = new StreamWriter(ERROR_FILE, true);
 			re.WriteLine("Error Nbr,File Name,Line,Error Text,Column,Before Text,After Text,Nbr Used,Nbr Available,Fix Method");
 			CompilerError c;
 			var cin = ModCommandLine.m_Project.CompilerErrors.Contents.GetEnumerator();
@@ -338,11 +333,10 @@ namespace vbtocscmd
 		private static void DisplayPctDone(int pct)
 		{
 			string pctStr = pct.ToString() + "%";
-			int loopTo = pctStr.Length;
 			// Each progress update first backspaces over as many characters as the new text has,
 			// then writes the new text over them. A change from "9%" to "10%" erases only two
 			// characters.
-			for (int i = 1; i <= loopTo; ++i)
+			for (int i = 1; i <= pctStr.Length; ++i)
 				Console.Write("\b");
 			Console.Write(pctStr);
 		}
@@ -367,22 +361,22 @@ namespace vbtocscmd
 					case ModConversionEventTypes.ConversionEventType.PctDone:
 						// obj1 is read as a fraction from 0 to 1, so multiplying by 100 gives a
 						// percentage; 0.456 becomes 46.
-						int checkingPct = (int) Math.Round(Conversions.ToDouble(obj1) * 100.0);
-						int convertingPct;
-						// During the check pass the raw value is moved into convertingPct and
-						// checkingPct is zeroed. After the check, convertingPct is held at 100 and
-						// checkingPct carries the live value.
+						int convertingPct = (int) Math.Round(Conversions.ToDouble(obj1) * 100.0);
+						int checkingPct;
+						// During the check pass the raw value is moved into checkingPct and
+						// convertingPct is zeroed. After the check, checkingPct is held at 100 and
+						// convertingPct carries the live value.
 						if (ModCommandLine.m_IsChecking)
 						{
-							convertingPct = checkingPct;
-							checkingPct = 0;
+							checkingPct = convertingPct;
+							convertingPct = 0;
 						}
 						else
-							convertingPct = 100;
+							checkingPct = 100;
 						// The two passes are weighted 10% and 90%. Midway through the check, 50
 						// gives 0*0.9 + 50*0.1 = 5. Midway through the conversion, 50*0.9 +
 						// 100*0.1 = 55.
-						int totalPct = (int) Math.Round((double) checkingPct * 0.9 + (double) convertingPct * 0.1);
+						int totalPct = (int) Math.Round((double) convertingPct * 0.9 + (double) checkingPct * 0.1);
 						// The total is capped at 99 so that only ConversionDone prints 100%.
 						if (totalPct > 99)
 							totalPct = 99;
@@ -393,7 +387,6 @@ namespace vbtocscmd
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception exception = ex;
 				ProjectData.ClearProjectError();
 			}
 		}
