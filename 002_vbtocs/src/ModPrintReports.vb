@@ -408,8 +408,8 @@ Module ModPrintReports
             ' behind; every later exit resets it.
             If file Is Nothing Then Exit Sub
             MouseBusy()
-            Dim vb_math_lines() As String = file.LineCrossRef
-            If vb_math_lines Is Nothing Then
+            Dim line_cross_ref() As String = file.LineCrossRef
+            If line_cross_ref Is Nothing Then
                 MouseNormal()
                 Exit Sub
             End If
@@ -442,75 +442,73 @@ Module ModPrintReports
             dt.Columns.Add("CSLineNbr")
             dt.Columns.Add("CSLineText")
             Dim vb_idx As Integer
-            Dim cs_idx As Integer
-            Dim vb_done As Integer
+            Dim header_lines As Integer
+            Dim cs_done As Integer
             Dim extra_lines As Integer
             ' Leading lines are paired one to one while the VB line is an Imports and the C# line
             ' a using, or both are blank; the first other line ends the loop. After three such
-            ' lines, vb_done and cs_idx are both 3.
+            ' lines, cs_done and header_lines are both 3.
             For vb_idx = 0 To Math.Min(vb_file_lines.Length, cs_file_lines.Length) - 1
                 Dim vb_line As String = vb_file_lines(vb_idx)
                 Dim cs_line As String = cs_file_lines(vb_idx)
                 If (vb_line.Trim.ToUpper Like "IMPORTS *" AndAlso cs_line.Trim.ToUpper Like "USING *") OrElse (vb_line.Trim = "" AndAlso cs_line.Trim = "") Then
                     dt.Rows.Add(New Object() {vb_idx + 1, vb_line, vb_idx + 1, cs_line})
-                    vb_done = vb_idx + 1
-                    cs_idx = vb_idx + 1
+                    cs_done = vb_idx + 1
+                    header_lines = vb_idx + 1
                 Else
                     Exit For
                 End If
             Next
 
             ' LineCrossRef is read as a flat list of number pairs. The entry at idx goes to
-            ' cs_line_nbr and the one after it to vb_line_nbr, so the list needs an even count and
+            ' vb_line_nbr and the one after it to cs_line_nbr, so the list needs an even count and
             ' every entry must convert with CInt; otherwise the outer Catch shows the error box.
-            ' Note that cs_line_nbr indexes vb_file_lines and vb_line_nbr indexes cs_file_lines.
-            For idx As Integer = 0 To vb_math_lines.Length - 1 Step 2
-                Dim cs_line_nbr As Integer = CInt(vb_math_lines(idx))
-                Dim vb_line_nbr As Integer = CInt(vb_math_lines(idx + 1))
+            For idx As Integer = 0 To line_cross_ref.Length - 1 Step 2
+                Dim vb_line_nbr As Integer = CInt(line_cross_ref(idx))
+                Dim cs_line_nbr As Integer = CInt(line_cross_ref(idx + 1))
                 ' Pairs whose first number falls inside the header already printed by the first
                 ' loop are skipped entirely.
-                If cs_line_nbr > cs_idx Then   ' some lines were deleted
+                If vb_line_nbr > header_lines Then   ' some lines were deleted
                     ' Before the pair is printed, the C# lines after the last printed one and
-                    ' before vb_line_nbr get rows with an empty VB side. vb_done moves forward
+                    ' before cs_line_nbr get rows with an empty VB side. cs_done moves forward
                     ' even where the bound check skips a row.
-                    For i As Integer = vb_done + 1 To vb_line_nbr - 1
+                    For i As Integer = cs_done + 1 To cs_line_nbr - 1
                         If i <= cs_file_lines.Length - 1 Then
                             dt.Rows.Add(New Object() {"", "", i, cs_file_lines(i - 1)})
                         End If
-                        vb_done = i
+                        cs_done = i
                     Next
 
-                    If cs_line_nbr - 1 <= vb_file_lines.Length - 1 Then  ' note: the -1 compensates for the fact that vbline and csline
+                    If vb_line_nbr - 1 <= vb_file_lines.Length - 1 Then  ' note: the -1 compensates for the fact that vbline and csline
                         ' arrays are zero based and the line nbrs are one based
-                        ' note: cs_idx is the number of "Using" lines fixed in the cs code
-                        Dim csline As String = vb_file_lines(cs_line_nbr - 1 + extra_lines)
+                        Dim vb_text As String = vb_file_lines(vb_line_nbr - 1 + extra_lines)
                         Dim csline_nbr As String = ""
                         Dim cs_text As String = ""
-                        If vb_line_nbr - 1 <= cs_file_lines.Length - 1 Then
-                            ' A vb_line_nbr of 0 means the pair has no C# line, so the C# columns
-                            ' stay blank and vb_done below is left where it was.
-                            If vb_line_nbr <> 0 Then
-                                csline_nbr = CStr(vb_line_nbr)
-                                cs_text = cs_file_lines(vb_line_nbr - 1)
+                        If cs_line_nbr - 1 <= cs_file_lines.Length - 1 Then
+                            ' A cs_line_nbr of 0 means the pair has no C# line, so the C# columns
+                            ' stay blank and cs_done below is left where it was.
+                            If cs_line_nbr <> 0 Then
+                                csline_nbr = CStr(cs_line_nbr)
+                                cs_text = cs_file_lines(cs_line_nbr - 1)
                             End If
                         End If
-                        dt.Rows.Add(New Object() {cs_line_nbr + extra_lines, csline, csline_nbr, cs_text})
+                        dt.Rows.Add(New Object() {vb_line_nbr + extra_lines, vb_text, csline_nbr, cs_text})
                         ' A VB line ending in " _" continues on the next line, and each
                         ' continuation gets its own row with the C# side blank.
-                        While csline Like "* _"
+                        While vb_text Like "* _"
                             extra_lines += 1
-                            csline = vb_file_lines(cs_line_nbr - 1 + extra_lines)
-                            dt.Rows.Add(New Object() {cs_line_nbr + extra_lines, csline, "", ""})
+                            vb_text = vb_file_lines(vb_line_nbr - 1 + extra_lines)
+                            dt.Rows.Add(New Object() {vb_line_nbr + extra_lines, vb_text, "", ""})
                         End While
                     End If
-                    If vb_line_nbr <> 0 Then
-                        vb_done = vb_line_nbr
+                    If cs_line_nbr <> 0 Then
+                        cs_done = cs_line_nbr
                     End If
                 End If
             Next
             ' Any C# lines left after the last paired one are printed with an empty VB side; idx
             ' is one-based, hence idx - 1.
-            For idx As Integer = vb_done + 1 To cs_file_lines.Length
+            For idx As Integer = cs_done + 1 To cs_file_lines.Length
                 dt.Rows.Add(New Object() {"", "", idx, cs_file_lines(idx - 1)})
             Next
             Dim parms As New Hashtable
