@@ -632,15 +632,15 @@ Public Module ModPrintReports
         Dim crossRef() As String            'pairs of vb line/csLine crossreferences
         Dim vbLine As Integer               'next line to print from VB file
         Dim csLine As Integer               'next line to print from CS file
-        Dim ndxVBLines As Integer           'index into VbLines array
+        Dim ndxCrossRef As Integer          'index into crossRef array
         Dim parms As Hashtable
         Dim dt As DataTable
         Dim lineFirst As Integer            'Starting line
         Dim vbStmt As String
         Dim csSide As String                'the cs line nbr printed beside the vb line
-        Dim multiCSLines As Integer         'nbr of extra vb lines because a statement is more than one line
+        Dim extraVbLines As Integer         'nbr of extra vb lines because a statement is more than one line
         Dim vbIndex As Integer
-        Dim vbNbr As Integer
+        Dim lastCsLineNbr As Integer
         Dim ftr As StreamReader
         Dim vbStr As String
         Dim csNbr As Integer
@@ -693,12 +693,12 @@ Public Module ModPrintReports
             dt.Columns.Add("CSLineText")
 
             'Print initial lines until we find a VB line
-            vbNbr = 0
-            multiCSLines = 0
+            lastCsLineNbr = 0
+            extraVbLines = 0
             vbLine = 0
-            ' Header lines pair VB line i with C# line i at the same index. On exit, vbNbr and
-            ' vbLine hold the number of header rows printed. For example, 3 Imports lines and 1
-            ' blank line give 4.
+            ' Header lines pair VB line i with C# line i at the same index. On exit, lastCsLineNbr
+            ' and vbLine hold the number of header rows printed. For example, 3 Imports lines and
+            ' 1 blank line give 4.
             For lineFirst = 0 To vbLines.Length - 1
                 vbStr = vbLines(lineFirst)
                 If lineFirst > csLines.Length - 1 Then Exit For
@@ -714,32 +714,31 @@ Public Module ModPrintReports
                 End If
 
                 dt.Rows.Add(lineFirst + 1, vbStr, lineFirst + 1, csStr)
-                vbNbr = lineFirst + 1
+                lastCsLineNbr = lineFirst + 1
                 vbLine = lineFirst + 1
             Next
 
             'Loop through each VB line which has an assoc csLines
-            For ndxVBLines = 0 To crossRef.Length - 1 Step 2
-                vbIndex = CInt(crossRef(ndxVBLines))
-                csNbr = CInt(crossRef(ndxVBLines + 1))
+            For ndxCrossRef = 0 To crossRef.Length - 1 Step 2
+                vbIndex = CInt(crossRef(ndxCrossRef))
+                csNbr = CInt(crossRef(ndxCrossRef + 1))
 
                 ' vbLine is not changed after the header loop. This test only skips cross
                 ' references to VB lines already printed as header rows.
                 If vbIndex > vbLine Then
                     'print any cs lines up to the next reference from a VB line
                     'cs line nbr(est)
-                    For csLine = vbNbr + 1 To csNbr - 1
+                    For csLine = lastCsLineNbr + 1 To csNbr - 1
                         If csLine <= csLines.Length - 1 Then
                             dt.Rows.Add("", "", csLine, csLines(csLine - 1))
                         End If
-                        ' Despite its name, vbNbr holds the last C# line number printed. The gap
-                        ' fill below and the final loop both resume from it.
-                        vbNbr = csLine
+                        ' The gap fill below and the final loop both resume from lastCsLineNbr.
+                        lastCsLineNbr = csLine
                     Next
 
                     If vbIndex - 1 <= vbLines.Length - 1 Then
                         'now print next vb line
-                        vbStmt = vbLines(vbIndex - 1 + multiCSLines)
+                        vbStmt = vbLines(vbIndex - 1 + extraVbLines)
                         csSide = ""
                         csStr = ""
                         ' With csNbr 0, or past the end of the C# lines, the VB line prints with
@@ -748,25 +747,25 @@ Public Module ModPrintReports
                             csSide = csNbr.ToString
                             csStr = csLines(csNbr - 1)
                         End If
-                        dt.Rows.Add(vbIndex + multiCSLines, vbStmt, csSide, csStr)
+                        dt.Rows.Add(vbIndex + extraVbLines, vbStmt, csSide, csStr)
 
                         'if this was a mulit-line statement, t's other lines will not be in cs code
                         'add blank lines for these lines
                         Do While vbStmt Like "* _"
-                            multiCSLines += 1
-                            vbStmt = vbLines(vbIndex - 1 + multiCSLines)
-                            dt.Rows.Add(vbIndex + multiCSLines, vbStmt, "", "")
+                            extraVbLines += 1
+                            vbStmt = vbLines(vbIndex - 1 + extraVbLines)
+                            dt.Rows.Add(vbIndex + extraVbLines, vbStmt, "", "")
                         Loop
                     End If
 
-                    ' A csNbr of 0 leaves vbNbr alone, so the next gap fill continues from the
-                    ' last real C# line.
-                    If csNbr <> 0 Then vbNbr = csNbr
+                    ' A csNbr of 0 leaves lastCsLineNbr alone, so the next gap fill continues from
+                    ' the last real C# line.
+                    If csNbr <> 0 Then lastCsLineNbr = csNbr
                 End If
             Next
 
             'print remaining cs lines
-            For csLine = vbNbr + 1 To csLines.Length
+            For csLine = lastCsLineNbr + 1 To csLines.Length
                 dt.Rows.Add("", "", csLine, csLines(csLine - 1))
             Next
 
