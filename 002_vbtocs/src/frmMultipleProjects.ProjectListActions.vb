@@ -193,7 +193,7 @@ Partial Public Class frmMultipleProjects
 
         sbpPathName.Text = "Adding " & fileName
 
-        Dim projectGroupProjectId As Integer = InsertProjectGroupProject(Me.ProjectGroupId, fileName)
+        Dim projectId As Integer = InsertProjectGroupProject(Me.ProjectGroupId, fileName)
 
     End Sub
 
@@ -366,7 +366,7 @@ Partial Public Class frmMultipleProjects
     End Sub
     Private Function SelectedProjectId() As Integer
 
-        ' Return the Id of the Selected ProjectGroupProject
+        ' Return the Id of the Selected Project
 
         Try
 
@@ -374,7 +374,7 @@ Partial Public Class frmMultipleProjects
             ' 0 means nothing is selected. The callers test for 0 and stop.
             If item Is Nothing Then Return 0
 
-            ' Each list item's Tag holds the ProjectGroupProject id.
+            ' Each list item's Tag holds the project id.
             Return CType(item.Tag, Integer)
 
         Catch ex As Exception
@@ -410,13 +410,13 @@ Partial Public Class frmMultipleProjects
 
         Try
 
-            Dim projectGroupProjectId As Integer = SelectedProjectId()
-            If projectGroupProjectId = 0 Then Return ""
+            Dim projectId As Integer = SelectedProjectId()
+            If projectId = 0 Then Return ""
 
-            Dim projectGroupProject As ProjectTable = New ProjectTable(projectGroupProjectId)
+            Dim project As ProjectTable = New ProjectTable(projectId)
 
             ' The project row's Name is used as the project file path.
-            Return projectGroupProject.Name.Trim
+            Return project.Name.Trim
 
         Catch ex As Exception
             HandleException(ex)
@@ -460,15 +460,15 @@ Partial Public Class frmMultipleProjects
 
         Try
 
-            Dim projectGroupProjectId As Integer = SelectedProjectId()
-            If projectGroupProjectId = 0 Then Return
+            Dim projectId As Integer = SelectedProjectId()
+            If projectId = 0 Then Return
 
-            Dim projectGroupProject As Hashtable = GetRow("Project", projectGroupProjectId)
+            Dim project As Hashtable = GetRow("Project", projectId)
 
             ' Any failure reading the target name, such as a missing or null column, is treated as
             ' not converted.
             Try
-                targetFileName = Trim(projectGroupProject.Item("TargetProjectName"))
+                targetFileName = Trim(project.Item("TargetProjectName"))
             Catch ex As Exception
                 targetFileName = ""
             End Try
@@ -507,15 +507,15 @@ Partial Public Class frmMultipleProjects
 
             Dim item As ListViewItem = Me.lvProjects.SelectedItem
             If item Is Nothing = True Then MouseNormal() : Return
-            Dim projectGroupProjectId As Integer = CType(item.Tag, Integer)
+            Dim projectId As Integer = CType(item.Tag, Integer)
 
-            Dim projectGroupProject As ProjectTable = New ProjectTable(projectGroupProjectId)
+            Dim project As ProjectTable = New ProjectTable(projectId)
 
-            Dim projectFileName As String = projectGroupProject.Name.Trim
+            Dim projectFileName As String = project.Name.Trim
             If projectFileName = "" Then MouseNormal() : Return
 
             ' Converted projects open on the Files view, the others on the Problems view.
-            If projectGroupProject.ProjectStatus.IsConverted = True Then
+            If project.ProjectStatus.IsConverted = True Then
 
 
                 Dim frmResults As frmProjectResults = New frmProjectResults(projectFileName, InitialView.Files)
