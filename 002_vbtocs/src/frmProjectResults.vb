@@ -268,11 +268,11 @@ Public Class frmProjectResults
         ' only in the file summary grid.
         If m_View <> InitialView.Files Then Return
 
-        Dim totLines As Integer
-        Dim totDel As Integer
-        Dim totAdd As Integer
-        Dim totNew As Integer
-        Dim fromConv As Integer
+        Dim totCsLines As Integer
+        Dim totLinesInError As Integer
+        Dim totNotes As Integer
+        Dim totProblems As Integer
+        Dim totVbLines As Integer
 
         Dim totItem As New ListViewItem("")
  
@@ -281,16 +281,15 @@ Public Class frmProjectResults
         ' parsed with CInt, so a non-numeric cell there throws.
         For Each item As ListViewItem In lv.Items
             If item.Text = "Convert" Then
-                ' A row turns salmon when its column 6 value is above zero. Column 6 is also the
-                ' value summed into totDel.
+                ' A row with any lines in error (column 6) turns salmon.
                 If CInt(item.SubItems(6).Text) > 0 Then
                     item.BackColor = Color.Salmon
                 End If
-                fromConv += CInt(item.SubItems(2).Text)
-                totLines += CInt(item.SubItems(3).Text)
-                totNew += CInt(item.SubItems(4).Text)
-                totAdd += CInt(item.SubItems(5).Text)
-                totDel += CInt(item.SubItems(6).Text)
+                totVbLines += CInt(item.SubItems(2).Text)
+                totCsLines += CInt(item.SubItems(3).Text)
+                totProblems += CInt(item.SubItems(4).Text)
+                totNotes += CInt(item.SubItems(5).Text)
+                totLinesInError += CInt(item.SubItems(6).Text)
             End If
         Next
 
@@ -298,22 +297,22 @@ Public Class frmProjectResults
         ' under columns 2 to 6 and the percentage under column 7.
         With totItem
             .SubItems.Add("TOTAL")
-            .SubItems.Add(CStr(fromConv))
-            .SubItems.Add(CStr(totLines))
-            .SubItems.Add(CStr(totNew))
-            .SubItems.Add(CStr(totAdd))
-            .SubItems.Add(CStr(totDel))
-            Dim pctDel As Double
+            .SubItems.Add(CStr(totVbLines))
+            .SubItems.Add(CStr(totCsLines))
+            .SubItems.Add(CStr(totProblems))
+            .SubItems.Add(CStr(totNotes))
+            .SubItems.Add(CStr(totLinesInError))
+            Dim pctAccurate As Double
             ' Integer "/" in VB yields a Double, so 0 / 0 would show as NaN. Zero lines is shown
             ' as 0 instead.
-            If totLines = 0 Then
-                pctDel = 0
+            If totCsLines = 0 Then
+                pctAccurate = 0
             Else
-                ' Share of lines not counted in column 6. Example: 200 lines with 50 in column 6
-                ' gives (200 - 50) / 200 = 0.75, which FormatPercent renders as a percentage.
-                pctDel = (totLines - totDel) / totLines
+                ' Share of C# lines not in error. Example: 200 lines with 50 in error gives
+                ' (200 - 50) / 200 = 0.75, which FormatPercent renders as a percentage.
+                pctAccurate = (totCsLines - totLinesInError) / totCsLines
             End If
-            .SubItems.Add(FormatPercent(pctDel))
+            .SubItems.Add(FormatPercent(pctAccurate))
             .BackColor = Color.LightYellow
         End With
 
