@@ -197,8 +197,7 @@ Module ModPrintReports
         parms.Add("errorNbr", ce.ErrorNumber)
         parms.Add("projectName", ce.Project.Name)
         parms.Add("fileName", ce.File.Name)
-        Dim errorMsg As String = ce.ErrorText
-        parms.Add("errorMsg", errorMsg)
+        parms.Add("errorMsg", ce.ErrorText)
         parms.Add("vbLineNbr", ce.VBLineNbr)
         ' Trim removes the indentation so the source line prints flush left.
         parms.Add("vbLine", ce.VBLineText.Trim)
@@ -244,8 +243,7 @@ Module ModPrintReports
         Dim parms As New Hashtable
         parms.Add("projectName", project.FileName)
 
-        Dim queryString As String = "GetFilesInProject"
-        Dim dt As DataTable = ExecStoredProcedureReturnDataTable(queryString, New Object() {"proj_id", project.Id})
+        Dim dt As DataTable = ExecStoredProcedureReturnDataTable("GetFilesInProject", New Object() {"proj_id", project.Id})
         dt.TableName = "printTable"
         dt.Columns.Add("Action")
         Dim VB_LOC As Integer = 0
