@@ -150,7 +150,7 @@ Public Class frmProjectResults
 	''' The order is always Problems, Notes, then Compiler Errors.
 	''' </summary>
 	Private Sub ConfigureSidePanels()
-		Dim rowsCf As Integer = ModDatabase.GetNbrNotes(Project.Id)
+		Dim rowsCn As Integer = ModDatabase.GetNbrNotes(Project.Id)
 		Dim rowsCe As Integer = ModDatabase.GetNbrCompilerErrors(Project.Id)
 		Dim rowsPp As Integer = ModDatabase.GetNbrProblems(Project.Id)
 
@@ -186,12 +186,12 @@ Public Class frmProjectResults
 			Me.pnlProblems.Title = "Potential Problems (" & rowsPp & ")"
 		End If
 
-		If rowsCf > 0 Then
+		If rowsCn > 0 Then
 			Me.SetNoteReportsVisibility(True)
 			Me.pnlNotes.Visible = True
 			Me.pnlNotes.Top = top
 			top += Me.pnlNotes.Height + topMargin
-			Me.pnlNotes.Title = "Conversion Notes (" & rowsCf & ")"
+			Me.pnlNotes.Title = "Conversion Notes (" & rowsCn & ")"
 		End If
 
 		If rowsCe > 0 Then
