@@ -113,7 +113,7 @@ Public Class frmConverting
 	End Sub
 
 	Private Sub UpdateEstimatedTimeLeft()
-		Dim tsThisLine As TimeSpan
+		Dim tsElapsed As TimeSpan
 		Dim nTickCount As Long
 		Dim ts As TimeSpan
 		Dim dblTikesToCompleteAll As Double
@@ -128,8 +128,8 @@ Public Class frmConverting
 		End If
 
 		' Calculate estimated time left until completion
-		tsThisLine = Now.Subtract(m_StartTime)
-		nTickCount = tsThisLine.Ticks
+		tsElapsed = Now.Subtract(m_StartTime)
+		nTickCount = tsElapsed.Ticks
 		' nTickCount ticks elapsed = nPercentDone% done 
 		' X is 100% done
 		dblTikesToCompleteAll = ((100 - nPercentDone) * nTickCount) / nPercentDone
