@@ -1046,7 +1046,7 @@ Public Module ModMain
                         k = FindMatchingRightParen(s, j)
                         ' An unmatched "(" stops all further work and returns the text as reduced
                         ' so far.
-                        If k = -1 Then
+                        If k = TOKEN_NOT_FOUND Then
                             Return s
                         End If
 
@@ -1128,11 +1128,11 @@ Public Module ModMain
 
             Next
 
-            Return -1
+            Return TOKEN_NOT_FOUND
 
         Catch ex As Exception
             HandleException(ex)
-            Return -1
+            Return TOKEN_NOT_FOUND
         End Try
 
     End Function
@@ -1177,11 +1177,11 @@ Public Module ModMain
 
             Next
 
-            Return -1
+            Return TOKEN_NOT_FOUND
 
         Catch ex As Exception
             HandleException(ex)
-            Return -1
+            Return TOKEN_NOT_FOUND
         End Try
 
     End Function
@@ -1227,11 +1227,11 @@ Public Module ModMain
                 lastC = c
             Next
 
-            Return -1
+            Return TOKEN_NOT_FOUND
 
         Catch ex As Exception
             HandleException(ex)
-            Return -1
+            Return TOKEN_NOT_FOUND
         End Try
 
     End Function
@@ -1273,11 +1273,11 @@ Public Module ModMain
                 lastC = c
             Next
 
-            Return -1
+            Return TOKEN_NOT_FOUND
 
         Catch ex As Exception
             HandleException(ex)
-            Return -1
+            Return TOKEN_NOT_FOUND
         End Try
 
     End Function
@@ -1320,11 +1320,11 @@ Public Module ModMain
 
             Next
 
-            Return -1
+            Return TOKEN_NOT_FOUND
 
         Catch ex As Exception
             HandleException(ex)
-            Return -1
+            Return TOKEN_NOT_FOUND
         End Try
 
     End Function
