@@ -193,7 +193,7 @@ BestFitNamespace:
         If IsNothing(line) Then Return Nothing
         Dim lastTerm As String = LastTermInName().ToUpper
         For Each t As IdentifierReferenceToken In line.IdentifierReferenceTokens.Contents
-            If t.LastTerm.k.ToUpper = lastTerm Then Return t
+            If t.LastTerm.Text.ToUpper = lastTerm Then Return t
         Next
         Return Nothing
     End Function

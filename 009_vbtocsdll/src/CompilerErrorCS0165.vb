@@ -19,7 +19,7 @@ Public NotInheritable Class CompilerErrorCS0165
                 For Each d As Term In CType(t, IdentifierToken).Terms.contents
                     ' First pass: a reference on the error line whose definition is a variable
                     ' name token leads straight to its declaration.
-                    If d.k.ToUpper = upperName AndAlso Not IsNothing(d.Definition) Then
+                    If d.Text.ToUpper = upperName AndAlso Not IsNothing(d.Definition) Then
                         If d.Definition.IsVariableNameToken Then
                             Dim l As LogicalLine = CType(d.Definition, VariableNameToken).LogicalLine
                             ' The old text is captured before CreateDefaultValue and reconversion

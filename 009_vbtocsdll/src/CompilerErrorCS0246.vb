@@ -234,7 +234,7 @@ Public NotInheritable Class CompilerErrorCS0246
             Dim tn As String = TypeName.ToUpper
             Dim ilist As System.Collections.ArrayList = l.IdentifierReferenceTokens.Contents
             For Each identifier As IdentifierReferenceToken In ilist
-                If identifier.FirstTerm().k.ToUpper() = tn Then
+                If identifier.FirstTerm().Text.ToUpper() = tn Then
                     Return identifier
                 End If
             Next
@@ -255,7 +255,7 @@ Public NotInheritable Class CompilerErrorCS0246
             Dim tn As String = TypeName.ToUpper
             Dim ilist As System.Collections.ArrayList = l.IdentifierReferenceTokens.Contents
             For Each identifier As IdentifierReferenceToken In ilist
-                If identifier.LastTerm.k.ToUpper() = tn Then
+                If identifier.LastTerm.Text.ToUpper() = tn Then
                     Return identifier
                 End If
 

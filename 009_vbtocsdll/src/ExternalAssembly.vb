@@ -108,7 +108,7 @@ Public NotInheritable Class ExternalAssembly
                 End If
 
                 If identifier = "" Then
-                    unitName = term.k
+                    unitName = term.Text
                 Else
                     unitName = identifier
                 End If
@@ -210,8 +210,8 @@ Public NotInheritable Class ExternalAssembly
                         fullNamespace = CStr(Namespaces(unitName.ToUpper))
                         If Not fullNamespace Is Nothing Then
                             For Each v In fullNamespace.Split(".")
-                                If ModMain.ShouldCorrectSpelling(v, term.k) Then
-                                    term.k = v
+                                If ModMain.ShouldCorrectSpelling(v, term.Text) Then
+                                    term.Text = v
                                     Exit For
                                 End If
                             Next v
@@ -239,7 +239,7 @@ Public NotInheritable Class ExternalAssembly
                 ' Log fields are: assembly name, term, identifier, includeProtected, argument
                 ' count, 0 for failure, and the definition.
                 If ModMain.LogExternalAssemblyResolutions Then
-                    LogFile.WriteLine(Name & "," & term.k & "," & identifier & "," & includeProtected.ToString & "," & n & ",0,nothing")
+                    LogFile.WriteLine(Name & "," & term.Text & "," & identifier & "," & includeProtected.ToString & "," & n & ",0,nothing")
                 End If
 
                 If ModMain.CacheExternalAssemblyRejects Then
@@ -261,7 +261,7 @@ Public NotInheritable Class ExternalAssembly
             If ModMain.LogExternalAssemblyResolutions Then
                 v = "nothing"
                 If Not IsNothing(term.Definition) Then v = term.Definition.FullName
-                LogFile.WriteLine(Name & "," & term.k & "," & identifier & "," & includeProtected.ToString & "," & n & ",1," & v)
+                LogFile.WriteLine(Name & "," & term.Text & "," & identifier & "," & includeProtected.ToString & "," & n & ",1," & v)
             End If
             Return True
         End Get

@@ -287,12 +287,12 @@ DoneOK:
 				End If
 				Dim theEO As ExternalObject
 				If identifier = "" Then
-					theEO = Me(term.k, includeProtected, a)
+					theEO = Me(term.Text, includeProtected, a)
 				Else
-					' An explicit identifier is tried first, and term.k is the fallback.
+					' An explicit identifier is tried first, and term.Text is the fallback.
 					Dim savedId As String = identifier
 					theEO = Me(identifier, includeProtected, a)
-					If IsNothing(theEO) Then theEO = Me(term.k, includeProtected, a)
+					If IsNothing(theEO) Then theEO = Me(term.Text, includeProtected, a)
 				End If
 				If IsNothing(theEO) Then Return False
 				' When the definition cannot be assigned, the getter ends without a Return and so

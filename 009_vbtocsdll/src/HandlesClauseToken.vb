@@ -18,11 +18,11 @@ Public NotInheritable Class HandlesClauseToken
     End Sub
 
     Public Function EventName() As String
-        Return LastTerm.k
+        Return LastTerm.Text
     End Function
 
     Public Function VarName() As String
-        Return FirstTerm.k
+        Return FirstTerm.Text
     End Function
 
     ''' <summary>
@@ -57,7 +57,7 @@ Public NotInheritable Class HandlesClauseToken
                 ' target a.b.c and "c.Click", prefix becomes "a.b" and the result is "a.b.c.Click".
                 For Each namePart In codeparts
                     For ix = 0 To tc.ContentsCount - 1
-                        If CType(tc(ix), Term).k.ToUpper() = namePart.ToUpper() Then
+                        If CType(tc(ix), Term).Text.ToUpper() = namePart.ToUpper() Then
                             Dim ik As Integer
                             For ik = 0 To ix - 1
                                 prefix += "." + CType(tc(ik), Term)(IIf(ik = 0, True, False))

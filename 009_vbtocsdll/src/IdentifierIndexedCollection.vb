@@ -31,7 +31,7 @@ Public Class IdentifierIndexedCollection
         Get
             ' With namespace "Bar", the term "Foo" is looked up as "BAR.FOO", unless the term
             ' already equals the namespace.
-            Dim s As String = term.k.ToUpper
+            Dim s As String = term.Text.ToUpper
             If namespaceString <> "" Then
                 If s <> namespaceString.ToUpper Then
                     s = namespaceString.ToUpper + "." + s

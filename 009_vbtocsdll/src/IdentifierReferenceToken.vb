@@ -239,8 +239,8 @@ Public Class IdentifierReferenceToken
                 For j = 0 To Definition.Terms.Length - 1
                     t1 = CType(Terms(i), Term)
                     t2 = CType(Definition.Terms(j), Term)
-                    If ShouldCorrectSpelling(t2.k, t1.k) = True Then
-                        t1.k = t2.k
+                    If ShouldCorrectSpelling(t2.Text, t1.Text) = True Then
+                        t1.Text = t2.Text
                     End If
                 Next
             Next
@@ -261,10 +261,10 @@ Public Class IdentifierReferenceToken
         Dim k As Integer
         Try
             If IsNothing(Project) = True OrElse IsNothing(FirstTerm()) = True Then Return
-            If IsNothing(FirstTerm.k) = True OrElse IsNothing(Project.RootNamespace) = True Then Return
+            If IsNothing(FirstTerm.Text) = True OrElse IsNothing(Project.RootNamespace) = True Then Return
             ' Case-insensitive. For root "App", "App.Forms.Main" becomes "Forms.Main"; a Value
             ' without a dot is left alone.
-            If FirstTerm.k.ToUpper = Project.RootNamespace.ToUpper Then
+            If FirstTerm.Text.ToUpper = Project.RootNamespace.ToUpper Then
                 k = InStr(Value, ".")
                 If k = 0 Then Return
                 Value = Mid(Value, k + 1)
@@ -285,7 +285,7 @@ Public Class IdentifierReferenceToken
         Dim ft As String
 
         Try
-            ft = FirstTerm.k.ToUpper
+            ft = FirstTerm.Text.ToUpper
             If ft = "DATE" Then
                 temp = "DateTime"
             ElseIf ft = "LONG" Then
@@ -379,11 +379,11 @@ Public Class IdentifierReferenceToken
             ResolveFirstTerm(tryQualifyingWithImports)
             ' Builds the dotted prefix used for lookups, e.g. terms System, IO, File give
             ' "System.IO" and then "System.IO.File".
-            stringToCheck = CType(Terms.Contents(0), Term).k
+            stringToCheck = CType(Terms.Contents(0), Term).Text
             For stp = 1 To Terms.ContentsCount - 1
                 currentTerm = CType(Terms.Contents(stp), Term)
                 precedingTerm = CType(Terms.Contents(stp - 1), Term)
-                stringToCheck = stringToCheck & "." & currentTerm.k
+                stringToCheck = stringToCheck & "." & currentTerm.Text
                 currentTerm.Identifier = stringToCheck
                 If currentTerm.IsResolved Then Continue For
                 ' After a namespace the term is looked up inside that namespace, with the
@@ -521,7 +521,7 @@ bypass_resolution:
 
                 For Each vbf In Project.WebReferenceVBFiles()
                     For Each cl In vbf.ClassLines.Contents
-                        If CType(cl.Name, IdentifierToken).Value.ToUpper = term.k.ToUpper Then
+                        If CType(cl.Name, IdentifierToken).Value.ToUpper = term.Text.ToUpper Then
                             term.Definition = cl.Name
                             term.ResolutionType = ResolutionType.WEB_SERVICE_CLASS
                             Return
@@ -593,15 +593,15 @@ bypass_resolution:
         Dim sn As SameNamedIdentifierTokenCollection
 
         If term Is Nothing Then Return False
-        If term.k = "Me" OrElse term.k = "" OrElse term.k = "MyBase" OrElse term.k = "MyClass" Then
+        If term.Text = "Me" OrElse term.Text = "" OrElse term.Text = "MyBase" OrElse term.Text = "MyClass" Then
             GoTo end_of_method
         End If
 
         sni = term.Token.Project.AllIdentifiers()
 
-        If sni(term.k.ToUpper) = True Then
+        If sni(term.Text.ToUpper) = True Then
 
-            sn = CType(sni.Item(term.k.ToUpper), _
+            sn = CType(sni.Item(term.Text.ToUpper), _
                              SameNamedIdentifierTokenCollection)
 
             Dim sn1 As New SameNamedIdentifierTokenCollection
@@ -657,7 +657,7 @@ resolve_again:
                 useClass = False
                 ' After Me, MyBase or MyClass, the lookup passes True, which the superclass walk
                 ' in ResolveFirstTermContainingLines also passes.
-                Select Case prevTerm.k.ToUpper
+                Select Case prevTerm.Text.ToUpper
                     Case "ME", "MYBASE", "MYCLASS"
                         useClass = True
                 End Select
@@ -755,7 +755,7 @@ resolve_again:
             ' Callers that need a fresh lookup set the resolution type to UNRESOLVED first.
             ' Otherwise this returns at once.
             If currentTerm.IsResolved = True Then Exit Sub
-            newString = currentTerm.k.ToUpper
+            newString = currentTerm.Text.ToUpper
             eventHandlerChecked = False
 
 try_to_resolve_term:
@@ -764,7 +764,7 @@ try_to_resolve_term:
             If IsGlobal() Then
                 If ResolveFirstTermToProjectRootNamespace() Then Exit Sub
             Else
-                If currentTerm.k.Length = 0 Then
+                If currentTerm.Text.Length = 0 Then
                     If ResolveBlankFirstTerm(currentTerm) = False Then
                         GoTo first_term_not_resolved
                     End If
@@ -833,7 +833,7 @@ first_term_not_resolved:
                     ConversionEventType.CannotResolveFirstTerm, _
                     currentTerm, _
                     Nothing, _
-                    "First Term " & currentTerm.k & " Not Resolved")
+                    "First Term " & currentTerm.Text & " Not Resolved")
             End If
 
         Catch ex As Exception
@@ -880,13 +880,13 @@ first_term_not_resolved:
     ''' </summary>
     Private Function ResolveFirstTermImportedNamespaces(ByVal term As Term) As Boolean
 
-        Dim qualifiedString As String = term.k.ToUpper
+        Dim qualifiedString As String = term.Text.ToUpper
         Dim s As String
         Dim asmRef As AssemblyReference
 
         ' look in declared namespaces (e. Imports Namesputilty - Namespace.Typeobject)
         For Each s In File.AllImportDefinitions
-            qualifiedString = s & "." & term.k
+            qualifiedString = s & "." & term.Text
             For Each asmRef In _
                 Project.References.Contents
                 If IsNothing(asmRef) OrElse IsNothing(asmRef.Assembly) Then Continue For
@@ -932,13 +932,13 @@ first_term_not_resolved:
             For Each nsLines In _
                         LogicalLine().ContainingNamespaces()
                 If IsNothing(nsLines) = False AndAlso _
-                                nsLines.Classes(term.k.ToUpper) = True Then
-                    id = CType(nsLines.Classes.Item(term.k.ToUpper), ClassLine).Name
+                                nsLines.Classes(term.Text.ToUpper) = True Then
+                    id = CType(nsLines.Classes.Item(term.Text.ToUpper), ClassLine).Name
                     If term.CanAssignDefinition(id) = True Then
                         term.Definition = id
                         term.ResolutionType = ResolutionType.CONTAINING_NAMESPACE_CLASS
-                        If ShouldCorrectSpelling(CType(id, IdentifierToken).Value, term.k.ToUpper) = True Then
-                            term.k = CType(id, IdentifierToken).Value
+                        If ShouldCorrectSpelling(CType(id, IdentifierToken).Value, term.Text.ToUpper) = True Then
+                            term.Text = CType(id, IdentifierToken).Value
                         End If
                         Return True
                     End If
@@ -971,7 +971,7 @@ first_term_not_resolved:
 
                 If containingLine.IsWithLine() Then
                     wLine = CType(containingLine, WithLine)
-                    If wLine.WithVariableName().ToUpper = term.k.ToUpper Then
+                    If wLine.WithVariableName().ToUpper = term.Text.ToUpper Then
                         If IsNothing(wLine.Expression) = False Then
                             Dim d As IIdentifierDefinition = wLine.Expression.TypeDefinition()
                             If term.CanAssignDefinition(d) = True Then
@@ -987,7 +987,7 @@ first_term_not_resolved:
                 If containingLine.IsForEachLine() Then
                     feLine = CType(containingLine, ForEachLine)
                     If IsNothing(feLine.LoopControlVariableDef) = False AndAlso _
-                                        CType(feLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.k.ToUpper Then
+                                        CType(feLine.LoopControlVariableDef.Name, IdentifierToken).Value.ToUpper = term.Text.ToUpper Then
                         term.ResolutionType = ResolutionType.FOREACH_VARIABLE
                         term.Definition = feLine.LoopControlVariableDef.Name
                         Return True
@@ -1005,7 +1005,7 @@ first_term_not_resolved:
 
                     alogicalLine = CType(containingLine, NamedAggregrateLogicalLine)
                     ' check if name
-                    If CType(alogicalLine.Name, IdentifierToken).Value.ToUpper = term.k.ToUpper AndAlso _
+                    If CType(alogicalLine.Name, IdentifierToken).Value.ToUpper = term.Text.ToUpper AndAlso _
                                                 Me.IsTypeNameToken() AndAlso _
                                             CType(alogicalLine.Name, IdentifierToken).IsTypeNameToken() Then
                         term.Definition = alogicalLine.Name
@@ -1014,9 +1014,9 @@ first_term_not_resolved:
                     End If
 
                     ' Arguments are not searched for Me, MyBase or MyClass.
-                    If term.k.ToUpper <> "ME" AndAlso term.k.ToUpper <> "MYBASE" AndAlso term.k.ToUpper <> "MYCLASS" Then
+                    If term.Text.ToUpper <> "ME" AndAlso term.Text.ToUpper <> "MYBASE" AndAlso term.Text.ToUpper <> "MYCLASS" Then
                         For Each argDef In alogicalLine.Arguments.Contents
-                            If IdentifierMatch(CType(argDef.Name, IdentifierToken).Value, term.k.ToUpper) AndAlso _
+                            If IdentifierMatch(CType(argDef.Name, IdentifierToken).Value, term.Text.ToUpper) AndAlso _
                              term.CanAssignDefinition(argDef.Name) = True Then
                                 term.Definition = argDef.Name
                                 term.ResolutionType = ResolutionType.ARGUMENT
@@ -1057,7 +1057,7 @@ first_term_not_resolved:
         If IsNothing(ll) = False AndAlso ll.IsForEachLine = True Then
             Dim fell As ForEachLine = CType(ll, ForEachLine)
             If IsNothing(fell.LoopControlVariableDef) = False Then
-                If fell.LoopControlVariableDef.Name.Value.ToUpper = term.k.ToUpper Then
+                If fell.LoopControlVariableDef.Name.Value.ToUpper = term.Text.ToUpper Then
                     If term.CanAssignDefinition(fell.LoopControlVariableDef.Name) = True Then
                         term.Definition = fell.LoopControlVariableDef.Name
                         term.ResolutionType = ResolutionType.FOREACH_VARIABLE
@@ -1144,7 +1144,7 @@ first_term_not_resolved:
     Private Function ResolveFirstTermToProjectRootNamespace() As Boolean
 
         If IsNothing(Project) = False AndAlso IsNothing(Project.RootNamespace) = False Then
-            If FirstTerm().k.ToUpper = Project.RootNamespace.ToUpper Then
+            If FirstTerm().Text.ToUpper = Project.RootNamespace.ToUpper Then
                 FirstTerm.IsNamespace = True
                 FirstTerm.ResolutionType = ResolutionType.ROOT_NAMESPACE
                 Return True
@@ -1218,7 +1218,7 @@ first_term_not_resolved:
             ' perform necessary initializaton steps
 
             If term.IsResolved = True Then Exit Sub
-            newString = term.k.ToUpper
+            newString = term.Text.ToUpper
 
             If Project.Identifiers.ResolveTerm(term, Project.RootNamespace) = True Then Exit Sub
             If tryQualifyingWithImports = True Then
@@ -1226,7 +1226,7 @@ first_term_not_resolved:
                     ConversionEventType.CannotResolveFirstTerm, _
                     term, _
                     Nothing, _
-                    "First Term from Root Namespace " & term.k & " Not Resolved")
+                    "First Term from Root Namespace " & term.Text & " Not Resolved")
             End If
         Catch ex As Exception
             HandleException(Project, ex)

@@ -135,7 +135,7 @@ Public MustInherit Class IdentifierToken
 
             For i = startingTerm To endingTerm
 
-                If i = startingTerm Then Name = CType(Terms(i), Term).k Else Name = Name & "." & CType(Terms(i), Term).k
+                If i = startingTerm Then Name = CType(Terms(i), Term).Text Else Name = Name & "." & CType(Terms(i), Term).Text
 
             Next
 
@@ -146,7 +146,7 @@ Public MustInherit Class IdentifierToken
         Get
             ' An empty first term is taken to mean a member reached through an enclosing With
             ' block.
-            If CType(Terms.Index(0), Term).k = "" Then Return True Else Return False
+            If CType(Terms.Index(0), Term).Text = "" Then Return True Else Return False
         End Get
     End Property
 
@@ -288,7 +288,7 @@ Public MustInherit Class IdentifierToken
             Dim a As ArgumentDefinition
             Dim ll As New ArrayList
 
-            s = term.k.ToUpper
+            s = term.Text.ToUpper
 
             If LogicalLine.IsAggregateLogicalLine Then ll.Add(LogicalLine)
 
@@ -469,7 +469,7 @@ Public MustInherit Class IdentifierToken
 
             ' The comparison ignores case. When nothing matches, the result is an empty list, not
             ' Nothing.
-            If t.k.ToUpper = s.ToUpper Then TermsNamed.Add(t)
+            If t.Text.ToUpper = s.ToUpper Then TermsNamed.Add(t)
 
         Next
 

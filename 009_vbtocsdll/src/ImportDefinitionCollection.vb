@@ -53,7 +53,7 @@ Public NotInheritable Class ImportDefinitionCollection
 
                 importAlias = definition.AliasName
 
-                If Not importAlias Is Nothing AndAlso importAlias.Value.ToUpper = firstTerm.k.ToUpper Then
+                If Not importAlias Is Nothing AndAlso importAlias.Value.ToUpper = firstTerm.Text.ToUpper Then
 
                     ' The alias is replaced by its type and the rest of the text is kept. Alias
                     ' "F" for "System.IO" turns "F.File" into "System.IO.File".

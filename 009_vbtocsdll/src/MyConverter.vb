@@ -9,12 +9,12 @@ Public Class MyConverter
         Try
             ' A lone term has no member to map, so it is returned as written.
             If tc.ContentsCount = 1 Then
-                Convert = tc.Term(0).k
+                Convert = tc.Term(0).Text
                 Exit Function
             End If
 
             ' Matching ignores case because the term text is upper-cased before comparison.
-            Select Case tc.Term(1).k.ToUpper
+            Select Case tc.Term(1).Text.ToUpper
                 Case "APPLICATION"
                     ' The application base class depends on the project output type. Any output
                     ' type other than WinExe gets the console base.
@@ -24,12 +24,12 @@ Public Class MyConverter
                         Convert = "(new Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase())" & tc.ConcatenateTerms(2)
                     End If
                 Case "COMPUTER"
-                    Select Case tc.Term(2).k.ToUpper
+                    Select Case tc.Term(2).Text.ToUpper
                         Case "AUDIO"
                             Convert = "(new Microsoft.VisualBasic.Devices.Audio())" & tc.ConcatenateTerms(3)
 
                         Case "FILESYSTEM"
-                            Select Case tc.Term(3).k.ToUpper
+                            Select Case tc.Term(3).Text.ToUpper
                                 ' These cases emit only the target member name, and no later terms
                                 ' are appended.
                                 Case "COMBINEPATH" : Convert = "System.IO.Path.Combine"
@@ -94,10 +94,10 @@ Public Class MyConverter
     ''' </summary>
     Private Shared Function FullyQualifiedFormName(ByVal formName As Term) As String
         For Each cl As ClassLine In formName.Project.ClassLines.Contents
-            If String.Compare(cl.Name.Value, formName.k, True) = 0 Then
+            If String.Compare(cl.Name.Value, formName.Text, True) = 0 Then
                 Return cl.Name.FullyQualifiedName
             End If
         Next
-        Return formName.k
+        Return formName.Text
     End Function
 End Class

@@ -586,7 +586,7 @@ ArgumentsHaveBeenDetermined:
         For Each implementedToken In Me.[Implements].Contents
             ' The names are compared upper-cased since VB names ignore case. Only the last term,
             ' the member name, is compared.
-            If implementedToken.LastTerm.k.ToUpper <> Me.Name.Value.ToUpper Then
+            If implementedToken.LastTerm.Text.ToUpper <> Me.Name.Value.ToUpper Then
                 Return True
             End If
         Next

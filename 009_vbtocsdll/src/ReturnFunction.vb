@@ -17,7 +17,7 @@ Public NotInheritable Class ResolutionError
 
     Public Sub SetFirstTermError(ByVal errorTerm As vbtocsdll.Term)
         Me.ErrorType = ResolutionErrorType.FirstTerm
-        Me.Term = errorTerm.k
+        Me.Term = errorTerm.Text
         Me.LineNumber = errorTerm.LogicalLine.LineNumber
         Me.LineText = errorTerm.LogicalLine.Text
     End Sub
@@ -30,9 +30,9 @@ Public NotInheritable Class ResolutionError
         If (errorTerm Is Nothing) Then
             Return
         End If
-        Me.Term = errorTerm.k
+        Me.Term = errorTerm.Text
         If (Not errorTerm.PreviousTerm Is Nothing) Then
-            Me.PrevTerm = errorTerm.PreviousTerm.k
+            Me.PrevTerm = errorTerm.PreviousTerm.Text
             Me.PrevTermResolutionType = errorTerm.PreviousTerm.ResolutionType
             If (Not errorTerm.PreviousTerm.Definition Is Nothing) Then
                 Me.PrevTermDef = errorTerm.PreviousTerm.Definition.FullName
@@ -53,9 +53,9 @@ Public NotInheritable Class ResolutionError
         If (errorTerm Is Nothing) Then
             Return
         End If
-        Me.Term = errorTerm.k
+        Me.Term = errorTerm.Text
         If (Not errorTerm.PreviousTerm Is Nothing) Then
-            Me.PrevTerm = errorTerm.PreviousTerm.k
+            Me.PrevTerm = errorTerm.PreviousTerm.Text
             Me.PrevTermResolutionType = errorTerm.PreviousTerm.ResolutionType
         End If
         If (Not errorTerm.LogicalLine Is Nothing) Then
@@ -735,7 +735,7 @@ Public NotInheritable Class RoutineCallLine
         Try
             ' Any failure, such as a first token that is not an IdentifierToken, counts as not a
             ' constructor call.
-            If (CType(Me.Expression.FirstToken, vbtocsdll.IdentifierToken).LastTerm.k.ToUpper = "NEW") Then
+            If (CType(Me.Expression.FirstToken, vbtocsdll.IdentifierToken).LastTerm.Text.ToUpper = "NEW") Then
                 Return True
             End If
             Return False
@@ -1065,7 +1065,7 @@ Public MustInherit Class RoutineLineAbstract
         ' of the first Implements entry is emitted. "Sub Foo() Implements IX.Bar" emits "Bar".
         If (Me.IsNameDifferentFromInterfaceName) Then
             Dim itr As vbtocsdll.IdentifierReferenceToken = CType(Me.Implements(0), vbtocsdll.IdentifierReferenceToken)
-            Return itr.LastTerm.k
+            Return itr.LastTerm.Text
         End If
         Return Me.Name.ToTargetLanguage
     End Function

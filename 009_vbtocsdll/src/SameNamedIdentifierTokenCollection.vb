@@ -58,7 +58,7 @@ Public NotInheritable Class SameNamedIdentifierTokenCollection
                     End If
                 End If
                 ' Names ending in EventHandler report success without setting a definition.
-                If term.k Like "*EventHandler" Then Return True
+                If term.Text Like "*EventHandler" Then Return True
                 ' A type-name term may only bind to a definition that is not a routine, variable
                 ' or argument.
                 If term.Token.IsTypeNameToken() Then

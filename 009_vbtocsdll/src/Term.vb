@@ -11,7 +11,7 @@ Public NotInheritable Class Term
     Public Sub New(ByVal termString As String, ByVal token As IdentifierToken, ByVal index As Integer)
         Me.New()
         ' The text is stored trimmed.
-        k = termString.Trim()
+        Text = termString.Trim()
         Me.Token = token
         TermRenamed = ""
         Me.Index = index
@@ -170,8 +170,8 @@ Public NotInheritable Class Term
             End If
             'Use the same capitalization for the term as the matching term of the definition
             For Each definitionTerm As Term In value.Terms.Contents
-                If definitionTerm.k.ToUpper = k.ToUpper AndAlso definitionTerm.k <> k Then
-                    k = definitionTerm.k
+                If definitionTerm.Text.ToUpper = Text.ToUpper AndAlso definitionTerm.Text <> Text Then
+                    Text = definitionTerm.Text
                     Exit For
                 End If
             Next
@@ -200,7 +200,7 @@ Public NotInheritable Class Term
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property k() As String
+    Public Property Text() As String
         Get
             Return m_Term
         End Get
@@ -230,7 +230,7 @@ Public NotInheritable Class Term
     ''' <remarks></remarks>
     Public Sub RenameTerm()
         ' For example, "Count" becomes "Count_Renamed".
-        TermRenamed = k & "_Renamed"
+        TermRenamed = Text & "_Renamed"
     End Sub
 #End Region
 
@@ -262,7 +262,7 @@ Public NotInheritable Class Term
         Else
             strDefinition = Definition.Description & vbTab & ResolutionType.ToString
         End If
-        Return Token.Description() & vbTab & k & vbTab & strDefinition
+        Return Token.Description() & vbTab & Text & vbTab & strDefinition
     End Function
 
     ''' <summary>
@@ -272,7 +272,7 @@ Public NotInheritable Class Term
     ''' </summary>
     Default Public ReadOnly Property ToTargetLanguage(ByVal IsFirstTerm As Boolean) As String
         Get
-            If k Is Nothing Then Return ""
+            If Text Is Nothing Then Return ""
             Dim strTerm As String
             strTerm = ""
             If Not IsNothing(LogicalLine) Then
@@ -280,7 +280,7 @@ Public NotInheritable Class Term
                 If Not IsNothing(r) Then
                     If r.IsFunctionLine Then
                         If DirectCast(r, FunctionLine).GenerateReturnVariable Then
-                            If CType(r.Name, IdentifierToken).Value.ToUpper = k.ToUpper Then
+                            If CType(r.Name, IdentifierToken).Value.ToUpper = Text.ToUpper Then
                                 ' Only the first term, by Index, that matches the function name
                                 ' becomes "returnValue". When it is also the last term and has
                                 ' calling arguments it is a call and keeps the name. So inside
@@ -310,7 +310,7 @@ Public NotInheritable Class Term
                 If Not p Is Nothing AndAlso _
                    p.GenerateReturnVariable Then
                     Dim q As PropertyLine = p.ContainingPropertyLine
-                    If Not q Is Nothing AndAlso CType(q.Name, IdentifierToken).Value.ToUpper = k.ToUpper Then
+                    If Not q Is Nothing AndAlso CType(q.Name, IdentifierToken).Value.ToUpper = Text.ToUpper Then
                         If Me.IsLastTerm AndAlso _
                            Me.Token.IsIdentifierReferenceToken AndAlso _
                            DirectCast(Me.Token, IdentifierReferenceToken).CallingArguments IsNot Nothing AndAlso _
@@ -332,7 +332,7 @@ Public NotInheritable Class Term
                 'Specially trap for terms that correspond to keywords...
                 'If it's the first term on a line and corresponds to a keyword, translate it into its corresponding keyword
                 'Otherwise, leave it alone.
-                Select Case k.ToUpper
+                Select Case Text.ToUpper
                     Case "ME" : strTerm = TargetMeKeyword
                     Case "MYBASE" : strTerm = TargetMyBaseKeyword
                     Case "MYCLASS" : strTerm = TargetMyClassKeyword
@@ -353,10 +353,10 @@ Public NotInheritable Class Term
                     Case "BOOLEAN" : strTerm = TargetBooleanType
                     Case "FALSE" : strTerm = "false"
                     Case "TRUE" : strTerm = "true"
-                    Case Else : strTerm = k
+                    Case Else : strTerm = Text
                 End Select
             Else
-                strTerm = k
+                strTerm = Text
             End If
 
             ' A rename wins over the keyword translation.
@@ -499,7 +499,7 @@ AddDefault:
     ''' <remarks></remarks>
     Public Function IsMyClassTerm() As Boolean
         ' The match ignores case.
-        If k.ToUpper = "MYCLASS" Then Return True
+        If Text.ToUpper = "MYCLASS" Then Return True
         Return False
     End Function
 
@@ -573,7 +573,7 @@ AddDefault:
         Dim t As Term
         t = New Term()
         t.m_Definition = Definition
-        t.k = k
+        t.Text = Text
         t.ResolutionType = ResolutionType
         t.TermRenamed = TermRenamed
         t.IsNamespace = IsNamespace
@@ -583,11 +583,11 @@ AddDefault:
     End Function
     Public Sub CopyFromCache(ByVal t As Term)
         ' This goes through the setter, which records the definition, registers the reference, and
-        ' may change k and TermRenamed. The next lines then overwrite those with the cached
+        ' may change Text and TermRenamed. The next lines then overwrite those with the cached
         ' values, so the cache wins. A cached Nothing definition leaves the current one in place.
         ' Token is not copied.
         Me.Definition = t.Definition
-        k = t.k
+        Text = t.Text
         ResolutionType = t.ResolutionType
         TermRenamed = t.TermRenamed
         IsNamespace = t.IsNamespace
@@ -611,7 +611,7 @@ AddDefault:
                 ' A form class counts only when the term's text equals the class name, ignoring
                 ' case.
                 If cl.IsWindowsForm AndAlso _
-                    Me.k.ToUpper = c.Value.ToUpper Then
+                    Me.Text.ToUpper = c.Value.ToUpper Then
                     'Just because it references the same class doesn't mean that it is a reference to the
                     'class as defined. It might not be.
                     'However, if we are in the class, and it references the same class, and it is a Windows Form,

@@ -158,7 +158,7 @@ Public NotInheritable Class TermCollection
         If Length = 0 Then
             Return ""
         End If
-        Return CType(Contents(0), Term).k
+        Return CType(Contents(0), Term).Text
     End Function
 
     Public Function FirstTermStringUpperCase() As String
@@ -204,13 +204,13 @@ Public NotInheritable Class TermCollection
         first = CType(Contents(0), Term)
 
         'Change term if necessary.
-        If first.k = "" Then
+        If first.Text = "" Then
             'A member of the preceding expression, e.g. G().ToString: only the later terms are written
             GoTo LaterTerms
         End If
 
         'special case conversion of My namespace.
-        If UCase$(first.k) = "MY" AndAlso Project.IsVS2005() Then
+        If UCase$(first.Text) = "MY" AndAlso Project.IsVS2005() Then
             ' The whole My name is handed off and nothing written so far is kept.
             Return MyConverter.Convert(Me)
         End If
@@ -428,7 +428,7 @@ LaterTerms:
             End If
             ' In My.Forms.X the third term is written like a first term. Starting at 2 also
             ' drops the dot added just before it, so the result begins with X.
-            If j = 2 AndAlso Term(0).k.ToUpper = "MY" AndAlso Term(1).k.ToUpper = "FORMS" Then
+            If j = 2 AndAlso Term(0).Text.ToUpper = "MY" AndAlso Term(1).Text.ToUpper = "FORMS" Then
                 'We want Form1.Default since that's easier to read.
                 asFirstTerm = True
                 If startingIndex = 2 Then

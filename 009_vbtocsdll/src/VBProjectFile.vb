@@ -1352,7 +1352,7 @@ Partial Public Class VBProjectFile
 					Dim nextTerm As Term = u.Terms.Term(i + 1)
 					If currentTerm.IsFormName Then
 						If Not nextTerm.IsShared Then
-							MarkFormAsNeedingDefaultInstance(currentTerm.k)
+							MarkFormAsNeedingDefaultInstance(currentTerm.Text)
 							currentTerm.NeedsDefaultInstanceAfter = True
 						End If
 					End If
@@ -1360,7 +1360,7 @@ Partial Public Class VBProjectFile
 				' For a reference like My.Forms.Form1, term index 2 is the form name.
 				If LikeOperator.LikeString(u.Value.ToUpper, "MY.FORMS.*", CompareMethod.Binary) Then
 					'the third term is the name of the form, when it appears in the formsHashtable
-					Dim formName As String = u.Terms.Term(2).k
+					Dim formName As String = u.Terms.Term(2).Text
 					'now make sure that this associates the default
 					'instance with the form.
 					Dim formTerm As Term = u.Terms.Term(2)
@@ -1409,7 +1409,7 @@ Partial Public Class VBProjectFile
 		Dim targetDefinition As IIdentifierDefinition = DirectCast(h.Terms(0), Term).Definition
 		If Not IsNothing(targetDefinition) Then
 			Dim handlerLine As LogicalLine = DirectCast(h.Terms(0), Term).Token.LogicalLine
-			If DirectCast(h.Terms(0), Term).k.ToUpper = "MYBASE" Then
+			If DirectCast(h.Terms(0), Term).Text.ToUpper = "MYBASE" Then
 				Dim containingClass As ClassLine = handlerLine.ContainingClassLine
 				' Handles MyBase.xxx attaches the handler to the first assignment found in any
 				' InitializeComponent of the class and its matching partial classes, then returns.

@@ -204,7 +204,7 @@ Public Class VariableDefinition
             Dim newName As String = Line.ContainingRoutineLine.Name.Value & "_" & Name.Value
             Name.Value = newName
             For Each t As Term In Name.References.Contents
-                If t.k.Length > 0 Then t.k = newName
+                If t.Text.Length > 0 Then t.Text = newName
             Next
         End If
     End Sub
