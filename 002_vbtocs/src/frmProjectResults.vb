@@ -511,23 +511,23 @@ Public Class frmProjectResults
                 Select Case Me.UcResultsBrowser1.BigTitle
                     Case "File Summary"
                         PrintFilesInProject()
-                    Case "Notes by Severity"
+                    Case "Conversion Notes by Severity"
                         PrintProjectNotesBySeverity()
-                    Case "Notes by File"
+                    Case "Conversion Notes by File"
                         PrintProjectNotesByFile()
-                    Case "Notes by Type"
+                    Case "Conversion Notes by Type"
                         PrintProjectNotesByType()
-                    Case "Problems by Severity"
+                    Case "Potential Problems by Severity"
                         PrintProjectProblemsBySeverity()
-                    Case "Problems by File"
+                    Case "Potential Problems by File"
                         PrintProjectProblemsByFile()
-                    Case "Problems by Type"
+                    Case "Potential Problems by Type"
                         PrintProjectProblemsByType()
-                    Case "Compiler Errors by Severity"
+                    Case ModCSharp.TargetLanguageName & " Compiler Errors by Severity"
                         PrintProjectErrorsBySeverity()
-                    Case "Compiler Errors by File"
+                    Case ModCSharp.TargetLanguageName & " Compiler Errors by File"
                         PrintProjectErrorsByFile()
-                    Case "Compiler Errors by Error Number"
+                    Case ModCSharp.TargetLanguageName & " Compiler Errors by Error Number"
                         PrintProjectErrorsByErrorCode()
                     Case Else
                         Select Case m_View
