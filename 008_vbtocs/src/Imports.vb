@@ -86,9 +86,9 @@ Public NotInheritable Class ImportedNamespaceIndexedCollection
 		MyBase.New()
 	End Sub
 	Public Sub Add(ByVal nameSpaceName As String)
-		' Keyed by the namespace name itself and added only when Item reports it absent, so each
+		' Keyed by the namespace name itself and added only when Contains reports it absent, so each
 		' name is held once.
-		If Not Item(nameSpaceName) Then
+		If Not Contains(nameSpaceName) Then
 			Add(nameSpaceName, nameSpaceName)
 		End If
 	End Sub

@@ -11,7 +11,7 @@ Public NotInheritable Class ImportedNamespaceIndexedCollection
     Overloads Sub Add(ByVal nameSpaceName As String)
 
         ' Keyed by the namespace name itself, so a name already present is not added again.
-        If Not Me.Item(nameSpaceName) Then Add(nameSpaceName, nameSpaceName)
+        If Not Me.Contains(nameSpaceName) Then Add(nameSpaceName, nameSpaceName)
 
     End Sub
 

@@ -79,6 +79,19 @@ Public Class CommandLineTests
 		Assert.Contains("public int Total", File.ReadAllText(Path.Combine(cs, "Counter.cs")))
 	End Sub
 
+	' Two files importing the same namespace: each converted file keeps its using.
+	<Fact>
+	Public Sub SameImportsInTwoFiles_EachFileKeepsItsUsing()
+		Dim body As String = "    Public Function F(ByVal s As String) As String" & vbCrLf & "        Return Path.GetFileName(s)" & vbCrLf & _
+			"    End Function" & vbCrLf & "End Class" & vbCrLf
+		Dim projectFile As String = MakeProject(Path.Combine(m_Folder, "Twice"), "Twice", "On", _
+			"A.vb", "Imports System.IO" & vbCrLf & "Public Class A" & vbCrLf & body, _
+			"B.vb", "Imports System.IO" & vbCrLf & "Public Class B" & vbCrLf & body)
+		Dim output As String = Run(projectFile)
+		Assert.Contains("100% - 0 Compiler Errors", output)
+		Assert.Contains("using System.IO;", File.ReadAllText(Path.Combine(Path.GetDirectoryName(projectFile), "CS", "B.cs")))
+	End Sub
+
 	<Fact>
 	Public Sub Vs2005Project_IsRefusedForItsCriticalProblem()
 		Dim dir As String = Path.Combine(m_Folder, "New")
