@@ -80,9 +80,11 @@ Public NotInheritable Class WhileLine
         Return True
     End Function
     ''' <summary>
-    ''' Exit statements for this loop are matched against ExitWhileLine.
+    ''' Exit statements for this loop are matched against ExitDoLine for a Do head, else
+    ''' ExitWhileLine.
     ''' </summary>
     Public Overrides Function ExitLineType() As System.Type
+        If FirstLogicalToken.IsDoToken Then Return GetType(ExitDoLine)
         Return GetType(ExitWhileLine)
     End Function
 End Class

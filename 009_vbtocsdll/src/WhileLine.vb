@@ -97,9 +97,11 @@ Public NotInheritable Class WhileLine
     End Function
 
     ''' <summary>
-    ''' Exit statements inside this loop are matched against ExitWhileLine.
+    ''' Exit statements inside this loop are matched against ExitDoLine for a Do head, else
+    ''' ExitWhileLine.
     ''' </summary>
     Public Overrides Function ExitLineType() As System.Type
+        If FirstLogicalToken.IsDoToken Then Return GetType(ExitDoLine)
         Return GetType(ExitWhileLine)
     End Function
 

@@ -534,6 +534,24 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A Do While loop becomes a C# while loop, and an Exit Do in it is its plain break.
+	<Fact>
+	Public Sub ExitDoInDoWhileLoop_Breaks()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Counter", _
+			"    Public Function Count(ByVal n As Integer) As Integer", _
+			"        Dim i As Integer = 0", _
+			"        Do While i < n", _
+			"            If i = 5 Then Exit Do", _
+			"            i = i + 1", _
+			"        Loop", _
+			"        Return i", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("break;", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' C# has no octal literal: &O17 is written as its value, 15.
 	<Fact>
 	Public Sub OctalLiteral_KeepsItsValue()
