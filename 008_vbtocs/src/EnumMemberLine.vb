@@ -11,10 +11,10 @@ Public NotInheritable Class EnumMemberLine
 
     ''' <summary>
     ''' Running value for J# numbering, shared by all member lines. A member without a value gets
-    ''' Value + 1, and a numeric value raises Value when larger. Example: after A = 5, the members B
-    ''' and C get 6 and 7.
+    ''' Value + 1, and a numeric value sets Value. Example: after A = 5, the members B and C get 6
+    ''' and 7. It starts at -1, as End Enum resets it, so a first member without a value gets 0.
     ''' </summary>
-    Public Shared Value As Integer
+    Public Shared Value As Integer = -1
     '-------------------------------------------------------------------------------
     Public Sub New()
         MyBase.New()
@@ -83,9 +83,7 @@ Public NotInheritable Class EnumMemberLine
                 ' unchanged.
                 If IsNumeric(expressionString) Then
                     Dim j As Integer = CInt(expressionString)
-                    If j > Value Then
-                        Value = j
-                    End If
+                    Value = j
                 End If
             Else
                 Value += 1

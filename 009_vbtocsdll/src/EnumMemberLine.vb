@@ -10,9 +10,10 @@ Inherits NonAggregateLogicalLine
 
     ''' <summary>
     ''' Shared by every member line in the run. In J# output it holds the last value emitted, so a
-    ''' member without an expression continues counting from the previous one.
+    ''' member without an expression continues counting from the previous one. It starts at -1, as
+    ''' End Enum resets it, so a first member without an expression gets 0.
     ''' </summary>
-    Public Shared Value As Integer
+    Public Shared Value As Integer = -1
 
     Public Sub New()
         MyBase.New()

@@ -552,6 +552,25 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' J# has no enum: each member becomes a constant, and as in VB the first one without a value is 0.
+	<Fact>
+	Public Sub JSharpEnumMembers_CountFromZero()
+		ModCSharp.TargetLanguage = ModMain.TargetLanguageType.JSharp
+		Try
+			Dim cs As String = Convert( _
+				"Public Class Paint", _
+				"    Public Enum Colour", _
+				"        Red", _
+				"        Green", _
+				"    End Enum", _
+				"End Class").ConvertedText()
+			Assert.Contains("public static final int Red = 0;", cs)
+			Assert.Contains("public static final int Green = 1;", cs)
+		Finally
+			ModCSharp.TargetLanguage = ModMain.TargetLanguageType.CSharp
+		End Try
+	End Sub
+
 	' C# has no octal literal: &O17 is written as its value, 15.
 	<Fact>
 	Public Sub OctalLiteral_KeepsItsValue()
