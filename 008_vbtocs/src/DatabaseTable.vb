@@ -106,6 +106,8 @@ Public MustInherit Class DatabaseTable
         Dim rowId As Integer
         If IsAdd Then
             InsertRow(row, TableName)
+            rowId = GetIdentity()
+            row("Id") = rowId
         Else
             ' If SetRowValue has not been called since the last update, nothing is written.
             If IsNothing(oldRow) Then Return Id

@@ -114,10 +114,12 @@ Public MustInherit Class DatabaseTable
 
     'Use this to change the database
     Public Overridable Function Update() As Integer
-        ' Id 0 inserts. Otherwise, with no oldRow there was no edit, so no database write is made
-        ' and the current Id is returned.
+        ' Id 0 inserts and takes the new row's Id. Otherwise, with no oldRow there was no edit, so
+        ' no database write is made and the current Id is returned.
         If IsAdd Then
             InsertRow(row, TableName)
+            row("Id") = GetIdentity()
+            Return Id
         Else
             'Store the id in case the update function changes it
             If IsNothing(oldRow) Then Return Id

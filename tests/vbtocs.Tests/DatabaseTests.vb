@@ -84,4 +84,17 @@ Public Class DatabaseTests
 		Assert.Equal(2, ModDatabase.GetNbrProblems(p.Id))
 		Assert.Equal(0, ModDatabase.GetNbrProblems(other))
 	End Sub
+
+	' Update on a new row inserts it and takes its Id, so a second Update edits that row.
+	<Fact>
+	Public Sub UpdateOfANewRowReturnsTheInsertedId()
+		Dim g As New ProjectGroupTable()
+		g.Name = "List D"
+		Dim id As Integer = g.Update()
+		Assert.Equal(ModDatabase.GetProjectGroupNamed("List D"), id)
+		Assert.Equal(id, g.Id)
+		g.Name = "List E"
+		Assert.Equal(id, g.Update())
+		Assert.Equal(id, ModDatabase.GetProjectGroupNamed("List E"))
+	End Sub
 End Class
