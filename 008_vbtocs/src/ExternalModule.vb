@@ -19,9 +19,9 @@ Public NotInheritable Class ExternalModule
         Get
             ' See if nested in same namespace
             If token.Terms.Length = 1 Then
-                ' The type is looked up by name, ignoring case. A name that is not found gives
-                ' Nothing instead of throwing.
-                Dim t As System.Type = System.Type.GetType(token.Value, False, True)
+                ' The type is looked up in the module's assembly under the module's namespace,
+                ' ignoring case. A name that is not found gives Nothing instead of throwing.
+                Dim t As System.Type = m_Type.Assembly.GetType(Left(m_Type.FullName, m_Type.FullName.Length - m_Type.Name.Length) & token.Value, False, True)
                 If IsNothing(t) Then Return Nothing
                 Return ExternalType.InstanceFor(t)
             End If

@@ -10,14 +10,14 @@ Public NotInheritable Class ExternalModule
     End Function
 
     ''' <summary>
-    ''' Only single-term identifiers are looked up. Type.GetType ignores case and returns Nothing
-    ''' instead of throwing when not found.
+    ''' Only single-term identifiers are looked up, in the module's assembly under the module's
+    ''' namespace. The lookup ignores case and returns Nothing instead of throwing when not found.
     ''' </summary>
     Public Shadows ReadOnly Property Match( _
     ByVal token As IdentifierToken) As ExternalType
         Get
             If token.Terms.Length = 1 Then
-                Dim t As Type = System.Type.GetType(token.Value, False, True)
+                Dim t As Type = m_Type.Assembly.GetType(Left(m_Type.FullName, m_Type.FullName.Length - m_Type.Name.Length) & token.Value, False, True)
                 If IsNothing(t) Then
                     Return Nothing
                 Else
