@@ -62,9 +62,10 @@ Public NotInheritable Class ImplementsLine
 			If IsNothing(LastLogicalToken) Then
 				Parse = False
 			Else
-				' Everything after the Implements keyword becomes the class's interface list,
-				' replacing any list set earlier.
-				CType(Parent, ClassLine).Interfaces = New InterfaceNameTokenCollection(Tokens, SecondLogicalToken.LogicalLineIndex, LastLogicalToken.LogicalLineIndex)
+				' Everything after the Implements keyword is added to the class's interface list,
+				' after the names of any earlier Implements line.
+				If IsNothing(CType(Parent, ClassLine).Interfaces) Then CType(Parent, ClassLine).Interfaces = New InterfaceNameTokenCollection
+				CType(Parent, ClassLine).Interfaces.Add(New InterfaceNameTokenCollection(Tokens, SecondLogicalToken.LogicalLineIndex, LastLogicalToken.LogicalLineIndex))
 				Parse = True
 			End If
 		Else

@@ -45,8 +45,9 @@ Public NotInheritable Class ImplementsLine
             If IsNothing(t) Then Return False
 
             ' Interface names run from the second token to the last, leaving out the Implements
-            ' keyword.
-            CType(Parent, ClassLine).Interfaces = New InterfaceNameTokenCollection(Tokens, SecondLogicalToken.LogicalLineIndex, t.LogicalLineIndex)
+            ' keyword. Each Implements line of the class adds its names to the list.
+            If IsNothing(CType(Parent, ClassLine).Interfaces) Then CType(Parent, ClassLine).Interfaces = New InterfaceNameTokenCollection
+            CType(Parent, ClassLine).Interfaces.Add(New InterfaceNameTokenCollection(Tokens, SecondLogicalToken.LogicalLineIndex, t.LogicalLineIndex))
 
             Return True
 

@@ -341,6 +341,22 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' A class that names its interfaces on two Implements lines implements both.
+	<Fact>
+	Public Sub TwoImplementsLines_KeepBothInterfaces()
+		Dim cs As String = Convert( _
+			"Public Class Store", _
+			"    Implements System.IDisposable", _
+			"    Implements System.ICloneable", _
+			"    Public Sub Dispose() Implements System.IDisposable.Dispose", _
+			"    End Sub", _
+			"    Public Function Clone() As Object Implements System.ICloneable.Clone", _
+			"        Return Me", _
+			"    End Function", _
+			"End Class").ConvertedText()
+		Assert.Contains("public class Store : System.IDisposable, System.ICloneable", cs)
+	End Sub
+
 	' Left with a length past the end of the string gives the whole string, as in VB.
 	<Fact>
 	Public Sub LeftPastTheEnd_GivesTheWholeString()
