@@ -48,8 +48,9 @@ Public NotInheritable Class NamespaceNameToken
                 ' fails.
                 If MyBase.ResolveTerm(term, identifier, includeProtected) Then Return True
 
-                ' Lookup by Value ignores case. An unknown namespace gives Nothing.
-                [nameSpace] = DirectCast(Project.Namespaces.Item(Value), NamespaceLineCollection)
+                ' Lookup by the full name, enclosing namespaces included, as the blocks are
+                ' registered; it ignores case. An unknown namespace gives Nothing.
+                [nameSpace] = DirectCast(Project.Namespaces.Item(FullyQualifiedName), NamespaceLineCollection)
 
                 If [nameSpace] Is Nothing Then Return False
 

@@ -48,8 +48,9 @@ End Sub
                 If MyBase.ResolveTerm(term, identifier, includeProtected) Then Return True
 
                 Dim namespaces As NamespaceLineCollection
-                namespaces = DirectCast(Project.Namespaces.Item(Me.Value), NamespaceLineCollection)
-                ' Nothing means no block was registered under this name.
+                namespaces = DirectCast(Project.Namespaces.Item(Me.FullyQualifiedName), NamespaceLineCollection)
+                ' Blocks are registered under the full name, enclosing namespaces included. Nothing
+                ' means no block was registered under this name.
                 If namespaces Is Nothing Then Return False
                 Dim otherNamespaceLine As NamespaceLine
                 For Each otherNamespaceLine In namespaces.Contents

@@ -357,6 +357,33 @@ Public Class ConversionTests
 		Assert.Contains("public class Store : System.IDisposable, System.ICloneable", cs)
 	End Sub
 
+	' A nested namespace opened twice: a name written in lower case in the second block is found in
+	' the first block, and takes its spelling.
+	<Fact>
+	Public Sub NestedNamespaceOpenedTwice_ReachesTheOtherBlocksClass()
+		Dim p As VBScriptProject = Convert( _
+			"Namespace Outer", _
+			"    Namespace Inner", _
+			"        Public Class A", _
+			"            Public Shared Function Two() As Integer", _
+			"                Return 2", _
+			"            End Function", _
+			"        End Class", _
+			"    End Namespace", _
+			"End Namespace", _
+			"Namespace Outer", _
+			"    Namespace Inner", _
+			"        Public Class B", _
+			"            Public Function Four() As Integer", _
+			"                Return inner.a.two() * 2", _
+			"            End Function", _
+			"        End Class", _
+			"    End Namespace", _
+			"End Namespace")
+		Assert.Contains("return Inner.A.Two() * 2;", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' Left with a length past the end of the string gives the whole string, as in VB.
 	<Fact>
 	Public Sub LeftPastTheEnd_GivesTheWholeString()
