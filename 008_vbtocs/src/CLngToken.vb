@@ -20,6 +20,6 @@ Public NotInheritable Class CLngToken
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         'Caught in HandleCLngAssignments in ValueToken.vb
-        Return "System.Convert.ToInt32"
+        Return "System.Convert.ToInt64"
     End Function
 End Class

@@ -15,10 +15,10 @@ Public NotInheritable Class CLngToken
 
 #Region "Conversion to target language"
     ''' <summary>
-    ''' CLng becomes a call to System.Convert.ToInt32 in both target languages.
+    ''' CLng becomes a call to System.Convert.ToInt64 in both target languages.
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Return "System.Convert.ToInt32"
+        Return "System.Convert.ToInt64"
     End Function
 #End Region
 End Class

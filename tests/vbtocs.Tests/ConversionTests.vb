@@ -355,6 +355,19 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' CLng converts to VB's 64-bit Long.
+	<Fact>
+	Public Sub CLng_ConvertsToLong()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Nums", _
+			"    Public Function Big(ByVal s As String) As Long", _
+			"        Return CLng(s)", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("return System.Convert.ToInt64(s);", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' A "<" written without spaces after "(" compares; it starts no attribute.
 	<Fact>
 	Public Sub ComparisonWithoutSpaces_StartsNoAttribute()
