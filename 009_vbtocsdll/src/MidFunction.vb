@@ -24,20 +24,25 @@ Public Class MidFunction
 
     End Function
     ''' <summary>
-    ''' Mid counts from 1 and Substring from 0, so one is subtracted. A literal is folded, so Mid(s,
-    ''' 3, 2) gives s.Substring(2, 2). Otherwise Mid(s, n) gives s.Substring(n - 1).
+    ''' Mid counts from 1 and Substring from 0, so one is subtracted. A literal is folded, and the
+    ''' start is held to the string's length, so Mid(s, n) gives s.Substring(Math.Min(n - 1,
+    ''' s.Length)): "" when n is past the end, as in VB.
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
         Dim s As String = CallingArgument(0).ToTargetLanguage & ".Substring("
         Dim startArg As CallingArgumentTokenCollection = CallingArgument(1)
+        Dim start As String
         If startArg.IsIntegerLiteral() Then
-            s = s & startArg.IntegerValue - 1
+            start = startArg.IntegerValue - 1
         Else
-            s = s & startArg.ToTargetLanguage & " - 1"
+            start = startArg.ToTargetLanguage & " - 1"
         End If
-        ' The optional third argument becomes Substring's length argument unchanged.
+        start = "Math.Min(" & start & ", " & CallingArgument(0).ToTargetLanguage & ".Length)"
+        s = s & start
+        ' The optional third argument becomes Substring's length argument, held to what is left of
+        ' the string after the start, so a length past the end gives the rest of the string.
         If NbrCallingArguments = 3 Then
-            s = s & ", " & CallingArgument(2).ToTargetLanguage
+            s = s & ", Math.Min(" & CallingArgument(2).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length - " & start & ")"
         End If
         s = s & ")"
         Return s

@@ -355,6 +355,21 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+
+	' Mid with a start or a length past the end of the string gives "" or the rest, as in VB.
+	<Fact>
+	Public Sub MidPastTheEnd_GivesTheRestOrNothing()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System", _
+			"Public Class Names", _
+			"    Public Function Part(ByVal s As String, ByVal n As Integer) As String", _
+			"        Return Mid(s, n, 4)", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("return s.Substring(Math.Min(n - 1, s.Length), Math.Min(4, s.Length - Math.Min(n - 1, s.Length)));", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' CLng converts to VB's 64-bit Long.
 	<Fact>
 	Public Sub CLng_ConvertsToLong()
