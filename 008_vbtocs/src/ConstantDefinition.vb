@@ -62,26 +62,41 @@ Public Class ConstantDefinition
             telvetia.Append(ModCSharp.TargetLocalConstKeyword & " ")
         End If
 
-        If Not IsNothing(Type) Then
+        ' Parsing gives an untyped constant the inferred type Object, which a C# constant other than
+        ' null cannot have, so such a constant takes the type guessed from its value instead.
+        If Not IsNothing(Type) AndAlso Not (IsInferredType AndAlso Type.ToTargetLanguage = ModCSharp.TargetObjectClass) Then
             ' Square brackets are stripped from the type text only, so anything appended earlier,
             ' such as attributes, keeps its brackets.
             telvetia.Append(Replace(Replace(Type.ToTargetLanguage, "[", ""), "]", ""))
 
         ElseIf Not IsNothing(Value) Then
-            ' Without an As clause, the type comes from the value's first character: a double
-            ' quote gives string, a single quote char, a digit long (double when the value has a
-            ' decimal point). Any other start adds no type name.
-            Select Case Left(Value.ToTargetLanguage, 1)
+            ' Without an As clause, the type comes from the value's first character past any
+            ' leading minus signs and parentheses: a double quote gives string, a single quote
+            ' char, a digit long (double when the value has a decimal point). A constant named
+            ' there gives its own type, so "(Base + 1)" takes Base's; any other start, object.
+            Dim v As String = Value.ToTargetLanguage.TrimStart("-"c, "("c, " "c)
+            Select Case Left(v, 1)
                 Case Chr(34)
                     telvetia.Append("string")
                 Case Chr(39)
                     telvetia.Append("char")
                 Case Else
-                    If IsNumeric(Left(Value.ToTargetLanguage, 1)) Then
-                        If InStr(Value.ToTargetLanguage, ".") > 0 Then
+                    If IsNumeric(Left(v, 1)) Then
+                        If InStr(v, ".") > 0 Then
                             telvetia.Append("double")
                         Else
                             telvetia.Append("long") '! Default Type For Const
+                        End If
+                    Else
+                        Dim i As Integer = 0
+                        Do While i < Value.ContentsCount - 1 AndAlso (Value.Token(i).IsLeftParenToken OrElse Value.Token(i).IsSubtractionToken)
+                            i += 1
+                        Loop
+                        Dim r As IdentifierReferenceToken = TryCast(Value.Token(i), IdentifierReferenceToken)
+                        If Not IsNothing(r) AndAlso TypeOf r.Definition Is ConstantNameToken Then
+                            telvetia.Append(DirectCast(r.Definition, ConstantNameToken).Definition.Type.ToTargetLanguage)
+                        Else
+                            telvetia.Append(ModCSharp.TargetObjectClass)
                         End If
                     End If
             End Select

@@ -68,25 +68,41 @@ Public Class ConstantDefinition
             sb.Append(TargetLocalConstKeyword & " ")
         End If
 
-        If Not IsNothing(Me.Type) Then
+        ' Parsing gives an untyped constant the inferred type Object, which a C# constant other than
+        ' null cannot have, so such a constant takes the type guessed from its value instead.
+        If Not IsNothing(Me.Type) AndAlso Not (Me.IsInferredType AndAlso DirectCast(Me.Type, IVBConverterObject).ToTargetLanguage = TargetObjectClass) Then
             ' Bracket escapes are stripped from the type text only.
             sb.Append(Replace(Replace(DirectCast(Me.Type, IVBConverterObject).ToTargetLanguage, "[", ""), "]", ""))
 
 
         ElseIf Not IsNothing(Me.Value) Then
-            ' Guesses the type from the converted value: a quote gives string, an apostrophe gives
-            ' char, a digit gives double when a decimal point appears and long otherwise. "-5" gets no type.
-            Dim s As String = Left(Me.Value.ToTargetLanguage, 1)
+            ' Guesses the type from the converted value past any leading minus signs and
+            ' parentheses: a quote gives string, an apostrophe gives char, a digit gives double when
+            ' a decimal point appears and long otherwise, so "-5" gives long. A constant named there
+            ' gives its own type, so "(Base + 1)" takes Base's; anything else, such as null, object.
+            Dim v As String = Me.Value.ToTargetLanguage.TrimStart("-"c, "("c, " "c)
+            Dim s As String = Left(v, 1)
 
             If s = """" Then
                 sb.Append("string")
             ElseIf s = "'" Then
                 sb.Append("char")
-            ElseIf IsNumeric(Left(Me.Value.ToTargetLanguage, 1)) Then
-                If Me.Value.ToTargetLanguage.Contains(".") Then
+            ElseIf IsNumeric(s) Then
+                If v.Contains(".") Then
                     sb.Append("double")
                 Else
                     sb.Append("long")
+                End If
+            Else
+                Dim i As Integer = 0
+                Do While i < Me.Value.ContentsCount - 1 AndAlso (Me.Value.Token(i).IsLeftParenToken OrElse Me.Value.Token(i).IsSubtractionToken)
+                    i += 1
+                Loop
+                Dim r As IdentifierReferenceToken = TryCast(Me.Value.Token(i), IdentifierReferenceToken)
+                If Not IsNothing(r) AndAlso TypeOf r.Definition Is ConstantNameToken Then
+                    sb.Append(DirectCast(DirectCast(r.Definition, ConstantNameToken).Definition.Type, IVBConverterObject).ToTargetLanguage)
+                Else
+                    sb.Append(TargetObjectClass)
                 End If
             End If
         End If

@@ -383,6 +383,24 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' An untyped constant with a negative value, or an expression that starts with a parenthesis or
+	' a constant's name, takes a type from its value.
+	<Fact>
+	Public Sub UntypedConstantExpression_TakesATypeFromItsValue()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Limits", _
+			"    Public Const Low = -5", _
+			"    Public Const Base = 10", _
+			"    Public Const Twice = Base * 2", _
+			"    Public Const Above = (Base + 1)", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("public const long Low = - 5;", cs)
+		Assert.Contains("public const int Twice = Base * 2;", cs)
+		Assert.Contains("public const int Above = (Base + 1);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' A "<" written without spaces after "(" compares; it starts no attribute.
 	<Fact>
 	Public Sub ComparisonWithoutSpaces_StartsNoAttribute()
