@@ -56,9 +56,9 @@ Public NotInheritable Class AddressOfToken
                 If Not s Is Nothing AndAlso s.IsIdentifierReferenceToken Then CType(s, IdentifierReferenceToken).OutputRightParenAfterToken = True
                 Dim r As String
                 Try
-                    ' Qualifies the type with its containing type's full name. "+" separates
-                    ' nested types in reflection names and becomes "." for C#.
-                    r = CType(t.Type, TypeNameToken).LogicalLine.ContainingTypeLine.FullyQualifiedName & "." & t.Type.ToTargetLanguage
+                    ' Qualifies the type with the full name of the type that declares it. "+"
+                    ' separates nested types in reflection names and becomes "." for C#.
+                    r = CType(CType(t.Type, TypeNameToken).Definition, Token).LogicalLine.ContainingTypeLine.FullyQualifiedName & "." & t.Type.ToTargetLanguage
                     r = Replace(r, "+", ".")
                     Return "new " & r & "("
                 Catch

@@ -67,10 +67,10 @@ Public NotInheritable Class AddressOfToken
                 Dim s As String
                 Dim ss As String
                 Try
-                    ' The parameter type is preferred qualified by its containing type, with "+"
-                    ' nested-type separators turned into dots. Any failure falls back to the
-                    ' unqualified type name.
-                    ss = CType(arg.Type, TypeNameToken).LogicalLine.ContainingTypeLine.FullyQualifiedName & "." & _
+                    ' The parameter type is preferred qualified by the type that declares it, with
+                    ' "+" nested-type separators turned into dots. Any failure, as for a type
+                    ' declared outside any type, falls back to the unqualified type name.
+                    ss = CType(CType(arg.Type, TypeNameToken).Definition, Token).LogicalLine.ContainingTypeLine.FullyQualifiedName & "." & _
                                    CType(arg.Type, IVBConverterObject).ToTargetLanguage
                     ss = Replace(ss, "+", ".")
                     s = "new " & ss & "("

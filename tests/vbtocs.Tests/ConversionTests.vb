@@ -401,6 +401,28 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' AddressOf passed for a delegate declared outside the called routine's class names the delegate
+	' as declared, not within that class.
+	<Fact>
+	Public Sub AddressOfForADelegateOutsideTheClass_KeepsItsName()
+		Dim p As VBScriptProject = Convert( _
+			"Public Delegate Sub Handler(ByVal n As Integer)", _
+			"Public Class Runner", _
+			"    Public Shared Sub Go(ByVal h As Handler)", _
+			"        h(1)", _
+			"    End Sub", _
+			"End Class", _
+			"Public Class Worker", _
+			"    Public Sub Run()", _
+			"        Runner.Go(AddressOf Work)", _
+			"    End Sub", _
+			"    Public Sub Work(ByVal n As Integer)", _
+			"    End Sub", _
+			"End Class")
+		Assert.Contains("Runner.Go(new Handler( Work));", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' A "<" written without spaces after "(" compares; it starts no attribute.
 	<Fact>
 	Public Sub ComparisonWithoutSpaces_StartsNoAttribute()
