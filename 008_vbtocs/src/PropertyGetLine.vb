@@ -137,10 +137,13 @@ Public NotInheritable Class PropertyGetLine
             If Me.GenerateReturnVariable Then
                 If Me.GenerateReturnVariable AndAlso Not IsNothing(pl.Type) Then
                     Dim arrayDefinition As String = ""
-                    ' Array rank text goes right after the type, e.g. int plus [] gives int[]
-                    ' returnValue.
+                    ' Generic arguments and then array rank text go right after the type, e.g. int
+                    ' plus [] gives int[] returnValue.
+                    If Not pl.ReturnGenericDefinition Is Nothing Then
+                        arrayDefinition = pl.ReturnGenericDefinition.ToTargetLanguage()
+                    End If
                     If pl.ArrayDefinition Is Nothing = False Then
-                        arrayDefinition = pl.ArrayDefinition.ToTargetLanguage("")
+                        arrayDefinition &= pl.ArrayDefinition.ToTargetLanguage("")
                     End If
                     sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & arrayDefinition & " returnValue;")
 
@@ -154,6 +157,7 @@ Public NotInheritable Class PropertyGetLine
             sb.Append(pl.Modifiers.ToTargetLanguage())
             sb.Append(" ")
             sb.Append(pl.Type.ToTargetLanguage())
+            If Not IsNothing(pl.ReturnGenericDefinition) Then sb.Append(pl.ReturnGenericDefinition.ToTargetLanguage())
             If Not IsNothing(pl.ArrayDefinition) Then
                 sb.Append(pl.ArrayDefinition.ToTargetLanguage())
             End If
@@ -167,7 +171,8 @@ Public NotInheritable Class PropertyGetLine
             sb.Append("{")
             If Me.GenerateReturnVariable AndAlso Not pl.Type Is Nothing Then
                 Dim methodArrayDefinition As String = ""
-                If Not IsNothing(pl.ArrayDefinition) Then methodArrayDefinition = pl.ArrayDefinition.ToTargetLanguage()
+                If Not IsNothing(pl.ReturnGenericDefinition) Then methodArrayDefinition = pl.ReturnGenericDefinition.ToTargetLanguage()
+                If Not IsNothing(pl.ArrayDefinition) Then methodArrayDefinition &= pl.ArrayDefinition.ToTargetLanguage()
                 sb.Append(vbCrLf & pl.Type.ToTargetLanguage() & methodArrayDefinition & " returnValue;")
             End If
             sb.Replace("  ", " ")

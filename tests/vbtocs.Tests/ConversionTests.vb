@@ -355,7 +355,6 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
-
 	' Mid with a start or a length past the end of the string gives "" or the rest, as in VB.
 	<Fact>
 	Public Sub MidPastTheEnd_GivesTheRestOrNothing()
@@ -398,6 +397,23 @@ Public Class ConversionTests
 		Assert.Contains("public const long Low = - 5;", cs)
 		Assert.Contains("public const int Twice = Base * 2;", cs)
 		Assert.Contains("public const int Above = (Base + 1);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' A parameterized property that is not the default becomes a method that keeps its generic
+	' return type.
+	<Fact>
+	Public Sub GenericPropertyWithParameters_KeepsItsTypeArguments()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System.Collections.Generic", _
+			"Public Class Bag", _
+			"    Public ReadOnly Property Items(ByVal i As Integer) As List(Of String)", _
+			"        Get", _
+			"            Return Nothing", _
+			"        End Get", _
+			"    End Property", _
+			"End Class")
+		Assert.Contains("public List<string> Items(int i)", p.ConvertedText())
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
