@@ -398,6 +398,90 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' Mid with a start or a length past the end of the string gives "" or the rest, as in VB.
+	<Fact>
+	Public Sub MidPastTheEnd_GivesTheRestOrNothing()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System", _
+			"Public Class Names", _
+			"    Public Function Part(ByVal s As String, ByVal n As Integer) As String", _
+			"        Return Mid(s, n, 4)", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("return s.Substring(Math.Min(n - 1, s.Length), Math.Min(4, s.Length - Math.Min(n - 1, s.Length)));", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' CLng converts to VB's 64-bit Long.
+	<Fact>
+	Public Sub CLng_ConvertsToLong()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Nums", _
+			"    Public Function Big(ByVal s As String) As Long", _
+			"        Return CLng(s)", _
+			"    End Function", _
+			"End Class")
+		Assert.Contains("return System.Convert.ToInt64(s);", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' An untyped constant with a negative value, or an expression that starts with a parenthesis or
+	' a constant's name, takes a type from its value.
+	<Fact>
+	Public Sub UntypedConstantExpression_TakesATypeFromItsValue()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Limits", _
+			"    Public Const Low = -5", _
+			"    Public Const Base = 10", _
+			"    Public Const Twice = Base * 2", _
+			"    Public Const Above = (Base + 1)", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("public const long Low = - 5;", cs)
+		Assert.Contains("public const int Twice = Base * 2;", cs)
+		Assert.Contains("public const int Above = (Base + 1);", cs)
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' A parameterized property that is not the default becomes a method that keeps its generic
+	' return type.
+	<Fact>
+	Public Sub GenericPropertyWithParameters_KeepsItsTypeArguments()
+		Dim p As VBScriptProject = Convert( _
+			"Imports System.Collections.Generic", _
+			"Public Class Bag", _
+			"    Public ReadOnly Property Items(ByVal i As Integer) As List(Of String)", _
+			"        Get", _
+			"            Return Nothing", _
+			"        End Get", _
+			"    End Property", _
+			"End Class")
+		Assert.Contains("public List<string> Items(int i)", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
+	' AddressOf passed for a delegate declared outside the called routine's class names the delegate
+	' as declared, not within that class.
+	<Fact>
+	Public Sub AddressOfForADelegateOutsideTheClass_KeepsItsName()
+		Dim p As VBScriptProject = Convert( _
+			"Public Delegate Sub Handler(ByVal n As Integer)", _
+			"Public Class Runner", _
+			"    Public Shared Sub Go(ByVal h As Handler)", _
+			"        h(1)", _
+			"    End Sub", _
+			"End Class", _
+			"Public Class Worker", _
+			"    Public Sub Run()", _
+			"        Runner.Go(AddressOf Work)", _
+			"    End Sub", _
+			"    Public Sub Work(ByVal n As Integer)", _
+			"    End Sub", _
+			"End Class")
+		Assert.Contains("Runner.Go(new Handler( Work));", p.ConvertedText())
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' A "<" written without spaces after "(" compares; it starts no attribute.
 	<Fact>
 	Public Sub ComparisonWithoutSpaces_StartsNoAttribute()
