@@ -40,18 +40,24 @@ Public NotInheritable Class TargetLineCollection
             Dim newTargetLines As New TargetLineCollection
             Dim currentLine As TargetLine
             Dim substituted As Boolean
+            Dim oldLinesToDrop As Integer
             substituted = False
             For Each currentLine In Me.Contents
                 If Not IsNothing(currentLine.LogicalLine) Then
                     If currentLine.LogicalLine Is l Then
-                        ' Only the first target line of l gets the new text, which may expand to
-                        ' several lines. Later lines of l keep their old text but lose their link
-                        ' to l, so l maps only to the new lines.
+                        ' The first target line of l gets the new text, which may expand to
+                        ' several lines; each line after its first replaces the next old line of l.
+                        ' Any later lines of l keep their old text but lose their link to l, so l
+                        ' maps only to the new lines.
                         If Not substituted Then
                             ' Get the new target text by passing an argument of "" instead of adding a label.
                             ' Also, pass in the logical line reference so the target line points to the logical line.
-                            newTargetLines.Add(l.ToTargetLanguage(""), l)
+                            Dim newText As String = l.ToTargetLanguage("")
+                            newTargetLines.Add(newText, l)
+                            oldLinesToDrop = Split(newText, vbCrLf).Length - 1
                             substituted = True
+                        ElseIf oldLinesToDrop > 0 Then
+                            oldLinesToDrop = oldLinesToDrop - 1
                         Else
                             newTargetLines.Add(currentLine.Text, Nothing)
                         End If

@@ -28,8 +28,9 @@ Public NotInheritable Class TargetLineCollection
 
     ''' <summary>
     ''' Regenerates the target lines that belong to the given logical line:
-    ''' the first of them is replaced by the logical line's new translation,
-    ''' any further ones keep their text but are detached from the logical line.
+    ''' the first of them is replaced by the logical line's new translation, which also replaces
+    ''' as many further ones as it has lines after its first; any others (such as a "{" the
+    ''' translation does not repeat) keep their text but are detached from the logical line.
     ''' Returns True if a target line belonging to the logical line was found
     ''' </summary>
     ''' <param name="l"></param>
@@ -39,6 +40,7 @@ Public NotInheritable Class TargetLineCollection
         Try
             Dim rebuiltLines As New TargetLineCollection
             Dim bFound As Boolean = False
+            Dim nOldLinesToDrop As Integer = 0
             Dim t As TargetLine
             For Each t In Contents
                 If Not IsNothing(t.LogicalLine) Then
@@ -46,9 +48,14 @@ Public NotInheritable Class TargetLineCollection
                     If t.LogicalLine Is l Then
                         'the target line belongs to the logical line in question
                         If Not bFound Then
-                            'we haven't yet found the one to keep, so keep this one and delete any further ones
-                            rebuiltLines.Add(l.ToTargetLanguage(""), l)
+                            'we haven't yet found the one to keep, so replace it and as many further ones as the new text has extra lines
+                            Dim strNewText As String = l.ToTargetLanguage("")
+                            rebuiltLines.Add(strNewText, l)
+                            nOldLinesToDrop = Split(strNewText, vbCrLf).Length - 1
                             bFound = True
+                        ElseIf nOldLinesToDrop > 0 Then
+                            'an old line that the new text's extra lines replace
+                            nOldLinesToDrop -= 1
                         Else
                             'this is the second time we've seen this line from this logicalline, so set its logical line to nothing
                             rebuiltLines.Add(t.Text)

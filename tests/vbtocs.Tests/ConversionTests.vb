@@ -138,6 +138,23 @@ Public Class ConversionTests
 		Assert.Equal(0, p.CompilerErrors.ContentsCount)
 	End Sub
 
+	' CS0165 reconverts a declaration that spans two target lines: its new two lines replace
+	' both old ones, so the old "int b = 2;" does not stay behind (then as "b = 2;").
+	<Fact>
+	Public Sub CompileAndFix_ReconvertsATwoLineDeclarationWhole()
+		Dim p As VBScriptProject = Convert( _
+			"Public Class Pair", _
+			"    Public Function Sum() As Integer", _
+			"        Dim a As Integer, b As Integer = 2", _
+			"        Return a + b", _
+			"    End Function", _
+			"End Class")
+		Dim cs As String = p.ConvertedText()
+		Assert.Contains("int a = 0;", cs)
+		Assert.Single(System.Text.RegularExpressions.Regex.Matches(cs, "b = 2;"))
+		Assert.Equal(0, p.CompilerErrors.ContentsCount)
+	End Sub
+
 	' CS0252 (a warning taken as an error) and CS0023, which mcs words otherwise than csc.
 	<Fact>
 	Public Sub CompileAndFix_ReadsMcsTextsInCscWords()
