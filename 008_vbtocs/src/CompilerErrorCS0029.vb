@@ -32,7 +32,7 @@ Public NotInheritable Class CompilerErrorCS0029
             Return newline
         End If
         If lineBefore Like "*)" AndAlso Not lineBefore Like "*if (" Then
-            lineAfter = "(" & lineAfter
+            lineAfter = ")" & lineAfter
             lineBefore = Left(lineBefore, lineBefore.Length - 1)
         End If
         Dim x1, x2 As Integer
