@@ -618,14 +618,12 @@ Public NotInheritable Class CompilerErrorCS1503
             InsertConversionNote(ModConversionNoteType.ConversionNoteType.Temp_variable_created_for_ref_or_out_argument)
             Return s
         ElseIf ToTypeIsRef Then
-            ' With CreateTempVarForRef off, this shortcut is skipped and a temp variable is still
-            ' created below. The setting only allows passing a plain variable with "ref".
-            If ApplicationSettings.CreateTempVarForRef Then
-                If IsArgumentVariableName(sFromArgument) And Not FromTypeIsRef Then
-                    s = s & "ref " & lac
-                    Fixed = True
-                    Return s
-                End If
+            ' A plain variable is passed with "ref" itself, whatever CreateTempVarForRef says, so
+            ' the callee's writes reach it. Anything else gets a temp variable below.
+            If IsArgumentVariableName(sFromArgument) And Not FromTypeIsRef Then
+                s = s & "ref " & lac
+                Fixed = True
+                Return s
             End If
             Dim tempvarname As String = Me.TargetLine.MakeTempVarName("temp_" & ToType)
             Dim newline As New TargetLine(ToType & " " & tempvarname & " = " & sFromArgument & ";", Me.TargetLine.LogicalLine)

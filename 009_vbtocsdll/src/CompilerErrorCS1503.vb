@@ -177,14 +177,12 @@ Public NotInheritable Class CompilerErrorCS1503
             Return s
         Else
             If ToTypeIsRef Then
-                If ApplicationSettings.CreateTempVarForRef Then
-                    ' The direct ref shortcut is only tried with the temp-variable setting on.
-                    ' Otherwise a temporary is always declared.
-                    If IsArgumentVariableName(A) And Not FromTypeIsRef Then
-                        s &= "ref " & lac
-                        Fixed = True
-                        Return s
-                    End If
+                ' A plain variable is passed by ref itself, with the temp-variable setting on or
+                ' off, so the callee's writes reach it. Anything else gets a temporary.
+                If IsArgumentVariableName(A) And Not FromTypeIsRef Then
+                    s &= "ref " & lac
+                    Fixed = True
+                    Return s
                 End If
                 Dim name As String = TargetLine.MakeTempVarName("temp_" & ToType)
                 Dim TL As New TargetLine(ToType & " " & name & " = " & A & ";", TargetLine.LogicalLine)
