@@ -29,7 +29,8 @@ Public Class MidFunction
     ''' s.Length)): "" when n is past the end, as in VB.
     ''' </summary>
     Public Overrides Function ToTargetLanguage(Optional ByVal qualifier As String = "") As String
-        Dim s As String = CallingArgument(0).ToTargetLanguage & ".Substring("
+        Dim text As String = CallingArgument(0).ToTargetLanguage
+        Dim s As String = text & ".Substring("
         Dim startArg As CallingArgumentTokenCollection = CallingArgument(1)
         Dim start As String
         If startArg.IsIntegerLiteral() Then
@@ -37,12 +38,12 @@ Public Class MidFunction
         Else
             start = startArg.ToTargetLanguage & " - 1"
         End If
-        start = "Math.Min(" & start & ", " & CallingArgument(0).ToTargetLanguage & ".Length)"
+        start = "Math.Min(" & start & ", " & text & ".Length)"
         s = s & start
         ' The optional third argument becomes Substring's length argument, held to what is left of
         ' the string after the start, so a length past the end gives the rest of the string.
         If NbrCallingArguments = 3 Then
-            s = s & ", Math.Min(" & CallingArgument(2).ToTargetLanguage & ", " & CallingArgument(0).ToTargetLanguage & ".Length - " & start & ")"
+            s = s & ", Math.Min(" & CallingArgument(2).ToTargetLanguage & ", " & text & ".Length - " & start & ")"
         End If
         s = s & ")"
         Return s
